@@ -1,0 +1,8 @@
+/// <summary>
+/// Previous is member zero, so an unset value defaults to Previous.
+/// </summary>
+public enum enumMode
+{
+    Previous,
+    Between
+}

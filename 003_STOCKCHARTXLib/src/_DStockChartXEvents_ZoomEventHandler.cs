@@ -1,0 +1,10 @@
+using System.Runtime.CompilerServices;
+using System.Runtime.InteropServices;
+namespace STOCKCHARTXLib
+{
+	/// <summary>
+	/// Handler for a zoom action on the chart. It takes no arguments.
+	/// </summary>
+	[ComVisible(false)]
+	public delegate void _DStockChartXEvents_ZoomEventHandler();
+}
