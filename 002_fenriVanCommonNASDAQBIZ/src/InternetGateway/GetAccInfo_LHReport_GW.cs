@@ -141,7 +141,7 @@ namespace fenriVan.Common.NASDAQ.BIZ.InternetGateway
                             groupCase = items[1].Trim();
                             break;
 
-                        case "isefinuser":
+                        case "istordanouser":
                             // Convert.ToBoolean accepts "True" or "False" in any case, untrimmed.
                             // Any other text throws FormatException.
                             isTordanoUser = Convert.ToBoolean(items[1]);

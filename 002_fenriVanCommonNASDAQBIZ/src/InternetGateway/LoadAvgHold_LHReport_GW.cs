@@ -100,7 +100,7 @@ namespace fenriVan.Common.NASDAQ.BIZ.InternetGateway
                             endDate = items[1].Trim();
                             break;
 
-                        case "isefinuser":
+                        case "istordanouser":
                             // The text is not trimmed before conversion. Anything other than
                             // "true" or "false" in any case throws FormatException.
                             isTordanoUser = Convert.ToBoolean(items[1]);

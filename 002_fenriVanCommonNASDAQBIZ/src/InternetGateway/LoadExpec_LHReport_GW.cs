@@ -115,7 +115,7 @@ namespace fenriVan.Common.NASDAQ.BIZ.InternetGateway
                             avgCase = items[1].Trim();
                             break;
 
-                        case "isefinuser":
+                        case "istordanouser":
                             // The value is not trimmed. Text other than "true" or "false" in any
                             // case throws FormatException.
                             isTordanoUser = Convert.ToBoolean(items[1]);

@@ -128,7 +128,7 @@ namespace fenriVan.Common.NASDAQ.BIZ.InternetGateway
                             expecCase = items[1].Trim();
                             break;
 
-                        case "isefinuser":
+                        case "istordanouser":
                             // The value is passed untrimmed. Only "true" or "false" in any case is
                             // accepted, and anything else throws FormatException.
                             isTordanoUser = Convert.ToBoolean(items[1]);
