@@ -1,10 +1,10 @@
-// Stand-in for the maker's symbol encoding (EncryptCharacter): replies carry some names encoded; the
+// Stand-in for the maker's symbol encoding (TorneRel.Libraries.EncryptCharacter): replies carry some names encoded; the
 // stand-in server encodes them with Encode and the widgets read them back with Decode. The encoding is
 // the hexadecimal of the UTF-8 bytes, which survives the upper- and lower-casing some callers apply.
 using System;
 using System.Text;
 
-namespace EncryptCharacter
+namespace TorneRel.Libraries.EncryptCharacter
 {
     public class EncryptCharacter
     {

@@ -24,7 +24,7 @@ namespace StandIn.Server.Handlers
             int.TryParse(r.Arg(3), out int group);
             int mode = int.Parse(r.Arg(4));
             var market = r.Server.Market;
-            var encoder = new EncryptCharacter.EncryptCharacter();
+            var encoder = new TorneRel.Libraries.EncryptCharacter.EncryptCharacter();
             var rows = new List<Tuple<string, double, double, int>>();
 
             if (graphType == 4)
