@@ -16,6 +16,9 @@ Public Module TestHost
         Get
             If oServer Is Nothing Then
                 oServer = StandInServer.Start(0)
+                ' Tests give the widgets their feed lines themselves; the tape stays still so that
+                ' the replies do not move while a test compares them.
+                oServer.Feed.Stop()
                 oContext = New HostContext(oServer.BaseUrl)
             End If
             Return oServer
