@@ -1,9 +1,9 @@
 Imports System.Reflection
 Imports System.Globalization
 Imports System.Threading
-Imports OnlineAsset.Libraries.WebService
-Imports OnlineAsset.Libraries.StockGridView
-Imports OnlineAsset.Libraries.StockGridView.StockGridList
+Imports TorneRel.Libraries.WebService
+Imports TorneRel.Libraries.StockGridView
+Imports TorneRel.Libraries.StockGridView.StockGridList
 Imports System.Drawing.Text
 Imports System.Windows.Forms
 
@@ -1475,7 +1475,7 @@ Public Class wcNetProfitAnalysis
     Dim ValueCons As Double
     Dim ValueComp As Double
     Dim FiscalYearEnd As String = ""
-    Private Sub ws_ReturnValueCompleted(ByVal sender As Object, ByVal e As OnlineAsset.Libraries.WebService.wsRef.ReturnValueCompletedEventArgs) Handles ws.ReturnValueCompleted
+    Private Sub ws_ReturnValueCompleted(ByVal sender As Object, ByVal e As TorneRel.Libraries.WebService.wsRef.ReturnValueCompletedEventArgs) Handles ws.ReturnValueCompleted
         Dim newsplitNetPro() As String = Nothing
         Dim getNetPro As String = ""
         Dim splitYear() As String = Nothing

@@ -1,7 +1,7 @@
 // "0076" (and the older "059" that 010 prjNetProfitAnalysis falls back to): the quarterly net profit of a symbol.
 // Param "Symbol|FromYear|ToYear" (fiscal years; Buddhist-era years are turned back). Reply "FYE#record|record|..."
 // (fiscal-year end "dd/MM"), one record per fiscal year, oldest first: "YEAR;Q1;Q2;Q3;Q4", each quarter
-// "consolidated,company,periodEnd" in thousand Baht; only the quarters reported by today, so the current year is
+// "consolidated,company,fiscalYearEnd" in thousand Baht; only the quarters reported by today, so the current year is
 // short. "" when the symbol has no net profit in the years.
 using System;
 using System.Collections.Generic;
@@ -42,7 +42,7 @@ namespace StandIn.Server.Handlers
                     {
                         break;
                     }
-                    quarters.Add(f[2 + q] + "," + end.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture));
+                    quarters.Add(f[2 + q] + "," + f[1]);
                 }
                 if (quarters.Count > 0)
                 {
