@@ -29,7 +29,7 @@ Public Class Host005
             .SymbolSETWBList = ctx.InGroup("SETWB")
             .SymbolSET50FFList = ctx.InGroup("SET50FF")
             .SymbolSET100FFList = ctx.InGroup("SET100FF")
-            .SectorList = ctx.Securities.Where(Function(f) f(3) = "CS").Select(Function(f) f(4)).Distinct().ToList()
+            .SectorList = {"ALL SECTOR"}.Concat(ctx.Securities.Where(Function(f) f(3) = "CS").Select(Function(f) f(4)).Distinct()).ToList()
             .IndustryList = ctx.Securities.Where(Function(f) f(3) = "CS").Select(Function(f) f(6)).Distinct().ToList()
             .MainSectorList = String.Join("|", ctx.Securities.Where(Function(f) f(3) = "CS").Select(Function(f) f(4) & ";" & f(5)).Distinct())
             .IsSupportDRGroup = True

@@ -90,6 +90,24 @@ Public Class Part005Tests
     End Sub
 
     <Fact>
+    Public Sub AllSectorsRankTheSectorsAndFollowTheSectorIndexLine()
+        Dim setup As Host005 = Nothing
+        Using form As Form = Show(setup)
+            WaitFor(Function() CBool(Peek(setup.Widget, "FlagGetWS")))
+            CType(Peek(setup.Widget, "cboGroup"), ComboBox).SelectedItem = "SECTOR"
+            CType(Peek(setup.Widget, "ComboBox_AutoComplete"), ComboBox).SelectedItem = "ALL SECTOR"
+            Go(setup)
+            Assert.Equal(enumGraphType.Gainer_Loser, setup.Widget.GraphType)
+            Assert.Equal(Expected("4|1|ALL SECTOR|3|1||"), Names(setup))
+            Dim bank As clsSeries = Graph(setup).GetSeries("BANK")
+            Dim indices As String() = Enumerable.Repeat("0", 10).ToArray()
+            indices(1) = (bank.ExcPrice * 1.05).ToString(Globalization.CultureInfo.InvariantCulture)
+            setup.DataIn("SI," & String.Join(";", indices))
+            Assert.Equal(5.0, Graph(setup).GetSeries("BANK").Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClicksOnABarRaiseOpenWithAndDoubleClickGraph()
         Dim setup As Host005 = Nothing
         Using form As Form = Show(setup)
