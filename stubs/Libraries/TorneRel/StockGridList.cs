@@ -68,8 +68,8 @@ namespace TorneRel.Libraries.StockGridView
         private int resizing = -1, resizeX;
         private double resizeWidth;
         private bool splitCursor;
-        private readonly HashSet<clsItem> flashing = new HashSet<clsItem>();
-        private readonly Timer flashTimer = new Timer { Interval = 500 };
+        private readonly Dictionary<clsItem, DateTime> flashing = new Dictionary<clsItem, DateTime>();
+        private readonly Timer flashTimer = new Timer { Interval = 100 };
 
         public StockGridList()
         {
@@ -77,7 +77,7 @@ namespace TorneRel.Libraries.StockGridView
             HScorllBar = new HScrollBar { Dock = DockStyle.Bottom, Visible = false };
             VScorllBar.ValueChanged += (s, e) => { if (StartRow != VScorllBar.Value) { StartRow = VScorllBar.Value; Invalidate(); } };
             HScorllBar.ValueChanged += (s, e) => { if (leftPos != HScorllBar.Value) { leftPos = HScorllBar.Value; Invalidate(); } };
-            flashTimer.Tick += (s, e) => { flashTimer.Stop(); flashing.Clear(); Invalidate(); };
+            flashTimer.Tick += (s, e) => EndFlashes();
             TextMatrix = new Matrix<string>((r, c) => Get(r, c, i => i.Text, ""), (r, c, v) => Set(r, c, i => i.Text = v ?? ""));
             ForeColorMatrix = new Matrix<Color>((r, c) => Get(r, c, i => i.ForeColor, Color.Empty), (r, c, v) => Set(r, c, i => i.ForeColor = v));
             BackColorMatrix = new Matrix<Color>((r, c) => Get(r, c, i => i.BackColor, Color.Empty), (r, c, v) => Set(r, c, i => i.BackColor = v));
@@ -258,13 +258,12 @@ namespace TorneRel.Libraries.StockGridView
             Invalidate();
         }
 
-        /// <summary>Shows the cell in FlashColor for a moment.</summary>
+        /// <summary>Shows the cell in FlashColor for half a second.</summary>
         public void FlashActive(int row, int col)
         {
             var item = Cell(row, col);
             if (item == null) return;
-            flashing.Add(item);
-            flashTimer.Stop();
+            flashing[item] = DateTime.Now.AddMilliseconds(500);
             flashTimer.Start();
             Invalidate();
         }
@@ -310,6 +309,14 @@ namespace TorneRel.Libraries.StockGridView
         {
             var item = Cell(row, col);
             if (item != null) write(item);
+        }
+
+        private void EndFlashes()
+        {
+            var ended = flashing.Where(f => f.Value <= DateTime.Now).Select(f => f.Key).ToList();
+            foreach (var item in ended) flashing.Remove(item);
+            if (flashing.Count == 0) flashTimer.Stop();
+            if (ended.Count > 0) Invalidate();
         }
 
         private void Invalidate()
@@ -479,7 +486,7 @@ namespace TorneRel.Libraries.StockGridView
             var rect = CellRect(k, i);
             if (rect.Width <= 0) return;
             bool sorted = k < 0 && column == CurrentColumnSort;
-            Color back = flashing.Contains(item) ? FlashColor
+            Color back = flashing.ContainsKey(item) ? FlashColor
                 : sorted && !SortColor.IsEmpty ? SortColor
                 : item.BackColor.IsEmpty ? BackColor : item.BackColor;
             using (var brush = new SolidBrush(back)) g.FillRectangle(brush, rect);
