@@ -1063,6 +1063,7 @@ Public Class wcNetProfitAnalysis
         SetFontHeadColor()
         SetNormalColor()
         Me.PictureBox1.Refresh()
+        Me.PictureBox2.Refresh()
     End Sub
 #End Region
 #Region "Draw,Mouse Event"
@@ -1773,10 +1774,10 @@ Public Class wcNetProfitAnalysis
         End Try
     End Sub
     ''' <summary>
-    ''' Each call creates a new Graphics for PictureBox1.
+    ''' Each call creates a new Graphics for PictureBox2, where the table draws its cells.
     ''' </summary>
     Private Sub GetDC()
-        gDC = Graphics.FromHwnd(Me.PictureBox1.Handle)
+        gDC = Graphics.FromHwnd(Me.PictureBox2.Handle)
     End Sub
 #End Region
 
