@@ -900,11 +900,11 @@ Public Class wcDividendAnalysis
                 dgvDividend.Columns("price").Width = CInt(oGridHead.ColumnWidth(2))
                 dgvDividend.Columns("divi").Width = CInt(oGridHead.ColumnWidth(3))
                 dgvDividend.Columns("pdivi").Width = CInt(oGridHead.ColumnWidth(4))
-                ' The link columns stay at zero width, so only the five shown columns share the
+                ' The link columns stay hidden, so only the five shown columns share the
                 ' space.
-                dgvDividend.Columns("parents").Width = 0
-                dgvDividend.Columns("child").Width = 0
-                dgvDividend.Columns("child_number").Width = 0
+                dgvDividend.Columns("parents").Visible = False
+                dgvDividend.Columns("child").Visible = False
+                dgvDividend.Columns("child_number").Visible = False
 
             End If
         Catch ex As Exception
@@ -1681,9 +1681,6 @@ Public Class wcDividendAnalysis
             dgvDividend.Columns("price").Width = CInt(oGridHead.ColumnWidth(2))
             dgvDividend.Columns("divi").Width = CInt(oGridHead.ColumnWidth(3))
             dgvDividend.Columns("pdivi").Width = CInt(oGridHead.ColumnWidth(4))
-            dgvDividend.Columns("parents").Width = 0
-            dgvDividend.Columns("child").Width = 0
-            dgvDividend.Columns("child_number").Width = 0
 
             dgvDividend.Columns("parents").Visible = False
             dgvDividend.Columns("child").Visible = False
