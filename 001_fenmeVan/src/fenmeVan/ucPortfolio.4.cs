@@ -1,6 +1,6 @@
 using fenmeVan.Information;
 using fenriVan.Common.MELRIVAN.BIZ;
-using fenriVan.Control.MELRIVAN.IntzaGrid.SortTableGrid;
+using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
 using Microsoft.Web.WebView2.Core;
 using Newtonsoft.Json;
 using System;
@@ -18,7 +18,7 @@ namespace fenmeVan
         private DataSet tdsR3, tdsR8;
         private Dictionary<decimal, long> summaryMaper;
 
-        private fenriVan.Control.MELRIVAN.IntzaGrid.SortTableGrid.SortGrid intzaReport;
+        private fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid.SortGrid intzaReport;
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void UpdateToReport6(List<RecViewCustomerConfirmSummary> recB, List<RecViewCustomerConfirmSummary> recS, List<RecViewCustomerConfirmSummary> recC, List<RecViewCustomerConfirmSummary> recH)

@@ -6,7 +6,7 @@ using fenriVanItem.BarTrade;
 using fenriVanItem.Purchase;
 using FlatComboExample;
 using FlatNumericUpDownExample;
-using IntzaGrid;
+using fenriVan.Control.NASDAQ.IntzaGrid;
 using System;
 using System.Drawing;
 using System.Windows.Forms;

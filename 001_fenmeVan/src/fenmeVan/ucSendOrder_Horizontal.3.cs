@@ -5,7 +5,7 @@ using System.Windows.Forms;
 using System.Configuration;
 using System.Data;
 using fenriVan.Common.MELRIVAN.BIZ;
-using fenriVan.Control.MELRIVAN.IntzaGrid;
+using fenriVan.Control.NASDAQ.IntzaGrid;
 using fenmeVan.Information;
 using System.IO.Compression;
 using System.Drawing;

@@ -10,7 +10,7 @@ using FlatComboExample.NetFX;
 using Common.NASDAQ.BIZ;
 using Message.NASDAQ.BIZ;
 using Configuration.NASDAQ.BIZ;
-using IntzaGrid.Helpers;
+using fenriVan.Control.NASDAQ.IntzaGrid;
 using fenriVan.BarTrade.NASDAQ.User_Control;
 
 using Microsoft.Web.WebView2.Core;

@@ -3,7 +3,7 @@ namespace fenmeVan
     using fenriVan.BarTrade.NASDAQ;
     using fenriVan.Common.BIZ;
     using fenriVan.Common.NASDAQ.BIZ;
-    using fenriVan.Control.IntzaGrid;
+    using fenriVan.Control.NASDAQ.IntzaGrid;
     using fenriVan.Information.UserInformation;
     using Newtonsoft.Json;
     using System;
