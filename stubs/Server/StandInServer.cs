@@ -64,6 +64,7 @@ namespace StandIn.Server
         public string DataDir { get; private set; }
         public Market Market { get; private set; }
         public Feed Feed { get; private set; }
+        public Broker.BrokerState Broker { get; private set; }
 
         /// <summary>URL of the market-data SOAP service.</summary>
         public string ServiceUrl { get { return BaseUrl + "Service.asmx"; } }
@@ -75,6 +76,7 @@ namespace StandIn.Server
             server.DataDir = dataDir ?? FindDataDir();
             server.Market = new Market(server.DataDir);
             server.Feed = new Feed(server);
+            server.Broker = new Broker.BrokerState(server.DataDir);
             server.Register();
             if (port == 0)
             {

@@ -1,0 +1,20 @@
+using System.Data;
+using System.IO;
+
+namespace fenmeVan
+{
+    /// <summary>
+    /// Reads the DataSet XML that the broker service answers.
+    /// </summary>
+    public static class MyDataHelper
+    {
+        /// <summary>Adds the tables and rows of the XML (with or without its schema) to ds.</summary>
+        public static void StringToDataSet(string xml, DataSet ds)
+        {
+            using (var reader = new StringReader(xml))
+            {
+                ds.ReadXml(reader);
+            }
+        }
+    }
+}
