@@ -27,6 +27,7 @@ namespace TorneRel.Libraries.BroadcastMsg
             PREV = 9, PREVIOUS = 9, e_Prev = 9, PreviousClosing = 9,
             /// <summary>Volume of the day so far, in shares.</summary>
             ACCVOL = 10,
+            /// <summary>Value of the day so far, in thousand baht.</summary>
             ACCVAL = 11,
             TIME = 12,
             // From the end of the line: count-7 IPO price, count-6 industry, count-5 board lot,
@@ -50,9 +51,29 @@ namespace TorneRel.Libraries.BroadcastMsg
         public enum SET_SS
         {
             SYMBOL = 0, Symbol = 0,
+            /// <summary>Trading halt: "S" suspended, "P" paused, "N" normal.</summary>
+            FLAG = 5,
+            /// <summary>Comma-separated notice codes (C, CB, CS, CF, CC, R, P, NRC, NPC).</summary>
+            DISPLAY_FLAG_1 = 6,
+            /// <summary>Excluded right: D, R, A, I, W, N, T, S or B.</summary>
+            DISPLAY_FLAG_2 = 7,
+            /// <summary>"M" when the security trades on a connected market.</summary>
+            CONNECTED_MARKET = 8,
+            /// <summary>"S" for a security of the sSET index.</summary>
+            AIX = 9,
             CEILING = 10, DRxCiel = 10,
             FLOOR = 11, DRxFloor = 11,
-            IPO_PRICE = 14
+            IPO_PRICE = 14,
+            /// <summary>Quote flag: "H" halted, "R" resumed.</summary>
+            Q_FLAG = 15,
+            /// <summary>"C" when the security is under a market condition.</summary>
+            MKT_CONDITION = 17,
+            /// <summary>"Z" when the security is in the stock market's special status.</summary>
+            MKT_STATUS = 18,
+            /// <summary>Settlement: "Z" or "T" are shown as flags. Field 27 "RESET" starts a new session.</summary>
+            TRS_SETTLE_Z = 20,
+            /// <summary>Order book state code.</summary>
+            CMLT_ORDER_QTY_BUY = 25
         }
 
         public string MsgType
