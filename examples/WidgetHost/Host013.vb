@@ -57,7 +57,10 @@ Public Class Host013
         Dim form As Form = Widget.FindForm()
         form.KeyPreview = True
         AddHandler form.KeyDown, Sub(sender As Object, e As KeyEventArgs)
-                                     If e.KeyCode = Keys.Space AndAlso Not Widget.ComboBox.Visible Then Widget.OnSpacebar()
+                                     If e.KeyCode = Keys.Space AndAlso Not Widget.ComboBox.Visible Then
+                                         Widget.OnSpacebar()
+                                         e.SuppressKeyPress = True
+                                     End If
                                      If e.KeyCode = Keys.Escape Then Widget.OnEsc()
                                  End Sub
     End Sub
