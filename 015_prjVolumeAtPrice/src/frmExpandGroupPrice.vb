@@ -1,11 +1,11 @@
 Option Compare Text
 
 Imports System.Windows.Forms
-Imports OnlineAsset.Libraries.StockGridView
-Imports OnlineAsset.Libraries.WebService
+Imports TorneRel.Libraries.StockGridView
+Imports TorneRel.Libraries.WebService
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
-Imports OnlineAsset.Libraries.BroadcastMsg
+Imports TorneRel.Libraries.BroadcastMsg
 ''' <summary>
 ''' Shows one row per price level taken from strExpand. refMain must be set before the form loads,
 ''' since every redraw reads its colours, fonts and panel values.
