@@ -161,7 +161,7 @@ Public Class clsGraphPanel
 
     ''' <summary>
     ''' A click on a row selects its prices; the next click extends the selection to the row clicked,
-    ''' the one after starts a new one. A click below the rows clears it. width: the symbol box's, the
+    ''' the one after starts a new one. A click above or below the rows clears it. width: the symbol box's, the
     ''' least width of the price column beneath it.
     ''' </summary>
     Public Sub OnMouseClick(ByVal g As Graphics, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal items As clsListOfItems)
