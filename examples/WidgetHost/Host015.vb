@@ -40,6 +40,8 @@ Public Class Host015
             .Interval = 0
             .SymbolList = "ALPHA"
         End With
+        ' The toolbar takes about 1,250 pixels; the platform gives the widget that much room.
+        AddHandler Widget.ParentChanged, Sub() If Widget.Parent IsNot Nothing Then Widget.Parent.Width = Math.Max(Widget.Parent.Width, 1280)
         Return Widget
     End Function
 
