@@ -174,6 +174,57 @@ Public Class Part015Tests
         End Using
     End Sub
 
+    ''' <summary>Calls one of MasterForm's mouse handlers as a press at (x, y) of the form would.</summary>
+    Private Shared Sub Mouse(ByVal form As MasterForm, ByVal handler As String, ByVal x As Integer, ByVal y As Integer)
+        GetType(MasterForm).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, {form, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub ExpandShowsTheSelectedGroupsPricesInAWindowThatMovesAndCloses()
+        Dim setup As Host015 = Nothing
+        Using form As Form = Show(setup)
+            Assert.True(WaitFor(Function() Ready(setup)))
+            setup.Widget.Interval = 60
+            CType(Peek(setup.Widget, "tsbtnGo"), ToolStripButton).PerformClick()
+            Assert.True(WaitFor(Function() Ready(setup) AndAlso Panel(setup).GraphItems.Items.Count > 10))
+            setup.Widget.tsComboxGroupPrice.SelectedIndex = 1
+            setup.Widget.tsTextBoxPeriod.Text = "0.5"
+            Application.DoEvents()
+            Dim rowTop As Single = CSng(Peek(Panel(setup), "rowTop")), rowHeight As Single = CSng(Peek(Panel(setup), "rowHeight"))
+            Invoke(setup.Widget, "PictureBox1_MouseUp", Peek(setup.Widget, "PictureBox1"), New MouseEventArgs(MouseButtons.Left, 1, 300, CInt(rowTop + 1.5 * rowHeight), 0))
+            Dim group As clsGraphItem = Panel(setup).GraphGroupItems.Items(1)
+            Dim expected As List(Of String) = Panel(setup).GraphItems.Items.Where(Function(i) i.Price >= group.StartPrice AndAlso i.Price <= group.EndPrice).Select(Function(i) Format(i.Price, "#,##0.00") & "|" & Format(i.BuyVol * 100, "#,##0") & "|" & Format(i.BuyVol * 100 / i.AccVol, "#,##0.00") & "%").ToList()
+
+            Dim expand As New frmExpandGroupPrice With {.refMain = setup.Widget}
+            setup.Widget.frmExpand = expand
+            Dim cells As New List(Of String)
+            Dim moved As Drawing.Size
+            AddHandler expand.Shown, Sub()
+                                         Try
+                                             Dim grid = CType(Peek(expand, "StockGridList"), TorneRel.Libraries.StockGridView.StockGridList)
+                                             For r As Integer = 1 To grid.Rows
+                                                 cells.Add(grid.TextMatrix(r, 1) & "|" & grid.TextMatrix(r, 2) & "|" & grid.TextMatrix(r, 3))
+                                             Next
+                                             Dim start As Drawing.Point = expand.Location
+                                             Mouse(expand, "MasterForm_MouseDown", 100, 5)
+                                             Cursor.Position = Cursor.Position + New Drawing.Size(40, 25)
+                                             Pump(500)
+                                             Mouse(expand, "MasterForm_MouseUp", 100, 5)
+                                             moved = New Drawing.Size(expand.Location - New Drawing.Size(start))
+                                             expand.Refresh()
+                                         Finally
+                                             Dim close As Drawing.Rectangle = CType(Peek(expand, "ListButton"), List(Of ButtonItem))(0).Rect
+                                             Mouse(expand, "MasterForm_MouseDown", close.X + 5, close.Y + 5)
+                                             Mouse(expand, "MasterForm_MouseUp", close.X + 5, close.Y + 5)
+                                         End Try
+                                     End Sub
+            CType(Peek(setup.Widget, "tsButtonExpand"), ToolStripButton).PerformClick()
+            Assert.Equal(expected, cells)
+            Assert.Equal(New Drawing.Size(40, 25), moved)
+            Assert.False(expand.Visible)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ASymbolNotInTheListIsRefused()
         Dim setup As Host015 = Nothing
