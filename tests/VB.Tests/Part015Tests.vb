@@ -114,9 +114,9 @@ Public Class Part015Tests
         Using form As Form = Show(setup)
             Load(setup, "GLOBE80X")
             setup.DataIn("LE,GLOBE80X;2.50;100;B;0.04;1.63;2.48;2.50;2.44;2.46;53800;132695.50;10:32:42;0.00;SERVICE;1;115;3.18;1.74;COMM")
-            setup.DataIn("SS,115;8;6;0;;N;;;C;;3.22;1.74;DRx;0;0;S;;;;1;S;Y;F;E;;;;")
+            setup.DataIn("SS,115;;;;;N;;;;;3.22;1.74;DRx;;0.00;;;;;1;;;;;;;;")
             Assert.Equal({2.46, 3.18}, {Panel(setup).Prev, Panel(setup).Ceiling})
-            setup.DataIn("SS,115;8;6;0;;N;;;C;;3.22;1.76;DRx;0;0;S;;;;1;S;Y;F;E;;;;RESET")
+            setup.DataIn("SS,115;;;;;N;;;;;3.22;1.76;DRx;;0.00;;;;;1;;;;;;;;RESET")
             Assert.Equal({2.5, 3.22, 1.76}, {Panel(setup).Prev, Panel(setup).Ceiling, Panel(setup).Floor})
         End Using
     End Sub
