@@ -1,0 +1,26 @@
+Namespace My.Resources
+
+    ''' <summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("AccumulateNvdrRanking.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property forward() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("forward"), System.Drawing.Bitmap)
+            End Get
+        End Property
+    End Module
+End Namespace
