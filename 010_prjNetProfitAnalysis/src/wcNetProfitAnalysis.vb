@@ -1,9 +1,9 @@
 Imports System.Reflection
 Imports System.Globalization
 Imports System.Threading
-Imports OnlineAsset.Libraries.WebService
-Imports OnlineAsset.Libraries.StockGridView
-Imports OnlineAsset.Libraries.StockGridView.StockGridList
+Imports TorneRel.Libraries.WebService
+Imports TorneRel.Libraries.StockGridView
+Imports TorneRel.Libraries.StockGridView.StockGridList
 Imports System.Drawing.Text
 Imports System.Windows.Forms
 
@@ -1063,6 +1063,7 @@ Public Class wcNetProfitAnalysis
         SetFontHeadColor()
         SetNormalColor()
         Me.PictureBox1.Refresh()
+        Me.PictureBox2.Refresh()
     End Sub
 #End Region
 #Region "Draw,Mouse Event"
@@ -1475,7 +1476,7 @@ Public Class wcNetProfitAnalysis
     Dim ValueCons As Double
     Dim ValueComp As Double
     Dim FiscalYearEnd As String = ""
-    Private Sub ws_ReturnValueCompleted(ByVal sender As Object, ByVal e As OnlineAsset.Libraries.WebService.wsRef.ReturnValueCompletedEventArgs) Handles ws.ReturnValueCompleted
+    Private Sub ws_ReturnValueCompleted(ByVal sender As Object, ByVal e As TorneRel.Libraries.WebService.wsRef.ReturnValueCompletedEventArgs) Handles ws.ReturnValueCompleted
         Dim newsplitNetPro() As String = Nothing
         Dim getNetPro As String = ""
         Dim splitYear() As String = Nothing
@@ -1773,10 +1774,10 @@ Public Class wcNetProfitAnalysis
         End Try
     End Sub
     ''' <summary>
-    ''' Each call creates a new Graphics for PictureBox1.
+    ''' Each call creates a new Graphics for PictureBox2, where the table draws its cells.
     ''' </summary>
     Private Sub GetDC()
-        gDC = Graphics.FromHwnd(Me.PictureBox1.Handle)
+        gDC = Graphics.FromHwnd(Me.PictureBox2.Handle)
     End Sub
 #End Region
 
