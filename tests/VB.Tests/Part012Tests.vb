@@ -144,7 +144,7 @@ Public Class Part012Tests
             Dim closer As New Timer With {.Interval = 200}
             AddHandler closer.Tick, Sub()
                                         For Each f As Form In Application.OpenForms
-                                            If f IsNot form Then
+                                            If f IsNot form AndAlso f.Modal Then
                                                 warning = f.Text
                                                 f.Close()
                                                 Exit For
