@@ -1,9 +1,9 @@
 Imports System.IO
 Imports System.Xml.Serialization
 Imports System.Drawing.Drawing2D
-Imports OnlineAsset.Libraries.BroadcastMsg
-Imports OnlineAsset.Libraries.EncryptCharacter
-Imports OnlineAsset.Libraries.Compression
+Imports TorneRel.Libraries.BroadcastMsg
+Imports TorneRel.Libraries.EncryptCharacter
+Imports TorneRel.Libraries.Compression
 
 Public Class clsAddSourceToTreeView
 

@@ -102,10 +102,10 @@ Public Class clsTopicNews
             SetDisplayHistoryNews()
             ' Previous keeps the start date and ends today. Today uses the current date for both.
             ' Between takes the end date from the picker.
-            If obj.intWheredate = wcNews.TypeDate.explPrevious Then
+            If obj.intWheredate = wcNews.TypeDate.Previous Then
                 obj.strEnddate = CDate(oNews.CurrentDate).ToString("yyyy-MM-dd")
                 frmOptionsNews.RadioButton_date_previous.Checked = True
-            ElseIf obj.intWheredate = wcNews.TypeDate.explToday Then
+            ElseIf obj.intWheredate = wcNews.TypeDate.Current Then
                 obj.strStartdate = CDate(oNews.CurrentDate).ToString("yyyy-MM-dd")
                 obj.strEnddate = obj.strStartdate
                 frmOptionsNews.RadioButton_date_Today.Checked = True

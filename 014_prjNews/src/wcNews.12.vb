@@ -1,4 +1,4 @@
-Imports draveVo.Utillities.WebBrowser
+Imports efinTools.Utillities.WebBrowser
 Imports System.IO
 Imports System.Reflection
 Imports System.Runtime.InteropServices

@@ -8,7 +8,7 @@ Imports System.Runtime.InteropServices
 Imports System.Data.SqlClient
 Imports System.Security
 Imports System.Security.AccessControl
-Imports OnlineAsset.Libraries.EncryptCharacter.EncytionXOR
+Imports TorneRel.Libraries.EncryptCharacter.EncytionXOR
 Imports System.Math
 Imports System.Net.HttpWebRequest
 Imports System.Net.WebRequest
@@ -269,7 +269,7 @@ Partial Public Class wcNews
                 ' Any error is swallowed, which can leave oListOfReadMsg as Nothing;
                 ' ListViewMakeRowBCS checks for that.
                 oListOfReadMsg = New clsNewsIDList
-                oListOfReadMsg.Save(strXMLPath & "\" & "BCSMsg" & ".xml")
+                oListOfReadMsg.Save(strXMLPath)
             End If
         Catch ex As Exception
 

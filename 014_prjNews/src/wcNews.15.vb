@@ -374,7 +374,7 @@ Partial Public Class wcNews
                 Try
                     ' Compares whole days after cutting both values to yyyy-MM-dd. Rows from an
                     ' earlier day show the date as well as the time.
-                    If DateDiff(DateInterval.Day, (CDate(tl_item.timestamp).ToString("yyyy-MM-dd")), (CDate(CurrentDate).ToString("yyyy-MM-dd"))) > 0 Then
+                    If DateDiff(DateInterval.Day, CDate(tl_item.timestamp).Date, CDate(CurrentDate).Date) > 0 Then
                         strDateTime = CDate(tl_item.timestamp).ToString("dd/MM/yy") + " " + CDate(tl_item.timestamp).ToString("HH:mm")
                     Else
                         strDateTime = CDate(tl_item.timestamp).ToString("HH:mm")
@@ -423,7 +423,7 @@ Partial Public Class wcNews
 
             If dictTradeLineStatus.ContainsKey(oitem.status) Then
                 Try
-                    If DateDiff(DateInterval.Day, (CDate(oitem.timestamp).ToString("yyyy-MM-dd")), (CDate(CurrentDate).ToString("yyyy-MM-dd"))) > 0 Then
+                    If DateDiff(DateInterval.Day, CDate(oitem.timestamp).Date, CDate(CurrentDate).Date) > 0 Then
                         strDateTime = CDate(oitem.timestamp).ToString("dd/MM/yy") + " " + CDate(oitem.timestamp).ToString("HH:mm")
                     Else
                         strDateTime = CDate(oitem.timestamp).ToString("HH:mm")

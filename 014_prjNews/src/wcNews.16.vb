@@ -6,7 +6,7 @@ Imports prjNews.EfinService
 Imports System.Security.Cryptography
 Imports System.Xml
 Imports System.Linq
-Imports OnlineAsset.Libraries.BroadcastMsg
+Imports TorneRel.Libraries.BroadcastMsg
 
 Partial Public Class wcNews
     Inherits System.Windows.Forms.UserControl
@@ -68,7 +68,6 @@ Partial Public Class wcNews
     Public Delegate Sub OpenRSSEventHandler(ByVal RSSPATH As String)
     Public Delegate Sub OpenWithEventHandler(ByVal Symbol As String)
     Public Delegate Sub RegisSpacebarEventHandler()
-    Private Delegate Sub RemoveNotFoundDataHandler(ByVal lv As ListView)
     Private Delegate Sub ResizeNewsColumnHandler()
     Private Delegate Sub ResizeNewsHandler()
     Public Delegate Sub SaveIntervalRSSEventHandler(ByVal Interval As String)

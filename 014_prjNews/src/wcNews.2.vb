@@ -3,7 +3,7 @@ Imports System.IO
 Imports System
 Imports System.Xml
 Imports System.Environment
-Imports draveVo.Utillities.WebBrowser
+Imports efinTools.Utillities.WebBrowser
 
 Imports TorneRel.Libraries.Compression
 Imports TorneRel.Libraries.EncryptCharacter

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Reflection
-Imports OnlineAsset.Libraries.Compression
+Imports TorneRel.Libraries.Compression
 
 Partial Public Class wcNews
     Inherits System.Windows.Forms.UserControl

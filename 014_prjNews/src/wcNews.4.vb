@@ -1,8 +1,8 @@
 Imports System.Text
-Imports OnlineAsset.Libraries.EncryptCharacter
-Imports OnlineAsset.Libraries.WebService
-Imports OnlineAsset.Libraries.Compression
-Imports OnlineAsset.Libraries.BroadcastMsg
+Imports TorneRel.Libraries.EncryptCharacter
+Imports TorneRel.Libraries.WebService
+Imports TorneRel.Libraries.Compression
+Imports TorneRel.Libraries.BroadcastMsg
 
 Partial Public Class wcNews
     Inherits UserControl

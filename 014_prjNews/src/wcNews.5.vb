@@ -1,9 +1,9 @@
 Imports System.Drawing
 Imports System.Reflection
-Imports OnlineAsset.Libraries.WebService
-Imports OnlineAsset.Libraries.EncryptCharacter
-Imports OnlineAsset.Libraries.BroadcastMsg
-Imports OnlineAsset.Libraries.Compression
+Imports TorneRel.Libraries.WebService
+Imports TorneRel.Libraries.EncryptCharacter
+Imports TorneRel.Libraries.BroadcastMsg
+Imports TorneRel.Libraries.Compression
 Imports System.Web
 
 Partial Public Class wcNews

@@ -4,10 +4,10 @@ Imports System.Threading
 Imports System.Globalization
 Imports System.Net
 Imports efinTools.Utillities.WebBrowser
-Imports OnlineAsset.Libraries.WebService
-Imports OnlineAsset.Libraries.EncryptCharacter
-Imports OnlineAsset.Libraries.BroadcastMsg
-Imports OnlineAsset.Libraries.Compression
+Imports TorneRel.Libraries.WebService
+Imports TorneRel.Libraries.EncryptCharacter
+Imports TorneRel.Libraries.BroadcastMsg
+Imports TorneRel.Libraries.Compression
 
 Partial Public Class wcNews
     Inherits System.Windows.Forms.UserControl

@@ -1,6 +1,6 @@
 Imports efinTools.Utillities.WebBrowser
 Imports System.Text
-Imports OnlineAsset.Libraries.EncryptCharacter
+Imports TorneRel.Libraries.EncryptCharacter
 
 Partial Public Class wcNews
     Inherits System.Windows.Forms.UserControl

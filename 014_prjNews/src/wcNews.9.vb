@@ -1,7 +1,7 @@
 #Region "Import References"
 Imports System.Reflection
-Imports OnlineAsset.Libraries.WebService
-Imports OnlineAsset.Libraries.Compression
+Imports TorneRel.Libraries.WebService
+Imports TorneRel.Libraries.Compression
 #End Region
 
 Partial Public Class wcNews

@@ -1,5 +1,6 @@
 // Stand-in for the maker's broadcast-line parser (TorneRel.Libraries.BroadcastMsg.Message). A line is
-// "TYPE,field0;field1;...": the type before the first comma, the fields after it separated by ";".
+// "TYPE,field0;field1;...": the type before the first comma, the fields after it separated by ";"
+// (by "#" in NH lines, whose fields hold ";").
 // The nested enums define where each field of a line sits; the parts name some fields differently,
 // so a field can have several names. The stand-in feed (stubs/data/tape.txt) and the tests write
 // lines in this layout. Further message types are declared in the Message.*.cs files beside this one.
@@ -72,7 +73,7 @@ namespace TorneRel.Libraries.BroadcastMsg
                 return;
             }
             msgType = text.Substring(0, comma).Trim();
-            fields = text.Substring(comma + 1).Split(';');
+            fields = text.Substring(comma + 1).Split(msgType == "NH" ? '#' : ';');
         }
 
         /// <summary>The field at index, or "" when the line has no such field.</summary>
