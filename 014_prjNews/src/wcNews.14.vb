@@ -8,7 +8,7 @@ Imports System.Runtime.InteropServices
 Imports System.Data.SqlClient
 Imports System.Security
 Imports System.Security.AccessControl
-Imports TorneRel.Libraries.EncryptCharacter.EncytionXOR
+Imports OnlineAsset.Libraries.EncryptCharacter.EncytionXOR
 Imports System.Math
 Imports System.Net.HttpWebRequest
 Imports System.Net.WebRequest
