@@ -269,7 +269,7 @@ Partial Public Class wcNews
                 ' Any error is swallowed, which can leave oListOfReadMsg as Nothing;
                 ' ListViewMakeRowBCS checks for that.
                 oListOfReadMsg = New clsNewsIDList
-                oListOfReadMsg.Save(strXMLPath & "\" & "BCSMsg" & ".xml")
+                oListOfReadMsg.Save(strXMLPath)
             End If
         Catch ex As Exception
 
