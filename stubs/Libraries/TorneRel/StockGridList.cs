@@ -452,7 +452,7 @@ namespace TorneRel.Libraries.StockGridView
         private bool Covered(int k, int i)
         {
             for (int j = 0; j < i; j++)
-                if (Columns[j].Items[k].MergeCol > VisibleBetween(j, i)) return true;
+                if (Columns[j].Visible && Columns[j].Items[k].MergeCol > VisibleBetween(j, i)) return true;
             for (int r = Math.Max(0, k - 4); r < k; r++)
                 if (Columns[i].Items[r].MergeRow > k - r) return true;
             return false;
@@ -508,6 +508,7 @@ namespace TorneRel.Libraries.StockGridView
                     format.Alignment = align % 3 == 0 ? StringAlignment.Near : align % 3 == 1 ? StringAlignment.Center : StringAlignment.Far;
                     format.LineAlignment = align >= 3 ? StringAlignment.Near : StringAlignment.Center;
                     format.Trimming = StringTrimming.None;
+                    format.FormatFlags = StringFormatFlags.NoWrap | StringFormatFlags.NoClip;
                     var textRect = new RectangleF(rect.X + 2, rect.Y + 1, rect.Width - 5, rect.Height - 2);
                     g.DrawString(FormatText(item), GetFont(style), brush, textRect, format);
                 }
