@@ -1,4 +1,4 @@
-Imports OnlineAsset.Libraries.StockGridView
+Imports TorneRel.Libraries.StockGridView
 
 Public Class frmAcc_formid
 

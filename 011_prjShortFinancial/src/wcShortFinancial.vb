@@ -1485,6 +1485,7 @@ Public Class wcShortFinancial
             ' Columns(0) is the label column. Its underline is removed and every other column is
             ' emptied, while the labels stay.
             lblFiscalYearEnd.Text = ""
+            oPages.ActivePage = Nothing
             Me.ClearHeadColumn()
 
             '----------------------------------------------------------------------
