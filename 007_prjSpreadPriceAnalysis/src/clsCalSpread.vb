@@ -319,10 +319,10 @@ Public Class clsCalSpread
             ' the even neighbour.
             If clsSpread1.nSpread = clsSpread2.nSpread Then
                 Dim intDiff As Double = Math.Abs(sLast - nLast)
-                If Format(intDiff, "###0.00") >= Format(clsSpread2.nSpread, "###0.00") Then
+                If CDbl(Format(intDiff, "###0.00")) >= CDbl(Format(clsSpread2.nSpread, "###0.00")) Then
                     If clsSpread1.nSpread <> 0 Then Total = intDiff / clsSpread1.nSpread
                 End If
-            ElseIf Format(clsSpread2.nNumber, "###0.00") > Format(clsSpread1.nNumber, "###0.00") Then
+            ElseIf CDbl(Format(clsSpread2.nNumber, "###0.00")) > CDbl(Format(clsSpread1.nNumber, "###0.00")) Then
                 Dim dblTotalPart1, dblTotalPart2 As Double
                 ' A new price outside every band has a tick of zero, so the count stays at 0.
                 If clsSpread2.nSpread = 0 Then Exit Function
@@ -334,7 +334,7 @@ Public Class clsCalSpread
                 dblTotalPart1 = (clsSpread2.nNumber - clsSpread2.nMin) / clsSpread2.nSpread
                 dblTotalPart2 = (clsSpread1.nMax - clsSpread1.nNumber) / clsSpread1.nSpread
                 Total = dblTotalPart1 + dblTotalPart2
-            ElseIf Format(clsSpread1.nNumber, "###0.00") > Format(clsSpread2.nNumber, "###0.00") Then
+            ElseIf CDbl(Format(clsSpread1.nNumber, "###0.00")) > CDbl(Format(clsSpread2.nNumber, "###0.00")) Then
                 Dim dblTotalPart1, dblTotalPart2 As Double
                 If clsSpread2.nSpread = 0 Then Exit Function
                 ' Falling across a band edge mirrors the rising case: ticks from the new price up
@@ -402,8 +402,9 @@ Public Class clsCalSpread
     ''' </summary>
     Private Sub AddCenterDiff(ByVal oSymbol As clsSymbol)
         Try
+            Dim intCount As Integer
+            Dim colorLast, colorChg As Color
             With oSymbol
-                Dim intCount As Integer
                 ' The first hit stores this tick object itself. Later hits only raise its No, so
                 ' the stored prices stay those of the first hit.
                 If oCountCenter.ContainsKey(.Symbol) = False Then
@@ -415,7 +416,6 @@ Public Class clsCalSpread
                     oCountCenter.Item(.Symbol).No = intCount
                 End If
 
-                Dim colorLast, colorChg As Color
                 ' The last-price colour follows these rules. It is the no-change colour when there
                 ' is no price or no reference, and the ceiling or floor colour when the price sits
                 ' exactly on that limit. Otherwise it follows the sign of the change.
@@ -539,8 +539,9 @@ Public Class clsCalSpread
     ''' </summary>
     Private Sub AddLeftDiff(ByVal oSymbol As clsSymbol)
         Try
+            Dim intCount As Integer
+            Dim colorLast, colorChg As Color
             With oSymbol
-                Dim intCount As Integer
                 If oCountLeft.ContainsKey(.Symbol) = False Then
                     intCount = 1
                     oSymbol.No = intCount
@@ -549,7 +550,6 @@ Public Class clsCalSpread
                     intCount = oCountLeft.Item(.Symbol).No + 1
                     oCountLeft.Item(.Symbol).No = intCount
                 End If
-                Dim colorLast, colorChg As Color
                 If .Last = 0 OrElse (.IPO = 0 AndAlso .Prev = 0) Then
                     colorLast = wcSpreadPrice.NoChgColor
                 ElseIf .Ceiling = .Last Then
@@ -658,8 +658,9 @@ Public Class clsCalSpread
     ''' </summary>
     Private Sub AddRightDiff(ByVal oSymbol As clsSymbol)
         Try
+            Dim intCount As Integer
+            Dim colorLast, colorChg As Color
             With oSymbol
-                Dim intCount As Integer
                 If oCountRight.ContainsKey(.Symbol) = False Then
                     intCount = 1
                     oSymbol.No = intCount
@@ -668,7 +669,6 @@ Public Class clsCalSpread
                     intCount = oCountRight.Item(.Symbol).No + 1
                     oCountRight.Item(.Symbol).No = intCount
                 End If
-                Dim colorLast, colorChg As Color
                 If .Last = 0 OrElse (.Prev = 0 AndAlso .IPO = 0) Then
                     colorLast = wcSpreadPrice.NoChgColor
                 ElseIf .Ceiling = .Last Then

@@ -2,6 +2,7 @@
 // (text, colours, alignment, bold, underline, number format, merged columns), column widths and the row height, and
 // draws columns, rows or one cell on the Graphics it is handed; the host hit-tests through OnMouseDown/OnMouseOver.
 // Rows and columns count from 1; row 0 is the column-header row (drawn by DrawColumns when ColumnHeaderVisible).
+// The arrow codes "&arrowup;" and "&arrowdown;" in a cell's text are drawn as arrows.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -298,7 +299,7 @@ namespace clsGridList
             {
                 return value.ToString(cell.Format, CultureInfo.CurrentCulture);
             }
-            return cell.Text;
+            return cell.Text.Replace("&arrowup;", "\u25B2").Replace("&arrowdown;", "\u25BC");
         }
     }
 }
