@@ -5,7 +5,7 @@ using System.Data;
 using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using fenmeVan.Information.AccountInfo;
+using static fenmeVan.Information.AccountInfo;
 using fenmeVan.Information.StockList;
 using fenmeVan.Properties;
 using fenriVan.Common.NASDAQ.BIZ;
@@ -136,7 +136,7 @@ namespace fenmeVan
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void ShowSplash(bool visible, string message, bool isAutoClose)
+        private void ShowSplash(bool visible, string message, bool isAutoClose = false)
         {
             if (this.InvokeRequired)
             {

@@ -13,16 +13,13 @@ using System.Windows.Forms.Layout;
 using System.Runtime.CompilerServices;
 using fenmeVan.Information.SeriesList;
 using FlatComboExample.NetFX;
+using RealtimeMessage = fenriVan.Common.NASDAQ.BIZ.RealtimeMessage;
 
 namespace fenmeVan
 {
     public partial class ucSendOrder_NewDesign : UserControl, IRealtimeMessage
     {
         #region Delegate Events...
-        private delegate void ShowMessageInFormConfirmCallBack(string message, frmOrderFormConfirm.OpenStyle openStyle);
-        private delegate void ShowMessageInFormConfirmRecieveSendOrderCallBack(string message, frmOrderFormConfirm.OpenStyle openStyle, bool isRecieveSendOrder);
-        private delegate void ShowOrderFormConfirmCallBack(string message, string orderParam, string ossWarning);
-        private delegate void ShowOrderFormConfirmRecieveCallBack(string message, string orderParam, string ossWarning, object[] parameters);
         #endregion
         #region UI...
         public void SetResize()

@@ -1,0 +1,159 @@
+using System;
+using System.Data;
+using System.Windows.Forms;
+using fenmeVan.Information.StockList;
+
+namespace fenmeVan
+{
+    /// <summary>
+    /// The order box's events, state and its start and end: constructor, Init (after sign-in), InitAccount (the
+    /// user's accounts) and Uninit (sign-out, session lock).
+    /// </summary>
+    public partial class ucSendOrder_NewDesign
+    {
+        private OnStockChangedHandler OnStockChangedEvent;
+        private OnAccountChangedHandler ck;
+        private OnMsgLogHandler cl;
+        private OnSessionLockHandler cm;
+        private OnLogoutHandler cn;
+        private OnMouseDownHandler co;
+
+        public event OnStockChangedHandler OnStockChanged { add { OnStockChangedEvent += value; } remove { OnStockChangedEvent -= value; } }
+        public event OnAccountChangedHandler OnAccountChanged { add { ck += value; } remove { ck -= value; } }
+        public event OnMsgLogHandler OnMsgLog { add { cl += value; } remove { cl -= value; } }
+        public event OnSessionLockHandler OnSessionLock { add { cm += value; } remove { cm -= value; } }
+        public event OnLogoutHandler OnLogout { add { cn += value; } remove { cn -= value; } }
+        public new event OnMouseDownHandler OnMouseDown { add { co += value; } remove { co -= value; } }
+
+        private OnSessionLockHandler OnSessionLockEvent { get { return cm; } }
+
+        public bool _isInit = false;
+        public bool IsFocusAccount = true;
+        public bool IsSwitchAccountComplete = false;
+        public bool IsRaiseEventAccountChanged = false;
+
+        private StockInformation _stockInfo;
+        private DataSet _tdsCredit;
+        private DataSet _dsSendOrder;
+        private frmOrderFormConfirm _frmConfirm;
+        private Control _objLastActive;
+        private ApplicationInfo.NewOrderResult _newOrderResult;
+        private System.Windows.Forms.Timer timerReloadCredit;
+        private System.Windows.Forms.Timer tmCloseSplash;
+
+        private int _diffHightConfirmBox = 30;
+        private int _tmpHightConfirmBox = 0;
+        private string _showSide = "B";
+        private string _showSideTFEX = string.Empty;
+        private string _commandType = "V";
+        private long _returnOrderNumberFromServer = -1;
+        private string _retOrderMessage = string.Empty;
+        private bool _verifyParam;
+        private bool _verifyResult;
+        private string _verifyResultStr_Pin = string.Empty;
+        private decimal oldPriceValue;
+        private decimal oldVolumeValue;
+        private bool _isLockPubVol;
+
+        private string _OrdSymbol = string.Empty;
+        private string _OrdSide = string.Empty;
+        private long _OrdVolume;
+        private string _OrdPrice = string.Empty;
+        private long _OrdPubVol;
+        private int _OrdTtf;
+        private string _OrdCondition = string.Empty;
+        private string _OrdExpireDate = string.Empty;
+        private string _OrdIsDeposit = string.Empty;
+        private bool _OrdAutoStopLoss;
+        private int _OrdTimes;
+        private int _currTimes;
+
+        private int _creditType;
+        private decimal _buyCreditLimit;
+        private decimal _totalCreditLimit;
+        private long _onhand;
+        private decimal _portStockEquity;
+
+        public ucSendOrder_NewDesign()
+        {
+            InitializeComponent();
+        }
+
+        /// <summary>Fills the user's accounts into the account box, the current one selected.</summary>
+        public void InitAccount()
+        {
+            if (InvokeRequired)
+            {
+                Invoke(new InitCallBack(InitAccount));
+                return;
+            }
+            cbAccount.SelectedIndexChanged -= cbAccount_SelectedIndexChanged;
+            cbAccount.Items.Clear();
+            foreach (string account in ApplicationInfo.AccInfo.Items.Keys)
+                cbAccount.Items.Add(account);
+            cbAccount.Text = ApplicationInfo.AccInfo.CurrentAccount;
+            cbAccount.SelectedIndexChanged += cbAccount_SelectedIndexChanged;
+        }
+
+        /// <summary>Makes the box ready for orders after sign-in: symbols, choices, PIN, side, then the current account.</summary>
+        public void Init()
+        {
+            if (InvokeRequired)
+            {
+                Invoke(new InitCallBack(Init));
+                return;
+            }
+            try
+            {
+                _isInit = true;
+                ApplicationInfo.OnPincodeChanged -= new ApplicationInfo.OnPincodeChangedCompleteHandler(ApplicationInfo_OnPincodeChanged);
+                ApplicationInfo.OnPincodeChanged += new ApplicationInfo.OnPincodeChangedCompleteHandler(ApplicationInfo_OnPincodeChanged);
+                cbStock.AutoCompleteCustomSource = ApplicationInfo.StockAutoComp;
+                SetDateTimeValidity();
+                DoClear();
+                SetValidityVisible();
+                SetVisibleControlEquity();
+                SetColorBySide(string.IsNullOrEmpty(_showSide) ? "B" : _showSide);
+                SetSwitchAccount();
+                if (!string.IsNullOrEmpty(ApplicationInfo.CurrSymbol))
+                    SetCurrentSymbol(ApplicationInfo.CurrSymbol);
+            }
+            catch (Exception ex)
+            {
+                ShowError("Init", ex);
+            }
+        }
+
+        /// <summary>Ends the box's session: timers stopped, confirmation closed, order and account cleared.</summary>
+        public void Uninit()
+        {
+            if (InvokeRequired)
+            {
+                Invoke(new InitCallBack(Uninit));
+                return;
+            }
+            try
+            {
+                _isInit = false;
+                ApplicationInfo.OnPincodeChanged -= new ApplicationInfo.OnPincodeChangedCompleteHandler(ApplicationInfo_OnPincodeChanged);
+                timerSwitchAccount.Stop();
+                if (timerReloadCredit != null)
+                    timerReloadCredit.Stop();
+                if (_frmConfirm != null)
+                    _frmConfirm.CloseMe();
+                DoClear();
+                _stockInfo = null;
+                cbStock.Text = string.Empty;
+                cbAccount.SelectedIndexChanged -= cbAccount_SelectedIndexChanged;
+                cbAccount.Items.Clear();
+                cbAccount.SelectedIndexChanged += cbAccount_SelectedIndexChanged;
+                tbBuyLimit.Text = "0";
+                tbOnHand.Text = "0";
+            }
+            catch (Exception ex)
+            {
+                ShowError("Uninit", ex);
+            }
+        }
+    }
+}
