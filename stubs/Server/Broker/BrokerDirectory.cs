@@ -35,7 +35,10 @@ namespace StandIn.Server.Broker
             StandInServer.Reply(c, 200, "text/xml; charset=utf-8", xml);
         }
 
-        /// <summary>?key=keyId&amp;from=N: the position to ask from next, then the session user's lines since N, one a line.</summary>
+        /// <summary>
+        /// ?key=keyId&amp;from=N: the position to ask from next, then the session user's lines since N, one a line (none once
+        /// the session has ended: the client learns that from its heartbeat).
+        /// </summary>
         [GetRoute("/broker/feed")]
         private static void Feed(HttpListenerContext c, StandInServer s)
         {
@@ -43,13 +46,17 @@ namespace StandIn.Server.Broker
             lock (state.Gate)
             {
                 BrokerState.Session session = state.SessionOf(c.Request.QueryString["key"]);
-                if (session == null || session.Ended.Length > 0)
+                if (session == null)
                 {
                     StandInServer.Reply(c, 403, "text/plain", "no session");
                     return;
                 }
                 int.TryParse(c.Request.QueryString["from"], out int from);
                 var lines = state.MessagesFor(session.User.Id, from, out int next);
+                if (session.Ended.Length > 0)
+                {
+                    lines.Clear();
+                }
                 StandInServer.Reply(c, 200, "text/plain; charset=utf-8", next + "\n" + string.Join("\n", lines));
             }
         }

@@ -17,6 +17,8 @@ namespace StandIn.Server.Broker
         public sealed class User
         {
             public string Id, Password, Pin, Name, Phone, AutoTrade;
+            /// <summary>Signs in with a one-time password; must accept the ETF disclaimer.</summary>
+            public bool Otp, EtfDisclaimer;
             public int BrokerId;
             public readonly Dictionary<string, string> Config = new Dictionary<string, string>();
             public readonly List<string> Log = new List<string>();
@@ -41,9 +43,19 @@ namespace StandIn.Server.Broker
             public decimal AverageCost;
         }
 
+        public sealed class Order
+        {
+            public long Number;
+            public string Account, Side, Symbol, Price, Status, Time;
+            public long Volume, MatchedVolume;
+            public decimal MatchedValue;
+        }
+
         public sealed class Session
         {
             public string KeyId, AesKey, SessionId;
+            /// <summary>The one-time password last sent for this session (empty: none).</summary>
+            public string Otp = string.Empty;
             public User User;
             /// <summary>"": active; "kick": the user signed in again elsewhere; "expire": signed out.</summary>
             public string Ended = string.Empty;
@@ -53,6 +65,7 @@ namespace StandIn.Server.Broker
         public readonly List<BrokerItem> Brokers = new List<BrokerItem>();
         public readonly List<Account> Accounts = new List<Account>();
         public readonly List<Position> Positions = new List<Position>();
+        public readonly List<Order> Orders = new List<Order>();
         private readonly Dictionary<string, Session> sessions = new Dictionary<string, Session>();
         private readonly List<Tuple<string, string>> messages = new List<Tuple<string, string>>();
         private int nextSession = 1;
@@ -65,7 +78,7 @@ namespace StandIn.Server.Broker
             string dir = Path.Combine(dataDir, "broker");
             foreach (string[] f in Market.Rows(Path.Combine(dir, "users.csv")))
             {
-                Users.Add(new User { Id = f[0], Password = f[1], Pin = f[2], Name = f[3], BrokerId = int.Parse(f[4]), Phone = f[5], AutoTrade = f[6] });
+                Users.Add(new User { Id = f[0], Password = f[1], Pin = f[2], Name = f[3], BrokerId = int.Parse(f[4]), Phone = f[5], AutoTrade = f[6], Otp = f[7] == "Y", EtfDisclaimer = f[8] == "Y" });
             }
             foreach (string[] f in Market.Rows(Path.Combine(dir, "brokers.csv")))
             {
@@ -79,10 +92,20 @@ namespace StandIn.Server.Broker
             {
                 Positions.Add(new Position { Account = f[0], Symbol = f[1], Volume = long.Parse(f[2]), AverageCost = decimal.Parse(f[3], Market.Invariant) });
             }
+            foreach (string[] f in Market.Rows(Path.Combine(dir, "orders.csv")))
+            {
+                Orders.Add(new Order
+                {
+                    Number = long.Parse(f[0]), Account = f[1], Side = f[2], Symbol = f[3], Volume = long.Parse(f[4]), Price = f[5],
+                    MatchedVolume = long.Parse(f[6]), MatchedValue = decimal.Parse(f[7], Market.Invariant), Status = f[8], Time = f[9]
+                });
+            }
         }
 
+        /// <summary>The user of an id, also as the panel names a user signed in from the broker's platform ("#tordano" + id).</summary>
         public User FindUser(string id)
         {
+            id = id != null && id.StartsWith("#tordano") ? id.Substring("#tordano".Length) : id;
             return Users.FirstOrDefault(u => string.Equals(u.Id, id, StringComparison.OrdinalIgnoreCase));
         }
 
@@ -107,6 +130,18 @@ namespace StandIn.Server.Broker
             };
             sessions[session.KeyId] = session;
             return session;
+        }
+
+        /// <summary>Ends the user's live sessions as "kick" (what the user's heartbeat then answers); false when none was live.</summary>
+        public bool Kick(string user)
+        {
+            bool any = false;
+            foreach (Session s in sessions.Values.Where(s => s.User.Id == user && s.Ended.Length == 0))
+            {
+                s.Ended = "kick";
+                any = true;
+            }
+            return any;
         }
 
         /// <summary>The session of a key id (null for the default key id or an unknown one).</summary>

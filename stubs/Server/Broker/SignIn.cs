@@ -1,8 +1,10 @@
 // Stand-in broker service: the methods of sign-in and session of 001's panel (userauthen, getcometinfo,
-// loadallinformation, sendheartbeat2, logout, saveuserconfig, savebartradelog, stopordercheckdisclaimer).
+// loadallinformation, sendheartbeat2, logout, saveuserconfig, savebartradelog, stopordercheckdisclaimer);
+// GET /broker/kick?user=U ends the user's live sessions as the broker does when it throws a user out.
 using System;
 using System.Data;
 using System.Linq;
+using System.Net;
 using fenriVan.Common.NASDAQ.BIZ;
 
 namespace StandIn.Server.Broker
@@ -18,8 +20,7 @@ namespace StandIn.Server.Broker
         private static string UserAuthen(BrokerRequest r)
         {
             var message = new UserAuthenMessage(r.Arg(0));
-            string id = message.UserId.StartsWith("#tordano") ? message.UserId.Substring("#tordano".Length) : message.UserId;
-            BrokerState.User user = r.State.FindUser(id);
+            BrokerState.User user = r.State.FindUser(message.UserId);
             DataTable results = BrokerRequest.Table("Results", "code", "message");
             if (user == null || user.Password != message.Password)
             {
@@ -36,8 +37,8 @@ namespace StandIn.Server.Broker
             authen.Rows.Add("account", string.Join("/", r.State.AccountsOf(user).Select(a => a.Number + "," + a.Market)));
             authen.Rows.Add("phoneno", user.Phone);
             authen.Rows.Add("mask_phoneno", user.Phone.Length > 4 ? new string('x', user.Phone.Length - 4) + user.Phone.Substring(user.Phone.Length - 4) : user.Phone);
-            authen.Rows.Add("requireotp", "N");
-            authen.Rows.Add("reqetfdisc", "N");
+            authen.Rows.Add("requireotp", user.Otp ? "Y" : "N");
+            authen.Rows.Add("reqetfdisc", user.EtfDisclaimer ? "Y" : "N");
             DataTable control = BrokerRequest.Table("BrokerControl", "control_name", "control_value");
             control.Rows.Add("brokerid", user.BrokerId.ToString());
             control.Rows.Add("system", "TORDANO");
@@ -52,7 +53,11 @@ namespace StandIn.Server.Broker
             control.Rows.Add("supportautotrade", user.AutoTrade.Length > 0 ? "1" : "0");
             control.Rows.Add("internetuser", user.Id);
             control.Rows.Add("internetmutualuser", user.Id);
-            control.Rows.Add("support2fa_bartrade", "N");
+            control.Rows.Add("support2fa_bartrade", "Y");
+            control.Rows.Add("2fa_otp_maxretry", "3");
+            control.Rows.Add("2fa_otp_resendcooldown", "30");
+            control.Rows.Add("2fa_otp_resendcooldown_maxretry", "3");
+            control.Rows.Add("featuresurl", r.Server.BaseUrl + "broker/etf-disclaimer");
             DataTable config = BrokerRequest.Table("CONFIG", "key", "value");
             foreach (var setting in user.Config)
             {
@@ -157,6 +162,19 @@ namespace StandIn.Server.Broker
         {
             BrokerState.User user = r.State.FindUser(r.Arg(0));
             return r.Session != null && user == r.Session.User && user.AutoTrade == "Y" ? user.Id : string.Empty;
+        }
+
+        /// <summary>?user=U: ends U's live sessions as "kick"; answers "kicked" or "no session".</summary>
+        [GetRoute("/broker/kick")]
+        private static void Kick(HttpListenerContext c, StandInServer s)
+        {
+            bool kicked;
+            lock (s.Broker.Gate)
+            {
+                kicked = s.Broker.Kick(c.Request.QueryString["user"]);
+            }
+            Console.WriteLine("broker: kick " + c.Request.QueryString["user"] + ": " + (kicked ? "kicked" : "no session"));
+            StandInServer.Reply(c, 200, "text/plain", kicked ? "kicked" : "no session");
         }
     }
 }
