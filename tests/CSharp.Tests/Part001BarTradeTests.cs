@@ -1,0 +1,246 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using BarTradeHost;
+using fenmeVan;
+using fenriVan.Common.NASDAQ.BIZ.RealtimeMessage;
+using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
+using StandIn.Server;
+using Xunit;
+
+namespace CSharp.Tests
+{
+    /// <summary>
+    /// 001's side panel as BarTradeHost shows it (the panel and its main node) against a stand-in server of its own:
+    /// sign-in, its steps, the feed, the order poll, the heartbeat and logout. Dialogs that the panel opens are
+    /// answered by Answer, and their captions kept in Dialogs.
+    /// </summary>
+    public class Part001BarTradeTests : IDisposable
+    {
+        private readonly StandInServer server = StandInServer.Start(0);
+        private readonly Form form = new Form { ClientSize = new Size(430, 720) };
+        private readonly BarTradeSetup setup = new BarTradeSetup();
+        private readonly List<string> log = new List<string>();
+        private readonly List<string> Dialogs = new List<string>();
+        private readonly Timer dialogTimer = new Timer { Interval = 100 };
+        /// <summary>Answers one open dialog (true: answered); by default a message box is closed with Yes.</summary>
+        private Func<Form, bool> Answer = f => false;
+
+        public Part001BarTradeTests()
+        {
+            server.Feed.Stop();
+            ApplicationInfo.IsAreadyLogin = false;
+            ApplicationInfo.SessionLock = true;
+            ApplicationInfo.IsLogout = false;
+            ApplicationInfo.BrokerId = 0;
+            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
+            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
+            setup.Log += line => log.Add(line);
+            dialogTimer.Tick += (s, e) =>
+            {
+                foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal).ToList())
+                {
+                    if (Answer(open))
+                        continue;
+                    if (open.GetType().Name.Contains("MessageBox"))
+                    {
+                        Dialogs.Add(open.Text);
+                        open.DialogResult = DialogResult.Yes;
+                    }
+                }
+            };
+            dialogTimer.Start();
+            form.Show();
+        }
+
+        public void Dispose()
+        {
+            if (setup.MainNode != null)
+                setup.MainNode.UnInit(true);
+            dialogTimer.Stop();
+            form.Dispose();
+            server.Stop();
+        }
+
+        private void Open(string user, string password)
+        {
+            setup.Create(form, server.BaseUrl, user, password);
+        }
+
+        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
+        {
+            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
+            while (!condition() && DateTime.Now < until)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
+            return condition();
+        }
+
+        private static T Peek<T>(object target, string name)
+        {
+            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
+        }
+
+        private bool Started { get { return log.Any(l => l.StartsWith("OnStartMain")); } }
+
+        private static SortGrid Grid(Control box)
+        {
+            return box.Controls.OfType<SortGrid>().Single();
+        }
+
+        private string Publish(string user, long orderNo, string account, string side)
+        {
+            string line = "E" + new OrderInfoClient().Pack("", "", "", orderNo, side, "ALPHA", 100, "25.00", 25m, 0, 0m, 0, account, "0", "", "O", "", "10:00:00", "DAY", 0m, "1I", 0, "", "", "");
+            lock (server.Broker.Gate)
+                server.Broker.Publish(user, line);
+            return line;
+        }
+
+        [Fact]
+        public void LoginBoxListsTheDirectorysBrokersAndSignsInToTheAccountsAndStocks()
+        {
+            Open(null, null);
+            ComboBox brokers = Peek<ComboBox>(setup.Panel, "cbBroker");
+            Assert.Equal(new[] { "Select Broker", "Stand-in Securities", "Example Brokerage" },
+                brokers.Items.Cast<KeyValuePair<int, string>>().Select(b => b.Value));
+
+            brokers.SelectedValue = 88;
+            Peek<TextBox>(setup.Panel, "tbUser").Text = "demo";
+            Peek<TextBox>(setup.Panel, "tbPass").Text = "demo123";
+            Peek<Button>(setup.Panel, "btnLogin").PerformClick();
+            Assert.True(WaitFor(() => Started));
+
+            ucSendOrder_NewDesign orderBox = Peek<ucSendOrder_NewDesign>(setup.Panel, "SendOrderBoxNew");
+            Assert.Equal(new[] { "0012345-1", "0012345-6" }, Peek<ComboBox>(orderBox, "cbAccount").Items.Cast<string>());
+            Assert.Contains("ALPHA", Peek<TextBox>(orderBox, "cbStock").AutoCompleteCustomSource.Cast<string>());
+            Assert.True(WaitFor(() => Peek<Label>(orderBox, "tbBuyLimit").Text == "200,000"));
+            Assert.Equal("Orders of 0012345-1", Peek<Label>(Peek<Control>(setup.Panel, "ViewOrderBoxNew"), "lbAccount").Text);
+            Assert.True(WaitFor(() => Peek<Label>(orderBox, "lbRealtime").BackColor != Color.Red));
+            Assert.Empty(Dialogs);
+        }
+
+        [Fact]
+        public void AWrongPasswordIsRefusedWithTheServersMessage()
+        {
+            Open("demo", "wrong");
+            Assert.True(WaitFor(() => Dialogs.Count > 0));
+            Assert.Equal("Login", Dialogs[0]);
+            Assert.Equal("Invalid username or password.", Peek<string>(setup.Panel, "_loginResultMessage"));
+            Assert.False(ApplicationInfo.IsAreadyLogin);
+            Assert.False(Started);
+        }
+
+        [Fact]
+        public void TwoFactorSignInAsksForTheOneTimePasswordSentToThePhone()
+        {
+            string wrongAnswer = null;
+            Answer = f =>
+            {
+                if (f is frmShowPhoneNO)
+                    f.DialogResult = DialogResult.Yes;
+                else if (f is frmVerifyOTP)
+                {
+                    string otp;
+                    lock (server.Broker.Gate)
+                        otp = server.Broker.SessionOf(ApplicationInfo.KEY_ID)?.Otp ?? string.Empty;
+                    if (otp.Length == 0)
+                        return true;
+                    Peek<TextBox>(f, "tbOTP").Text = wrongAnswer == null ? "x" + otp : otp;
+                    Peek<Button>(f, "btnVerify").PerformClick();
+                    if (wrongAnswer == null)
+                        wrongAnswer = Peek<Label>(f, "lbResult").Text;
+                }
+                else
+                    return false;
+                return true;
+            };
+            Open("trader2", "pass2");
+            Assert.True(WaitFor(() => Started));
+            Assert.Equal("Invalid OTP, please try again.", wrongAnswer);
+        }
+
+        [Fact]
+        public void DecliningTheEtfDisclaimerEndsTheSignIn()
+        {
+            bool shown = false;
+            Answer = f =>
+            {
+                if (!(f is fenriVan.BarTrade.NASDAQ.frmETFDisclaimer))
+                    return false;
+                shown = f.Controls.OfType<TextBox>().Single().Text.StartsWith("ETF DISCLAIMER");
+                f.DialogResult = DialogResult.Cancel;
+                return true;
+            };
+            Open("alice", "alice1");
+            Assert.True(WaitFor(() => shown && !ApplicationInfo.IsAreadyLogin));
+            WaitFor(() => false, 500);
+            Assert.False(Started);
+            Assert.Equal("YOUR_DEFAULT_KEY_ID", ApplicationInfo.KEY_ID);
+        }
+
+        [Fact]
+        public void FeedLinesReachTheBoxesByTypeAndAccount()
+        {
+            Open("demo", "demo123");
+            Assert.True(WaitFor(() => Started));
+            Publish("demo", 7001, "0012345-6", "B");
+            string mine = Publish("demo", 7002, "0012345-1", "S");
+            lock (server.Broker.Gate)
+                server.Broker.Publish("demo", "E" + new BroadCastOrderMessageClient().Pack("0012345-1", "", "R1", "RF", "", "Sending command fails"));
+            Assert.True(WaitFor(() => log.Count(l => l.StartsWith("OnFeedIn")) == 3));
+            Assert.Contains("OnFeedIn: " + mine, log);
+
+            SortGrid orders = Grid(Peek<Control>(setup.Panel, "ViewOrderBoxNew"));
+            SortGrid broadcasts = Grid(Peek<Control>(setup.Panel, "BcBox"));
+            Assert.True(WaitFor(() => orders.Rows == 1 && broadcasts.Rows == 1));
+            Assert.Equal("7002", orders.Records(0).Fields("order_no").Text);
+            Assert.StartsWith("#7002 Sell ALPHA", broadcasts.Records(0).Fields("message").Text.ToString());
+        }
+
+        [Fact]
+        public void TheOrderPollAsksForTheOrdersAndFeedsTheirState()
+        {
+            Open("demo", "demo123");
+            Assert.True(WaitFor(() => Started));
+            ApplicationInfo.AddOrderNoToAutoRefreshList("500101", 0);
+            ApplicationInfo.AutoGetOrderNoList["500101"] = DateTime.Now.AddMinutes(-1);
+            SortGrid orders = Grid(Peek<Control>(setup.Panel, "ViewOrderBoxNew"));
+            Assert.True(WaitFor(() => orders.Rows == 1));
+            Assert.Equal(("500101", "O", 1000L), (orders.Records(0).Fields("order_no").Text, orders.Records(0).Fields("status").Text, (long)orders.Records(0).Fields("volume").Text));
+            Assert.Empty(ApplicationInfo.AutoGetOrderNoList);
+        }
+
+        [Fact]
+        public void AKickFromTheHeartbeatLocksTheSession()
+        {
+            Open("demo", "demo123");
+            Assert.True(WaitFor(() => Started));
+            Peek<System.Timers.Timer>(setup.MainNode, "timerHeartBeat").Interval = 300;
+            lock (server.Broker.Gate)
+                server.Broker.Kick("demo");
+            Assert.True(WaitFor(() => ApplicationInfo.SessionLock));
+            Assert.True(WaitFor(() => Peek<Label>(setup.Panel, "lbSessionLock").Text == "Another sign with the same user!."));
+            Assert.Contains(log, l => l == "OnSessionLock (main node): True Another sign with the same user!.");
+            Assert.False(Peek<Control>(setup.Panel, "SendOrderBoxNew").Visible);
+        }
+
+        [Fact]
+        public void LogoutAsksThenEndsTheSessionOnTheServer()
+        {
+            Open("demo", "demo123");
+            Assert.True(WaitFor(() => Started));
+            var session = server.Broker.SessionOf(ApplicationInfo.KEY_ID);
+            Peek<Button>(Peek<Control>(setup.Panel, "SendOrderBoxNew"), "btnLogout").PerformClick();
+            Assert.True(WaitFor(() => session.Ended == "expire"));
+            Assert.Equal("Logout", Dialogs[0]);
+            Assert.True(WaitFor(() => Peek<Label>(setup.Panel, "lbSessionLock").Text == "Logout Successful."));
+            Assert.Equal("0012345-1", session.User.Config["CURRENT_ACCOUNT"]);
+            Assert.Single(Dialogs);
+        }
+    }
+}
