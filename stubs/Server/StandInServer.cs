@@ -55,6 +55,7 @@ namespace StandIn.Server
     public sealed class StandInServer
     {
         private static readonly XNamespace Tempuri = "http://tempuri.org/";
+        private static readonly HashSet<int> usedPorts = new HashSet<int>();
         private readonly HttpListener listener = new HttpListener();
         private readonly Dictionary<string, MethodInfo> returnValueHandlers = new Dictionary<string, MethodInfo>();
         private readonly Dictionary<string, MethodInfo> getRoutes = new Dictionary<string, MethodInfo>(StringComparer.OrdinalIgnoreCase);
@@ -78,13 +79,16 @@ namespace StandIn.Server
             server.Feed = new Feed(server);
             server.Broker = new Broker.BrokerState(server.DataDir);
             server.Register();
-            if (port == 0)
+            // A free port that no earlier server of this process had, so that what is left of an
+            // earlier one's clients cannot reach this one.
+            while (port == 0 || usedPorts.Contains(port))
             {
                 var probe = new System.Net.Sockets.TcpListener(IPAddress.Loopback, 0);
                 probe.Start();
                 port = ((IPEndPoint)probe.LocalEndpoint).Port;
                 probe.Stop();
             }
+            usedPorts.Add(port);
             server.BaseUrl = "http://127.0.0.1:" + port + "/";
             server.listener.Prefixes.Add(server.BaseUrl);
             server.listener.Start();
@@ -101,7 +105,8 @@ namespace StandIn.Server
 
         private static string FindDataDir()
         {
-            for (var dir = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory); dir != null; dir = dir.Parent)
+            string start = Path.GetDirectoryName(new Uri(typeof(StandInServer).Assembly.CodeBase).LocalPath);
+            for (var dir = new DirectoryInfo(start); dir != null; dir = dir.Parent)
             {
                 string candidate = Path.Combine(dir.FullName, "stubs", "data");
                 if (Directory.Exists(candidate))
@@ -109,7 +114,7 @@ namespace StandIn.Server
                     return candidate;
                 }
             }
-            throw new DirectoryNotFoundException("stubs/data not found above " + AppDomain.CurrentDomain.BaseDirectory);
+            throw new DirectoryNotFoundException("stubs/data not found above " + start);
         }
 
         private void Register()
