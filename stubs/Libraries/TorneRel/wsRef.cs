@@ -41,6 +41,24 @@ namespace TorneRel.Libraries.WebService.wsRef
             return request;
         }
 
+        /// <summary>
+        /// The answer of a call made on this thread. Mono's HttpWebRequest.GetResponse awaits inside without leaving
+        /// the caller's SynchronizationContext: on a UI thread that waits for the answer it would never resume.
+        /// </summary>
+        protected override WebResponse GetWebResponse(WebRequest request)
+        {
+            SynchronizationContext context = SynchronizationContext.Current;
+            SynchronizationContext.SetSynchronizationContext(null);
+            try
+            {
+                return base.GetWebResponse(request);
+            }
+            finally
+            {
+                SynchronizationContext.SetSynchronizationContext(context);
+            }
+        }
+
         [SoapDocumentMethod("http://tempuri.org/ReturnValue", RequestNamespace = "http://tempuri.org/", ResponseNamespace = "http://tempuri.org/")]
         public string ReturnValue(string key, string code, string param)
         {

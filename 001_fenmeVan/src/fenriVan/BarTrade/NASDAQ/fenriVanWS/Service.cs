@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Net;
 using System.Threading;
 using System.Web.Services;
 using System.Web.Services.Protocols;
@@ -19,6 +20,24 @@ namespace fenriVan.BarTrade.NASDAQ.fenriVanWS
         public Service()
         {
             Url = Properties.Settings.Default.fenriVan_BarTrade_fenriVanWS_Service;
+        }
+
+        /// <summary>
+        /// The answer of a call made on this thread. Mono's HttpWebRequest.GetResponse awaits inside without leaving
+        /// the caller's SynchronizationContext: on a UI thread that waits for the answer it would never resume.
+        /// </summary>
+        protected override WebResponse GetWebResponse(WebRequest request)
+        {
+            SynchronizationContext context = SynchronizationContext.Current;
+            SynchronizationContext.SetSynchronizationContext(null);
+            try
+            {
+                return base.GetWebResponse(request);
+            }
+            finally
+            {
+                SynchronizationContext.SetSynchronizationContext(context);
+            }
         }
 
         public event RetrieveInformationCompletedEventHandler RetrieveInformationCompleted;
