@@ -258,6 +258,7 @@ namespace StandIn.Server
         {
             byte[] data = Encoding.UTF8.GetBytes(text);
             context.Response.StatusCode = status;
+            context.Response.KeepAlive = false;
             context.Response.ContentType = contentType;
             context.Response.ContentLength64 = data.Length;
             context.Response.OutputStream.Write(data, 0, data.Length);
