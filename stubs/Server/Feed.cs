@@ -1,7 +1,7 @@
 // The realtime feed of the VB widgets: the tapes in stubs/data/tape/*.txt are released over time (each
 // file at its own "#interval=ms", looping) into one numbered stream that GET /feed?from=N returns.
 // Released LE lines move the live prices, from which an SI line of sector indices is computed every
-// five seconds.
+// five seconds; at the same time the broker's open orders are matched against them.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -105,6 +105,7 @@ namespace StandIn.Server
             {
                 nextIndexLine = now.AddSeconds(5);
                 Publish("SI," + string.Join(";", Enumerable.Range(1, server.Market.Securities.Max(s => s.SectorNo)).Select(n => Market.F2(SectorIndex(n, true)))));
+                Broker.Orders.Match(server);
             }
         }
 

@@ -187,7 +187,8 @@ namespace CSharp.Tests
         public void FeedLinesReachTheBoxesByTypeAndAccount()
         {
             Open("demo", "demo123");
-            Assert.True(WaitFor(() => Started));
+            SortGrid orders = Grid(Peek<Control>(setup.Panel, "ViewOrderBoxNew"));
+            Assert.True(WaitFor(() => Started && orders.Rows == 4));
             Publish("demo", 7001, "0012345-6", "B");
             string mine = Publish("demo", 7002, "0012345-1", "S");
             lock (server.Broker.Gate)
@@ -195,9 +196,8 @@ namespace CSharp.Tests
             Assert.True(WaitFor(() => log.Count(l => l.StartsWith("OnFeedIn")) == 3));
             Assert.Contains("OnFeedIn: " + mine, log);
 
-            SortGrid orders = Grid(Peek<Control>(setup.Panel, "ViewOrderBoxNew"));
             SortGrid broadcasts = Grid(Peek<Control>(setup.Panel, "BcBox"));
-            Assert.True(WaitFor(() => orders.Rows == 1 && broadcasts.Rows == 1));
+            Assert.True(WaitFor(() => orders.Rows == 5 && broadcasts.Rows == 1));
             Assert.Equal("7002", orders.Records(0).Fields("order_no").Text);
             Assert.StartsWith("#7002 Sell ALPHA", broadcasts.Records(0).Fields("message").Text.ToString());
         }
@@ -206,10 +206,11 @@ namespace CSharp.Tests
         public void TheOrderPollAsksForTheOrdersAndFeedsTheirState()
         {
             Open("demo", "demo123");
-            Assert.True(WaitFor(() => Started));
+            SortGrid orders = Grid(Peek<Control>(setup.Panel, "ViewOrderBoxNew"));
+            Assert.True(WaitFor(() => Started && orders.Rows == 4));
+            orders.Rows = 0;
             ApplicationInfo.AddOrderNoToAutoRefreshList("500101", 0);
             ApplicationInfo.AutoGetOrderNoList["500101"] = DateTime.Now.AddMinutes(-1);
-            SortGrid orders = Grid(Peek<Control>(setup.Panel, "ViewOrderBoxNew"));
             Assert.True(WaitFor(() => orders.Rows == 1));
             Assert.Equal(("500101", "O", 1000L), (orders.Records(0).Fields("order_no").Text, orders.Records(0).Fields("status").Text, (long)orders.Records(0).Fields("volume").Text));
             Assert.Empty(ApplicationInfo.AutoGetOrderNoList);

@@ -1,6 +1,6 @@
-// Stand-in for the broker's back office behind 001's web service: users, brokers, accounts and positions
-// (seeded from stubs/data/broker/*.csv), the signed-in sessions with their keys, the users' saved settings
-// and logs, and the realtime messages for each user that GET /broker/feed hands out.
+// Stand-in for the broker's back office behind 001's web service: users, brokers, accounts, positions and orders
+// (seeded from stubs/data/broker/*.csv; a seeded order matched so far has one deal), the signed-in sessions with
+// their keys, the users' saved settings and logs, and the realtime messages for each user that GET /broker/feed hands out.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -49,6 +49,17 @@ namespace StandIn.Server.Broker
             public string Account, Side, Symbol, Price, Status, Time;
             public long Volume, MatchedVolume;
             public decimal MatchedValue;
+            /// <summary>DAY or CANCEL (good till cancelled); the expiry date (yyyyMMdd, empty: none); why it was rejected.</summary>
+            public string Condition = "DAY", ExpireDate = string.Empty, RejectCode = string.Empty, RejectReason = string.Empty;
+            public readonly List<Deal> Deals = new List<Deal>();
+        }
+
+        /// <summary>One match (deal confirmation) of an order.</summary>
+        public sealed class Deal
+        {
+            public long Confirm, Volume;
+            public decimal Price;
+            public string Time;
         }
 
         public sealed class Session
@@ -94,11 +105,17 @@ namespace StandIn.Server.Broker
             }
             foreach (string[] f in Market.Rows(Path.Combine(dir, "orders.csv")))
             {
-                Orders.Add(new Order
+                var order = new Order
                 {
                     Number = long.Parse(f[0]), Account = f[1], Side = f[2], Symbol = f[3], Volume = long.Parse(f[4]), Price = f[5],
-                    MatchedVolume = long.Parse(f[6]), MatchedValue = decimal.Parse(f[7], Market.Invariant), Status = f[8], Time = f[9]
-                });
+                    MatchedVolume = long.Parse(f[6]), MatchedValue = decimal.Parse(f[7], Market.Invariant), Status = f[8], Time = f[9],
+                    Condition = f[10], ExpireDate = f[11], RejectCode = f[12], RejectReason = f[13]
+                };
+                if (order.MatchedVolume > 0)
+                {
+                    order.Deals.Add(new Deal { Confirm = order.Number * 100 + 1, Volume = order.MatchedVolume, Price = order.MatchedValue / order.MatchedVolume, Time = order.Time });
+                }
+                Orders.Add(order);
             }
         }
 

@@ -1,5 +1,8 @@
 using System;
+using System.ComponentModel;
+using System.Data;
 using System.Drawing;
+using System.Globalization;
 using System.Windows.Forms;
 using fenmeVan;
 using fenriVan.Common.NASDAQ.BIZ;
@@ -10,8 +13,9 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
 {
     /// <summary>
     /// The panel's view box: the current account's orders of the day in a grid (order number, time, side, symbol,
-    /// volume, price, matched, status). Order broadcasts ("0I") of the account add or update their row; a click on
-    /// a row raises OnStockChanged with its symbol.
+    /// volume, price, matched, status), loaded from the broker ("vieworder") in the background. Order broadcasts
+    /// ("0I") of the account add or update their row; a click on a row raises OnStockChanged with its symbol, a
+    /// double-click opens the order's deal data (frmViewOrderInfo2) over the host's form.
     /// </summary>
     public partial class ucViewOrder_NewDesign : UserControl
     {
@@ -25,6 +29,8 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
         public new event OnMouseDownHandler OnMouseDown;
 
         private string _account = string.Empty;
+        private readonly BackgroundWorker bgwLoad = new BackgroundWorker();
+        private frmViewOrderInfo2 _frmInfo;
 
         public bool IsLoadingData { get; set; }
         public bool ShowOnMainForm { get; set; }
@@ -38,6 +44,8 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
         public ucViewOrder_NewDesign()
         {
             InitializeComponent();
+            bgwLoad.DoWork += bgwLoad_DoWork;
+            bgwLoad.RunWorkerCompleted += bgwLoad_RunWorkerCompleted;
         }
 
         public void Init()
@@ -55,6 +63,57 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
             }
             _account = ApplicationInfo.AccInfo.CurrentAccount;
             lbAccount.Text = "Orders of " + _account;
+            if (bgwLoad.IsBusy)
+                return;
+            IsLoadingData = true;
+            IsShowLoadingControl = true;
+            bgwLoad.RunWorkerAsync(_account);
+        }
+
+        private void bgwLoad_DoWork(object sender, DoWorkEventArgs e)
+        {
+            e.Result = new string[] { (string)e.Argument, ApplicationInfo.WebOrderService.RetrieveInformation("vieworder",
+                ApplicationInfo.EncryptAES(ApplicationInfo.PackParameter((string)e.Argument)), ApplicationInfo.KEY_ID) };
+        }
+
+        private void bgwLoad_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
+        {
+            IsLoadingData = false;
+            IsShowLoadingControl = false;
+            try
+            {
+                if (e.Error != null)
+                    throw e.Error;
+                string[] result = (string[])e.Result;
+                // The account was switched (or the box emptied) while loading.
+                if (result[0] != _account)
+                {
+                    if (_account.Length > 0)
+                        ViewOrderTransaction();
+                    return;
+                }
+                if (result[1] == "INVALID_SESSION_KEY")
+                {
+                    if (OnSessionLock != null)
+                        OnSessionLock(true, "Session locked please Re-Login!!!");
+                    return;
+                }
+                DataSet ds = new DataSet();
+                MyDataHelper.StringToDataSet(result[1], ds);
+                intzaOrder.BeginUpdate();
+                intzaOrder.Rows = 0;
+                if (ds.Tables.Contains("ORDERS"))
+                    foreach (DataRow dr in ds.Tables["ORDERS"].Rows)
+                        SetRow(intzaOrder.AddRecord(0, false), long.Parse(dr["order_number"].ToString()), Utilities.GetTime(dr["order_time"].ToString()),
+                            dr["side"].ToString(), dr["stock"].ToString(), long.Parse(dr["volume"].ToString()), Utilities.PriceFormat(dr["price_to_set"].ToString()),
+                            long.Parse(dr["matched_volume"].ToString()), dr["status"].ToString(), string.Empty);
+                intzaOrder.Redraw();
+            }
+            catch (Exception ex)
+            {
+                if (OnMsgLog != null)
+                    OnMsgLog(Name + ":ViewOrderTransaction:" + ex.Message);
+            }
         }
 
         public void Reload()
@@ -89,16 +148,7 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
                 }
                 if (record == null)
                     record = intzaOrder.AddRecord(0, false);
-                Color sideColor = order.Side == "S" || order.Side == "H" ? Color.FromArgb(255, 80, 80) : Color.FromArgb(80, 220, 80);
-                record.Fields("order_no").Text = order.OrderNumber.ToString();
-                record.Fields("time").Text = order.Time;
-                record.Fields("side").Text = Utilities.GetOrderSideName(order.Side);
-                record.Fields("side").FontColor = sideColor;
-                record.Fields("stock").Text = order.Symbol;
-                record.Fields("volume").Text = order.Volume;
-                record.Fields("price").Text = order.PriceToSet;
-                record.Fields("matched").Text = order.MatchedVolume;
-                record.Fields("status").Text = order.Status;
+                SetRow(record, order.OrderNumber, order.Time, order.Side, order.Symbol, order.Volume, order.PriceToSet, order.MatchedVolume, order.Status, order.RefId);
                 intzaOrder.Redraw();
             }
             catch (Exception ex)
@@ -106,6 +156,21 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
                 if (OnMsgLog != null)
                     OnMsgLog(Name + ":ReceiveMessage:" + ex.Message);
             }
+        }
+
+        /// <summary>Fills an order's row; refId ("OFFLINE" for a Freewill order kept until the market opens) is kept as the order number's tag.</summary>
+        private static void SetRow(RecordItem record, long orderNo, string time, string side, string stock, long volume, string price, long matched, string status, string refId)
+        {
+            record.Fields("order_no").Text = orderNo.ToString();
+            record.Fields("order_no").Tag = refId;
+            record.Fields("time").Text = time;
+            record.Fields("side").Text = Utilities.GetOrderSideName(side);
+            record.Fields("side").FontColor = side == "S" || side == "H" ? Color.FromArgb(255, 80, 80) : Color.FromArgb(80, 220, 80);
+            record.Fields("stock").Text = stock;
+            record.Fields("volume").Text = volume;
+            record.Fields("price").Text = price;
+            record.Fields("matched").Text = matched;
+            record.Fields("status").Text = status;
         }
 
         public void SetSessionLock(bool isLock)
@@ -131,6 +196,24 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
         {
             if (e.RowIndex > -1 && e.RowIndex < intzaOrder.Rows && OnStockChanged != null)
                 OnStockChanged(Convert.ToString(intzaOrder.Records(e.RowIndex).Fields("stock").Text));
+        }
+
+        /// <summary>Opens the order's deal data inside the host's form, its bottom edge at the clicked row.</summary>
+        private void intzaOrder_TableMouseDoubleClick(object sender, TableMouseEventArgs e)
+        {
+            if (e.RowIndex < 0 || e.RowIndex >= intzaOrder.Rows)
+                return;
+            FieldItem orderNo = intzaOrder.Records(e.RowIndex).Fields("order_no");
+            if (_frmInfo != null && !_frmInfo.IsDisposed)
+                _frmInfo.Close();
+            _frmInfo = new frmViewOrderInfo2();
+            _frmInfo.Initial(false, ApplicationInfo.BusinessDate.ToString("yyyyMMdd", CultureInfo.InvariantCulture), long.Parse(orderNo.Text.ToString()),
+                ApplicationInfo.Parent.PointToClient(intzaOrder.PointToScreen(e.Mouse.Location)).Y, Convert.ToString(orderNo.Tag) == "OFFLINE" ? "Y" : "N");
+            _frmInfo.TopLevel = false;
+            _frmInfo.Parent = ApplicationInfo.Parent;
+            _frmInfo.Show();
+            _frmInfo.BringToFront();
+            _frmInfo.Focus();
         }
 
         private void Control_MouseDown(object sender, MouseEventArgs e)
@@ -195,6 +278,7 @@ namespace fenriVan.BarTrade.NASDAQ.User_Control
             this.intzaOrder.MainColumn = "order_no";
             this.intzaOrder.Name = "intzaOrder";
             this.intzaOrder.TableMouseClick += new fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid.SortGrid.TableMouseClickEventHandler(this.intzaOrder_TableMouseClick);
+            this.intzaOrder.TableMouseDoubleClick += new fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid.SortGrid.TableMouseDoubleClickEventHandler(this.intzaOrder_TableMouseDoubleClick);
             this.intzaOrder.MouseDown += new System.Windows.Forms.MouseEventHandler(this.Control_MouseDown);
             // 
             // ucViewOrder_NewDesign
