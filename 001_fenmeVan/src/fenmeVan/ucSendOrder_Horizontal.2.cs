@@ -10,6 +10,8 @@ using System.Windows.Forms;
 using fenmeVan.Information;
 using fenriVan.Common.NASDAQ.BIZ;
 using FlatComboExample.NetFX;
+using FlatNumericUpDownExample;
+using FlatDateTimePickerExample;
 using Hashtable = System.Collections.Hashtable;
 
 namespace fenmeVan

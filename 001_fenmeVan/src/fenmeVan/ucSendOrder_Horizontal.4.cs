@@ -15,7 +15,6 @@ namespace fenmeVan
     public partial class ucSendOrder_Horizontal : UserControl
     {
         #region Declaration
-        private System.Windows.Forms.CheckBox chkNVDR;
         #endregion
 
         #region Event

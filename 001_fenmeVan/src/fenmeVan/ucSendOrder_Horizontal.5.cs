@@ -6,6 +6,8 @@ using System.Web.Services.Description;
 using System.Runtime.CompilerServices;
 using System.Web;
 using FlatComboExample.NetFX;
+using FlatNumericUpDownExample;
+using FlatDateTimePickerExample;
 
 using Common.NASDAQ.BIZ;
 using Message.NASDAQ.BIZ;
