@@ -2,6 +2,7 @@ using System;
 using System.Data;
 using System.Windows.Forms;
 using fenmeVan;
+using fenriVan.Common.NASDAQ.BIZ.RealtimeMessage;
 
 namespace BarTradeHost
 {
@@ -16,6 +17,8 @@ namespace BarTradeHost
     {
         public BarTrade_NewDesign Panel { get; private set; }
         public BarTrade_NewDesign MainNode { get; private set; }
+        /// <summary>The horizontal order bar, when asked for: put into the form after login.</summary>
+        public ucSendOrder_Horizontal Bar { get; private set; }
 
         /// <summary>One line for each event of the panel or the main node.</summary>
         public event Action<string> Log;
@@ -33,8 +36,8 @@ namespace BarTradeHost
                 ";i2info_url=" + serverUrl + "i2info" + (string.IsNullOrEmpty(user) ? ";showloginbox=true" : ";showloginbox=false;userid=" + user + ";passefin=" + password);
         }
 
-        /// <summary>Puts the panel into form, its main node hidden beside it, and calls Init.</summary>
-        public void Create(Form form, string serverUrl, string user, string password)
+        /// <summary>Puts the panel into form, its main node hidden beside it, and calls Init; with horizontal the order bar below it after login.</summary>
+        public void Create(Form form, string serverUrl, string user, string password, bool horizontal = false)
         {
             MainNode = new BarTrade_NewDesign { MainNode = true, Name = "MainNode", Visible = false };
             Panel = new BarTrade_NewDesign { Name = "BarTrade", Dock = DockStyle.Fill };
@@ -47,17 +50,23 @@ namespace BarTradeHost
                 Write("OnStartMain: user " + ApplicationInfo.UserLoginID + ", accounts " + string.Join(",", ApplicationInfo.AccInfo.Items.Keys) + ", " + ApplicationInfo.StockInfo.Items.Count + " stocks");
                 MainNode.Init();
                 MainNode.StartMainNode();
+                if (horizontal)
+                    CreateBar(form);
             };
             MainNode.OnFeedIn += message =>
             {
                 Write("OnFeedIn: " + message);
                 Panel.DataIn(message);
+                if (Bar != null && Bar.IsHandleCreated)
+                    Bar.BeginInvoke(new Action(() => Bar.ReceiveMessage(new BroadcastMessageFactory().CreateSETMessage(message.Substring(1)))));
             };
             MainNode.OnSessionLock += (isLock, message) =>
             {
                 Write("OnSessionLock (main node): " + isLock + " " + message);
                 if (isLock)
                     Panel.SetSessionLock(true);
+                if (isLock && Bar != null)
+                    Bar.SetSessionLock(true);
             };
             MainNode.OnUpdateRealtimeStatus += (connected, isActive) =>
             {
@@ -92,6 +101,29 @@ namespace BarTradeHost
 
             Panel.SetParentForm(form);
             Panel.Init(InitArgs(serverUrl, user, password));
+        }
+
+        /// <summary>The horizontal order bar below the panel, initialised like the panel's order box; its logout signs the panel out.</summary>
+        private void CreateBar(Form form)
+        {
+            if (Bar == null)
+            {
+                Bar = new ucSendOrder_Horizontal { Name = "Horizontal", Dock = DockStyle.Bottom };
+                Bar.OnStockChanged += stock => Write("OnStockChanged (bar): " + stock);
+                Bar.OnAccountChanged += (account, type) => Write("OnAccountChanged (bar): " + account + " " + type);
+                Bar.OnMsgLog += message => Write("OnMsgLog (bar): " + message);
+                Bar.OnSessionLock += (isLock, message) => Write("OnSessionLock (bar): " + isLock + " " + message);
+                Bar.OnLogout += () =>
+                {
+                    Write("OnLogout (bar)");
+                    Panel.UnInit(true);
+                    MainNode.SetLogout();
+                };
+                form.ClientSize = new System.Drawing.Size(Math.Max(form.ClientSize.Width, Bar.Width), form.ClientSize.Height + Bar.Height);
+                form.Controls.Add(Bar);
+            }
+            Bar.InitAccount();
+            Bar.Init();
         }
 
         private void Write(string line)

@@ -6,20 +6,23 @@ namespace BarTradeHost
     /// <summary>
     /// Shows 001's side panel BarTrade_NewDesign in a form against the stand-in server and writes its events to the
     /// console. Arguments: the server's URL (default http://127.0.0.1:8790/), then optionally a user and password
-    /// to sign in with at once (else the panel's login box with the broker list).
+    /// to sign in with at once (else the panel's login box with the broker list); a last argument "horizontal" puts
+    /// the horizontal order bar (ucSendOrder_Horizontal) below the panel after login.
     /// </summary>
     internal static class Program
     {
         [STAThread]
         private static void Main(string[] args)
         {
-            // The horizontal order bar (ucSendOrder_Horizontal) is to be shown here when asked for on the command line.
+            bool horizontal = args.Length > 0 && args[args.Length - 1] == "horizontal";
+            if (horizontal)
+                Array.Resize(ref args, args.Length - 1);
             string serverUrl = args.Length > 0 ? args[0] : "http://127.0.0.1:8790/";
             Application.EnableVisualStyles();
             Form form = new Form { Text = "BarTrade", ClientSize = new System.Drawing.Size(430, 720), StartPosition = FormStartPosition.Manual, Location = new System.Drawing.Point(0, 0) };
             BarTradeSetup setup = new BarTradeSetup();
             setup.Log += line => Console.WriteLine(DateTime.Now.ToString("HH:mm:ss") + " " + line);
-            form.Load += (s, e) => setup.Create(form, serverUrl, args.Length > 2 ? args[1] : null, args.Length > 2 ? args[2] : null);
+            form.Load += (s, e) => setup.Create(form, serverUrl, args.Length > 2 ? args[1] : null, args.Length > 2 ? args[2] : null, horizontal);
             Application.Run(form);
         }
     }
