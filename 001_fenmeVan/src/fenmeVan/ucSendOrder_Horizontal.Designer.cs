@@ -384,6 +384,7 @@ namespace fenmeVan {
       cbSide.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 222);
       cbSide.ForeColor = System.Drawing.Color.White;
       cbSide.FormattingEnabled = true;
+      cbSide.Items.AddRange(new object[] { "Buy", "Sell" });
       cbSide.Location = new System.Drawing.Point(44, 9);
       cbSide.Name = "cbSide";
       cbSide.Size = new System.Drawing.Size(68, 24);

@@ -1,0 +1,190 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using BarTradeHost;
+using fenmeVan;
+using fenriVan.BarTrade.NASDAQ;
+using fenriVan.BarTrade.NASDAQ.User_Control;
+using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
+using StandIn.Server;
+using StandIn.Server.Broker;
+using Xunit;
+
+namespace CSharp.Tests
+{
+    /// <summary>
+    /// 001's horizontal order bar (ucSendOrder_Horizontal) as BarTradeHost shows it when asked for ("horizontal"),
+    /// below the signed-in panel, against a stand-in server of its own whose tapes are stopped: its accounts and
+    /// credit, its view box, Reload, the View Order window, font scaling and logout. Message boxes are answered Yes.
+    /// </summary>
+    public class Part001HorizontalTests : IDisposable
+    {
+        private readonly StandInServer server = StandInServer.Start(0);
+        private readonly Form form = new Form { ClientSize = new Size(430, 720) };
+        private readonly BarTradeSetup setup = new BarTradeSetup();
+        private readonly List<string> log = new List<string>();
+        private readonly List<string> Dialogs = new List<string>();
+        private readonly Timer dialogTimer = new Timer { Interval = 100 };
+
+        public Part001HorizontalTests()
+        {
+            server.Feed.Stop();
+            ApplicationInfo.IsAreadyLogin = false;
+            ApplicationInfo.SessionLock = true;
+            ApplicationInfo.IsLogout = false;
+            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
+            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
+            ApplicationInfo.AutoGetOrderNoList.Clear();
+            setup.Log += line => log.Add(line);
+            dialogTimer.Tick += (s, e) =>
+            {
+                foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal && f.GetType().Name.Contains("MessageBox")).ToList())
+                {
+                    Dialogs.Add(open.Text);
+                    open.DialogResult = DialogResult.Yes;
+                }
+            };
+            dialogTimer.Start();
+            form.Show();
+        }
+
+        public void Dispose()
+        {
+            if (setup.MainNode != null)
+                setup.MainNode.UnInit(true);
+            dialogTimer.Stop();
+            form.Dispose();
+            server.Stop();
+        }
+
+        private ucViewOrder_Horizontal View { get { return Peek<ucViewOrder_Horizontal>(setup.Bar, "ViewOrderBoxHorizontal"); } }
+
+        private SortGrid Orders { get { return (SortGrid)typeof(ucViewOrder_NewDesign).GetField("intzaOrder", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(View); } }
+
+        private IEnumerable<object> OrderNumbers(SortGrid grid)
+        {
+            return Enumerable.Range(0, grid.Rows).Select(i => grid.Records(i).Fields("order_no").Text);
+        }
+
+        /// <summary>Signs demo in with the bar asked for and waits for the bar's credit and first order list.</summary>
+        private void SignIn()
+        {
+            setup.Create(form, server.BaseUrl, "demo", "demo123", true);
+            Assert.True(WaitFor(() => setup.Bar != null && !View.IsLoadingData && Orders.Rows > 0 && Peek<Label>(setup.Bar, "tbBuyLimit").Text == "200,000"));
+        }
+
+        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
+        {
+            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
+            while (!condition() && DateTime.Now < until)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
+            return condition();
+        }
+
+        private static T Peek<T>(object target, string name)
+        {
+            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
+        }
+
+        private BrokerState.Order AddOrder(long number)
+        {
+            var order = new BrokerState.Order { Number = number, Account = "0012345-1", Side = "B", Symbol = "ALPHA", Volume = 1000, Price = "26.00", Status = "O", Time = "140000", Condition = "DAY", ExpireDate = "" };
+            lock (server.Broker.Gate)
+                server.Broker.Orders.Add(order);
+            return order;
+        }
+
+        [Fact]
+        public void AfterLoginTheBarShowsTheAccountsTheCreditTheOnHandAndTheOrders()
+        {
+            SignIn();
+            Assert.Same(form, setup.Bar.Parent);
+            Assert.Equal(new[] { "0012345-1", "0012345-6" }, Peek<ComboBox>(setup.Bar, "cbAccount").Items.Cast<string>());
+            Assert.Equal("Buy", Peek<ComboBox>(setup.Bar, "cbSide").Text);
+            Assert.Equal(new object[] { "500106", "500105", "500102", "500101" }, OrderNumbers(Orders));
+
+            setup.Bar.SetCurrentSymbol("ALPHA");
+            Assert.True(WaitFor(() => Peek<Label>(setup.Bar, "tbOnHand").Text == "1,000"));
+        }
+
+        [Fact]
+        public void SwitchingTheBarsAccountLoadsItsCreditAndItsOrders()
+        {
+            SignIn();
+            Peek<ComboBox>(setup.Bar, "cbAccount").SelectedItem = "0012345-6";
+            Assert.True(WaitFor(() => Peek<Label>(setup.Bar, "tbBuyLimit").Text == "1,000,000"));
+            Assert.True(WaitFor(() => OrderNumbers(Orders).SequenceEqual(new object[] { "500103" })));
+            Assert.Contains("OnAccountChanged (bar): 0012345-6 B", log);
+        }
+
+        [Fact]
+        public void ANewOrderOnTheFeedAppearsInTheBarsViewBox()
+        {
+            SignIn();
+            BrokerState.Order order = AddOrder(600001);
+            lock (server.Broker.Gate)
+                StandIn.Server.Broker.Orders.Publish(server.Broker, order);
+            Assert.True(WaitFor(() => "600001".Equals(Orders.Records(0).Fields("order_no").Text)));
+            Assert.Equal(5, Orders.Rows);
+        }
+
+        [Fact]
+        public void ReloadListsAnOrderThatTheFeedDidNotBring()
+        {
+            SignIn();
+            AddOrder(600002);
+            WaitFor(() => false, 500);
+            Assert.Equal(4, Orders.Rows);
+            Peek<Button>(setup.Bar, "btnReload").PerformClick();
+            Assert.True(WaitFor(() => Orders.Rows == 5 && OrderNumbers(Orders).Contains("600002")));
+        }
+
+        [Fact]
+        public void ViewOrderOpensAWindowInsideTheHostsFormWithTheAccountsOrders()
+        {
+            SignIn();
+            Peek<Button>(setup.Bar, "btnViewOrder").PerformClick();
+            frmViewOrder window = Peek<frmViewOrder>(setup.Bar, "viewOrder");
+            Assert.NotNull(window);
+            Assert.Same(form, window.Parent);
+            SortGrid grid = Peek<SortGrid>(window.Controls.OfType<ucViewOrder_NewDesign>().Single(), "intzaOrder");
+            Assert.True(WaitFor(() => grid.Rows == 4));
+            Assert.Equal(OrderNumbers(Orders), OrderNumbers(grid));
+
+            window.Close();
+            Assert.Null(Peek<frmViewOrder>(setup.Bar, "viewOrder"));
+        }
+
+        [Fact]
+        public void ALargerFontEnlargesTheBarsControlsAndItsViewBox()
+        {
+            SignIn();
+            ComboBox account = Peek<ComboBox>(setup.Bar, "cbAccount");
+            int width = account.Width;
+            float price = Peek<Control>(setup.Bar, "nudPrice").Font.Size, grid = Orders.Font.Size;
+            setup.Bar.BarTradeFont = new Font(account.Font.FontFamily, account.Font.Size + 3);
+            Assert.Equal(price + 3, Peek<Control>(setup.Bar, "nudPrice").Font.Size, 1);
+            Assert.Equal(width + 12, account.Width);
+            Assert.True(Orders.Font.Size >= grid + 3);
+        }
+
+        [Fact]
+        public void LogoutFromTheBarAsksThenEndsTheSessionAndEmptiesTheBar()
+        {
+            SignIn();
+            var session = server.Broker.SessionOf(ApplicationInfo.KEY_ID);
+            Peek<Button>(setup.Bar, "btnLogout").PerformClick();
+            Assert.True(WaitFor(() => session.Ended == "expire"));
+            Assert.Equal("Logout", Dialogs.Single());
+            Assert.Empty(Peek<ComboBox>(setup.Bar, "cbAccount").Items);
+            Assert.Equal(0, Orders.Rows);
+            Assert.Contains("OnLogout (bar)", log);
+        }
+    }
+}
