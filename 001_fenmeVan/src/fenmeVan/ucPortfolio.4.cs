@@ -1,5 +1,5 @@
 using fenmeVan.Information;
-using fenriVan.Common.MELRIVAN.BIZ;
+using fenriVan.Common.NASDAQ.BIZ;
 using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
 using Microsoft.Web.WebView2.Core;
 using Newtonsoft.Json;

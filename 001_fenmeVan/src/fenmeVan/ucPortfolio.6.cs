@@ -76,11 +76,11 @@ namespace fenmeVan
         {
             try
             {
-                StockList.StockInformation si;
-                SeriesList.SeriesInformation se;
+                Information.StockList.StockInformation si;
+                Information.SeriesList.SeriesInformation se;
                 // Empty symbols and the symbol already current are ignored, so listeners are told
                 // only of a change.
-                if (stockSymbol != string.Empty && stockSymbol != this.ApplicationInfo.CurrSymbol)
+                if (stockSymbol != string.Empty && stockSymbol != ApplicationInfo.CurrSymbol)
                 {
                     si = ApplicationInfo.StockInfo[stockSymbol];
                     // A positive Number marks a share; anything else is looked up again as a
@@ -131,7 +131,7 @@ namespace fenmeVan
                 if (!this.DesignMode)
                 {
                     // Starting a load counts as user activity for the pincode timer.
-                    if (isLoadingData) this.ApplicationInfo.UserPincodeLastAccess = DateTime.Now;
+                    if (isLoadingData) ApplicationInfo.UserPincodeLastAccess = DateTime.Now;
                     ShowSplash(isLoadingData, "Loading...", false);
                 }
             }
@@ -209,7 +209,7 @@ namespace fenmeVan
                     frmConfirm.TopLevel = false;
                     // Unlike ShowMessageForm, this box is centred on ApplicationInfo.Parent rather
                     // than on this panel.
-                    frmConfirm.Parent = this.ApplicationInfo.Parent;
+                    frmConfirm.Parent = ApplicationInfo.Parent;
                     frmConfirm.Location = new Point((frmConfirm.Parent.Width - frmConfirm.Width) / 2, (frmConfirm.Parent.Height - frmConfirm.Height) / 2);
                     frmConfirm.TopMost = true;
                     frmConfirm.Show();

@@ -479,7 +479,7 @@ namespace fenmeVan
             this.tsbtnPrint.Name = "tsbtnPrint";
             this.tsbtnPrint.Size = new System.Drawing.Size(63, 25);
             this.tsbtnPrint.Text = "Print";
-            this.tsbtnPrint.Click += new System.EventHandler(this.btnPrint_Click);
+            this.tsbtnPrint.Click += new System.EventHandler(this.tsbtnPrint_Click);
 
             this.tsbtnPortManHelp.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right;
             this.tsbtnPortManHelp.ForeColor = System.Drawing.Color.LightGray;
