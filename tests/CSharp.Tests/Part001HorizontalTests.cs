@@ -162,6 +162,19 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void PortfolioOpensThePortfolioWindowInsideTheHostsForm()
+        {
+            SignIn();
+            Peek<Button>(setup.Bar, "btnPortfolio").PerformClick();
+            frmPortfolio window = Peek<frmPortfolio>(setup.Bar, "portfolio");
+            Assert.NotNull(window);
+            Assert.Same(form, window.Parent);
+            Assert.True(window.Visible);
+            window.Close();
+            Assert.Null(Peek<frmPortfolio>(setup.Bar, "portfolio"));
+        }
+
+        [Fact]
         public void ALargerFontEnlargesTheBarsControlsAndItsViewBox()
         {
             SignIn();

@@ -1,5 +1,6 @@
 using System.Drawing;
 using System.Windows.Forms;
+using fenmeVan;
 using fenriVan.BarTrade.NASDAQ.User_Control;
 using fenriVan.Common.NASDAQ.BIZ;
 
@@ -16,6 +17,8 @@ namespace fenriVan.BarTrade.NASDAQ
             ClientSize = new Size(560, 300);
             viewOrderBox.Dock = DockStyle.Fill;
             Controls.Add(viewOrderBox);
+            Load += delegate { ApplicationInfo.isOpenViewOrder = true; };
+            FormClosed += delegate { ApplicationInfo.isOpenViewOrder = false; };
         }
 
         public void Init()
