@@ -254,8 +254,8 @@ namespace fenmeVan
         }
 
         /// <summary>
-        /// Checks the PIN against the user's PIN. A wrong PIN counts towards UserMaxRetryPincode;
-        /// resultMessage tells why a PIN is refused.
+        /// Checks the PIN with the broker ("verifypin", "OK" for the user's PIN). A wrong PIN counts towards
+        /// UserMaxRetryPincode; resultMessage tells why a PIN is refused.
         /// </summary>
         public static bool VerifyPincode(string pincode, ref string resultMessage)
         {
@@ -264,7 +264,7 @@ namespace fenmeVan
                 resultMessage = "Pincode is locked.";
                 return false;
             }
-            if (string.IsNullOrEmpty(pincode) || pincode != UserPincode)
+            if (string.IsNullOrEmpty(pincode) || WebOrderService.RetrieveInformation("verifypin", telleRex.EncryptAES(PackParameter(pincode), AESKEY, AESSALT, 1, 2), KEY_ID) != "OK")
             {
                 UserPincodeWrongCount++;
                 resultMessage = "Invalid pincode (" + UserPincodeWrongCount + "/" + UserMaxRetryPincode + ").";

@@ -945,7 +945,7 @@ namespace fenmeVan
                             int.TryParse(pars[5].Trim(), out lowPrice);
                             string accountId = pars[6].Trim();
 
-                            dsResult = SendOrderBoxNew.ReciveSendNewOrder(side, symbol, pricelv, volume, condPrice, lowPrice, accountId);
+                            dsResult = SendOrderBoxNew.ReciveSendNewOrder(accountId, symbol, side, volume, pricelv, lowPrice, condPrice);
                             return dsResult;
                         }
                         else

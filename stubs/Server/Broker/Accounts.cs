@@ -1,5 +1,5 @@
 // Stand-in broker service: what 001's order box reads of an account (getswitchaccountinfo: its type and fee
-// rates; viewcustomercreditonsendbox: its buy limit and the holding of a symbol), from the broker state.
+// rates; viewcustomercreditonsendbox[freewill]: its buy limit and the holding of a symbol), from the broker state.
 using System.Data;
 using System.Linq;
 
@@ -31,9 +31,10 @@ namespace StandIn.Server.Broker
 
         /// <summary>
         /// Args: account, symbol. CUSTOMER_CREDIT: the buy limit (the credit line of a credit-balance account "B", the
-        /// cash of the others); STOCK_POSITION: the account's holding of the symbol (local shares, trustee 0).
+        /// cash of the others); STOCK_POSITION: the account's holding of the symbol (local shares, trustee 0). The freewill
+        /// method takes account, account type, symbol.
         /// </summary>
-        [BrokerMethod("viewcustomercreditonsendbox")]
+        [BrokerMethod("viewcustomercreditonsendbox"), BrokerMethod("viewcustomercreditonsendboxfreewill")]
         private static string CreditOnSendBox(BrokerRequest r)
         {
             BrokerState.Account account = Find(r, r.Arg(0));
@@ -44,7 +45,7 @@ namespace StandIn.Server.Broker
             DataTable credit = BrokerRequest.Table("CUSTOMER_CREDIT", "credit_type", "buy_credit_limit");
             credit.Rows.Add("0", (account.Type == "B" ? account.CreditLimit : account.Cash).ToString(Market.Invariant));
             DataTable position = BrokerRequest.Table("STOCK_POSITION", "stock", "trustee_id", "position_type", "onhand");
-            foreach (BrokerState.Position p in r.State.Positions.Where(p => p.Account == account.Number && p.Symbol == r.Arg(1)))
+            foreach (BrokerState.Position p in r.State.Positions.Where(p => p.Account == account.Number && p.Symbol == r.Arg(r.Method.EndsWith("freewill") ? 2 : 1)))
             {
                 position.Rows.Add(p.Symbol, "0", string.Empty, p.Volume.ToString());
             }

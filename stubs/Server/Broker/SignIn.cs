@@ -48,6 +48,7 @@ namespace StandIn.Server.Broker
             control.Rows.Add("internetcommrate", "0.157");
             control.Rows.Add("customerretrypincode", "3");
             control.Rows.Add("pincodetimeout", "900");
+            control.Rows.Add("client_showsplash", "Y");
             control.Rows.Add("clientautogetorder", "Y");
             control.Rows.Add("clientautogetorderinterval", "3");
             control.Rows.Add("supportautotrade", user.AutoTrade.Length > 0 ? "1" : "0");
@@ -94,7 +95,7 @@ namespace StandIn.Server.Broker
         }
 
         /// <summary>A price limit on the price steps: rounded down (ceiling) or up (floor) to a step.</summary>
-        private static double OnTick(double price, bool up)
+        internal static double OnTick(double price, bool up)
         {
             double tick = Market.Tick(price);
             double steps = price / tick;
