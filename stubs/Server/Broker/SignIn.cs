@@ -49,6 +49,7 @@ namespace StandIn.Server.Broker
             control.Rows.Add("customerretrypincode", "3");
             control.Rows.Add("pincodetimeout", "900");
             control.Rows.Add("client_showsplash", "Y");
+            control.Rows.Add("supportefinsmarttrade", "Y");
             control.Rows.Add("clientautogetorder", "Y");
             control.Rows.Add("clientautogetorderinterval", "3");
             control.Rows.Add("supportautotrade", user.AutoTrade.Length > 0 ? "1" : "0");
