@@ -142,18 +142,16 @@ namespace fenmeVan
             return value > reference ? MyColor.UpColor : value < reference ? MyColor.DownColor : MyColor.UnChgColor;
         }
 
-        /// <summary>The next price above price on the stock's price steps, at most its ceiling when it has one.</summary>
+        /// <summary>The price step above price (what the callers add to it; they keep the ceiling).</summary>
         public static decimal GetNextSpreadUp(StockInformation stock, decimal price)
         {
-            decimal next = price + Spread(price);
-            return stock != null && stock.Ceiling > 0 ? Math.Min(next, stock.Ceiling) : next;
+            return Spread(price);
         }
 
-        /// <summary>The next price below price on the stock's price steps, at least its floor when it has one.</summary>
+        /// <summary>The price step below price (what the callers take from it; they keep the floor).</summary>
         public static decimal GetNextSpreadDown(StockInformation stock, decimal price)
         {
-            decimal next = Math.Max(0m, price - Spread(price - 0.000001m));
-            return stock != null && stock.Floor > 0 ? Math.Max(next, stock.Floor) : next;
+            return Spread(price - 0.000001m);
         }
 
         /// <summary>The price step of the stock exchange at a price.</summary>

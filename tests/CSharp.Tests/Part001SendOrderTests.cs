@@ -1,0 +1,256 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Drawing;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using BarTradeHost;
+using fenmeVan;
+using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
+using StandIn.Server;
+using StandIn.Server.Broker;
+using Xunit;
+
+namespace CSharp.Tests
+{
+    /// <summary>
+    /// 001's order box (ucSendOrder_NewDesign) in the side panel as BarTradeHost shows it, against a stand-in server of
+    /// its own whose tapes are stopped: PIN, verify, confirm and send, the server's refusals, buy limit and on-hand,
+    /// the account switch, the box's choices, the one-click prefill and the host's send call.
+    /// </summary>
+    public class Part001SendOrderTests : IDisposable
+    {
+        private readonly StandInServer server = StandInServer.Start(0);
+        private readonly Form form = new Form { ClientSize = new Size(430, 720) };
+        private readonly BarTradeSetup setup = new BarTradeSetup();
+        private readonly List<string> log = new List<string>();
+
+        public Part001SendOrderTests()
+        {
+            server.Feed.Stop();
+            ApplicationInfo.IsAreadyLogin = false;
+            ApplicationInfo.SessionLock = true;
+            ApplicationInfo.IsLogout = false;
+            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
+            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
+            ApplicationInfo.UserPincodeWrongCount = 0;
+            ApplicationInfo.AutoGetOrderNoList.Clear();
+            setup.Log += line => log.Add(line);
+            form.Show();
+        }
+
+        public void Dispose()
+        {
+            if (setup.MainNode != null)
+                setup.MainNode.UnInit(true);
+            form.Dispose();
+            server.Stop();
+            // The panel joins this static event at Init and never leaves it: the next test's PIN would reach a disposed panel.
+            typeof(ApplicationInfo).GetField("OnPincodeChanged", BindingFlags.Static | BindingFlags.NonPublic).SetValue(null, null);
+        }
+
+        private ucSendOrder_NewDesign Box { get { return Peek<ucSendOrder_NewDesign>(setup.Panel, "SendOrderBoxNew"); } }
+
+        private SortGrid Orders { get { return Peek<SortGrid>(Peek<Control>(setup.Panel, "ViewOrderBoxNew"), "intzaOrder"); } }
+
+        private T Field<T>(string name) { return Peek<T>(Box, name); }
+
+        private frmOrderFormConfirm Confirm { get { return Field<frmOrderFormConfirm>("_frmConfirm"); } }
+
+        private void SignIn()
+        {
+            setup.Create(form, server.BaseUrl, "demo", "demo123");
+            Assert.True(WaitFor(() => log.Any(l => l.StartsWith("OnStartMain")) && Orders.Rows > 0 && Field<Label>("tbBuyLimit").Text.Length > 0));
+        }
+
+        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
+        {
+            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
+            while (!condition() && DateTime.Now < until)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
+            return condition();
+        }
+
+        private static T Peek<T>(object target, string name)
+        {
+            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
+        }
+
+        private static void Call(object target, string method, params object[] args)
+        {
+            target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, args);
+        }
+
+        /// <summary>Types the symbol into the stock box and presses Enter, as the user picks a stock.</summary>
+        private void Stock(string symbol)
+        {
+            Field<TextBox>("cbStock").Text = symbol;
+            Call(Box, "cbStock_KeyDown", Field<TextBox>("cbStock"), new KeyEventArgs(Keys.Return));
+        }
+
+        /// <summary>Fills the box and presses Send; the message or confirmation box it opens.</summary>
+        private frmOrderFormConfirm Send(Button side, string symbol, string volume, string price, string pin)
+        {
+            if (Confirm != null && Confirm.Visible)
+                Peek<Button>(Confirm, "btnOK").PerformClick();
+            side.PerformClick();
+            Stock(symbol);
+            Field<NumericUpDown>("nudVolume").Text = volume;
+            Field<NumericUpDown>("nudPrice").Text = price;
+            Field<TextBox>("tbPincode").Text = pin;
+            frmOrderFormConfirm before = Confirm;
+            Field<Button>("btnSend").PerformClick();
+            Assert.True(WaitFor(() => Confirm != before && Confirm.Visible && !Field<System.ComponentModel.BackgroundWorker>("bgwSendOrder").IsBusy));
+            return Confirm;
+        }
+
+        private static string Text(frmOrderFormConfirm box, string label) { return Peek<Label>(box, label).Text; }
+
+        private RecordItem Row(long orderNo)
+        {
+            return Enumerable.Range(0, Orders.Rows).Select(i => Orders.Records(i)).FirstOrDefault(r => r.Fields("order_no").Text.ToString() == orderNo.ToString());
+        }
+
+        private long LastOrderNo { get { lock (server.Broker.Gate) return server.Broker.Orders.Max(o => o.Number); } }
+
+        [Fact]
+        public void ABuyAndASellAreVerifiedConfirmedSentAndListedThroughTheFeed()
+        {
+            SignIn();
+            string last = Market.F2(server.Feed.Last(server.Market.Find("ALPHA")));
+            frmOrderFormConfirm confirm = Send(Field<Button>("btnBuy"), "ALPHA", "100", last, "1234");
+            Assert.Equal(frmOrderFormConfirm.OpenStyle.ConfirmSendNew, confirm.OpenFormStyle);
+            Assert.Contains("Buy : ‘ALPHA’", confirm.OrderParam);
+            Peek<Button>(confirm, "btnOK").PerformClick();
+            Assert.True(WaitFor(() => Field<Label>("lbLoading").Text == "New Order Number 500107" && Row(500107) != null));
+            Assert.Equal(new object[] { "Buy", "ALPHA", 100L, last, "O" }, new[] { "side", "stock", "volume", "price", "status" }.Select(c => Row(500107).Fields(c).Text));
+
+            StandIn.Server.Broker.Orders.Match(server);
+            Assert.True(WaitFor(() => "M".Equals(Row(500107).Fields("status").Text)));
+
+            confirm = Send(Field<Button>("btnSell"), "BETA", "100", "112.00", "1234");
+            Assert.Contains("Sell : ‘BETA’", confirm.OrderParam);
+            Peek<Button>(confirm, "btnOK").PerformClick();
+            Assert.True(WaitFor(() => Row(500108) != null && "Sell".Equals(Row(500108).Fields("side").Text)));
+        }
+
+        [Fact]
+        public void AnOrderPastTheCeilingOrNotABoardLotIsRefusedWithTheServersMessage()
+        {
+            SignIn();
+            frmOrderFormConfirm box = Send(Field<Button>("btnBuy"), "ALPHA", "100", "40.00", "1234");
+            Assert.Equal(frmOrderFormConfirm.OpenStyle.ShowBox, box.OpenFormStyle);
+            Assert.StartsWith("Price 40.00 is over the ceiling", Text(box, "lbMessage"));
+            box = Send(Field<Button>("btnBuy"), "ALPHA", "150", "26.00", "1234");
+            Assert.Equal("Volume 150 is not a multiple of the board lot 100.", Text(box, "lbMessage"));
+            Assert.Equal(500106, LastOrderNo);
+        }
+
+        [Fact]
+        public void AWrongPinIsRefused()
+        {
+            SignIn();
+            frmOrderFormConfirm box = Send(Field<Button>("btnBuy"), "ALPHA", "100", "26.00", "9999");
+            Assert.Equal("Invalid pincode (1/3).", Text(box, "lbMessage"));
+            Assert.Equal(500106, LastOrderNo);
+        }
+
+        [Fact]
+        public void BuyLimitAndOnHandFollowTheStockAndTheAccountAndASwitchRaisesOnAccountChanged()
+        {
+            SignIn();
+            Stock("BETA");
+            Assert.True(WaitFor(() => Field<Label>("tbOnHand").Text == "500"));
+            Assert.Equal("200,000", Field<Label>("tbBuyLimit").Text);
+            Stock("GAMMA");
+            Assert.True(WaitFor(() => Field<Label>("tbOnHand").Text == "0"));
+
+            Field<ComboBox>("cbAccount").SelectedItem = "0012345-6";
+            Assert.True(WaitFor(() => log.Contains("OnAccountChanged: 0012345-6 B") && Field<Label>("tbOnHand").Text == "3,000"));
+            Assert.Equal("PP", Field<Label>("lbBuyLimit").Text);
+            Assert.Equal("1,000,000", Field<Label>("tbBuyLimit").Text);
+        }
+
+        [Fact]
+        public void SideButtonsPriceStepsValidityAndConditionChoicesGoIntoTheOrder()
+        {
+            SignIn();
+            Field<Button>("btnSell").PerformClick();
+            Assert.Equal("S", Field<string>("_showSide"));
+            Stock("ALPHA");
+            NumericUpDown price = Field<NumericUpDown>("nudPrice");
+            price.Text = "25.00";
+            price.UpButton();
+            Assert.Equal("25.25", price.Text);
+            price.DownButton();
+            price.DownButton();
+            Assert.Equal("24.90", price.Text);
+
+            ComboBox condition = Field<ComboBox>("cbPriceCondition"), validity = Field<ComboBox>("cbValidity");
+            Field<CheckBox>("chkCondition").Checked = true;
+            Assert.True(validity.Visible);
+            condition.SelectedItem = "ATO";
+            Assert.Equal("IOC", validity.Text);
+            Assert.Equal(0m, price.Value);
+            condition.SelectedItem = "Limit";
+            Assert.Equal("DAY", validity.Text);
+            validity.SelectedItem = "DATE";
+            Assert.True(Field<DateTimePicker>("dtpValidityDate").Enabled);
+            validity.SelectedItem = "CANCEL";
+
+            Field<Button>("btnBuy").PerformClick();
+            Field<NumericUpDown>("nudVolume").Text = "100";
+            price.Text = "25.00";
+            Field<TextBox>("tbPincode").Text = "1234";
+            Field<Button>("btnSend").PerformClick();
+            Assert.True(WaitFor(() => Confirm != null && Confirm.OpenFormStyle == frmOrderFormConfirm.OpenStyle.ConfirmSendNew));
+            Peek<Button>(Confirm, "btnOK").PerformClick();
+            Assert.True(WaitFor(() => LastOrderNo == 500107));
+            BrokerState.Order order = server.Broker.Orders.Last();
+            Assert.Equal(new[] { "B", "ALPHA", "25.00", "CANCEL" }, new[] { order.Side, order.Symbol, order.Price, order.Condition });
+        }
+
+        [Fact]
+        public void SmartOneClickPrefillsTheBoxAndAsksToConfirm()
+        {
+            SignIn();
+            Field<TextBox>("tbPincode").Text = "1234";
+            setup.Panel.SetSmartOneClick("s", "beta", "112.50", 300);
+            Assert.Equal("S", Field<string>("_showSide"));
+            Assert.Equal("BETA", Field<TextBox>("cbStock").Text);
+            Assert.Equal("112.50", Field<NumericUpDown>("nudPrice").Text);
+            Assert.Equal("300", Field<NumericUpDown>("nudVolume").Text);
+            Assert.True(WaitFor(() => Confirm != null && Confirm.OpenFormStyle == frmOrderFormConfirm.OpenStyle.ConfirmSendNew));
+            Assert.Contains("Sell : ‘BETA’\nVolume : 300", Confirm.OrderParam);
+        }
+
+        [Fact]
+        public void TheHostsReciveSendNewOrderSendsAnOrder()
+        {
+            SignIn();
+            DataRow result = setup.Panel.ReciveSendNewOrder("B|ALPHA|25.50|200|1234|0|0012345-1").Tables["results"].Rows[0];
+            Assert.Equal(new object[] { 0, "500107" }, new[] { result["code"], result["ordernumber"] });
+            Assert.Equal(new[] { "0012345-1", "B", "25.50" }, new[] { server.Broker.Orders.Last().Account, server.Broker.Orders.Last().Side, server.Broker.Orders.Last().Price });
+
+            result = setup.Panel.ReciveSendNewOrder("B|ALPHA|25.50|200|0000|0|0012345-1").Tables["results"].Rows[0];
+            Assert.Equal(-2, result["code"]);
+        }
+
+        [Fact]
+        public void VerifyParamRefusesAnEmptySymbolAnEmptyVolumeAndAnIcebergOverTheVolume()
+        {
+            SignIn();
+            Assert.Equal("Invalid Stock Symbol!.", Text(Send(Field<Button>("btnBuy"), "", "100", "25.00", "1234"), "lbMessage"));
+            Assert.Equal("Invalid Volume [More than Zero]!", Text(Send(Field<Button>("btnBuy"), "ALPHA", "", "25.00", "1234"), "lbMessage"));
+            Field<NumericUpDown>("nudVolume").Text = "100";
+            Field<TextBox>("tbIceberg").Text = "200";
+            Field<Button>("btnSend").PerformClick();
+            Assert.Equal("Iceberg Volume is Greater than Volume", Text(Confirm, "lbMessage"));
+            Assert.Equal(500106, LastOrderNo);
+        }
+    }
+}
