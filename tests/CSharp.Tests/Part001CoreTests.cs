@@ -171,6 +171,7 @@ namespace CSharp.Tests
         [Fact]
         public void VerifyPincodeCountsWrongPinsAndTellsOfANewPin()
         {
+            SignIn("demo", "demo123");
             ApplicationInfo.UserPincode = "1234";
             ApplicationInfo.UserPincodeLastEntry = string.Empty;
             ApplicationInfo.UserPincodeWrongCount = 0;
