@@ -18,7 +18,8 @@ namespace CSharp.Tests
     /// <summary>
     /// 001's horizontal order bar (ucSendOrder_Horizontal) as BarTradeHost shows it when asked for ("horizontal"),
     /// below the signed-in panel, against a stand-in server of its own whose tapes are stopped: its accounts and
-    /// credit, its view box, Reload, the View Order window, font scaling and logout. Message boxes are answered Yes.
+    /// credit, an order sent from it, its view box, Reload, the View Order and Portfolio windows, font scaling and
+    /// logout. Message boxes are answered Yes.
     /// </summary>
     public class Part001HorizontalTests : IDisposable
     {
@@ -53,6 +54,8 @@ namespace CSharp.Tests
 
         public void Dispose()
         {
+            if (setup.Bar != null)
+                setup.Bar.Uninit();
             if (setup.MainNode != null)
                 setup.MainNode.UnInit(true);
             dialogTimer.Stop();
@@ -111,6 +114,27 @@ namespace CSharp.Tests
 
             setup.Bar.SetCurrentSymbol("ALPHA");
             Assert.True(WaitFor(() => Peek<Label>(setup.Bar, "tbOnHand").Text == "1,000"));
+        }
+
+        [Fact]
+        public void AnOrderFromTheBarIsVerifiedConfirmedSentAndListedInItsViewBox()
+        {
+            SignIn();
+            string last = Market.F2(server.Feed.Last(server.Market.Find("ALPHA")));
+            TextBox stock = Peek<TextBox>(setup.Bar, "cbStock");
+            stock.Text = "ALPHA";
+            typeof(ucSendOrder_Horizontal).GetMethod("cbStock_KeyDown", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(setup.Bar, new object[] { stock, new KeyEventArgs(Keys.Return) });
+            Peek<NumericUpDown>(setup.Bar, "nudVolume").Text = "100";
+            Peek<NumericUpDown>(setup.Bar, "nudPrice").Text = last;
+            Peek<TextBox>(setup.Bar, "tbPincode").Text = "1234";
+            Peek<Button>(setup.Bar, "btnSend").PerformClick();
+            Assert.True(WaitFor(() => Peek<frmOrderFormConfirm>(setup.Bar, "_frmConfirm") != null && Peek<frmOrderFormConfirm>(setup.Bar, "_frmConfirm").Visible));
+            frmOrderFormConfirm confirm = Peek<frmOrderFormConfirm>(setup.Bar, "_frmConfirm");
+            Assert.Equal(frmOrderFormConfirm.OpenStyle.ConfirmSendNew, confirm.OpenFormStyle);
+            Assert.Contains("Buy : ‘ALPHA’", confirm.OrderParam);
+            Peek<Button>(confirm, "btnOK").PerformClick();
+            Assert.True(WaitFor(() => OrderNumbers(Orders).Contains("500107")));
+            Assert.Equal("New Order Number 500107", Peek<Label>(setup.Bar, "lbLoading").Text);
         }
 
         [Fact]
