@@ -2,13 +2,10 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
-using BarTradeHost;
 using fenmeVan;
 using fenriVan.Common.NASDAQ.BIZ.RealtimeMessage;
 using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
-using StandIn.Server;
 using Xunit;
 
 namespace CSharp.Tests
@@ -18,72 +15,28 @@ namespace CSharp.Tests
     /// sign-in, its steps, the feed, the order poll, the heartbeat and logout. Dialogs that the panel opens are
     /// answered by Answer, and their captions kept in Dialogs.
     /// </summary>
-    public class Part001BarTradeTests : IDisposable
+    public class Part001BarTradeTests : PanelTest
     {
-        private readonly StandInServer server = StandInServer.Start(0);
-        private readonly Form form = new Form { ClientSize = new Size(430, 720) };
-        private readonly BarTradeSetup setup = new BarTradeSetup();
-        private readonly List<string> log = new List<string>();
         private readonly List<string> Dialogs = new List<string>();
-        private readonly Timer dialogTimer = new Timer { Interval = 100 };
         /// <summary>Answers one open dialog (true: answered); by default a message box is closed with Yes.</summary>
         private Func<Form, bool> Answer = f => false;
 
         public Part001BarTradeTests()
         {
-            server.Feed.Stop();
-            ApplicationInfo.IsAreadyLogin = false;
-            ApplicationInfo.SessionLock = true;
-            ApplicationInfo.IsLogout = false;
             ApplicationInfo.BrokerId = 0;
-            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
-            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
-            setup.Log += line => log.Add(line);
-            dialogTimer.Tick += (s, e) =>
+            AnswerDialogs(open =>
             {
-                foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal).ToList())
+                if (!Answer(open) && open.GetType().Name.Contains("MessageBox"))
                 {
-                    if (Answer(open))
-                        continue;
-                    if (open.GetType().Name.Contains("MessageBox"))
-                    {
-                        Dialogs.Add(open.Text);
-                        open.DialogResult = DialogResult.Yes;
-                    }
+                    Dialogs.Add(open.Text);
+                    open.DialogResult = DialogResult.Yes;
                 }
-            };
-            dialogTimer.Start();
-            form.Show();
-        }
-
-        public void Dispose()
-        {
-            if (setup.MainNode != null)
-                setup.MainNode.UnInit(true);
-            dialogTimer.Stop();
-            form.Dispose();
-            server.Stop();
+            });
         }
 
         private void Open(string user, string password)
         {
             setup.Create(form, server.BaseUrl, user, password);
-        }
-
-        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
-        {
-            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
-            while (!condition() && DateTime.Now < until)
-            {
-                Application.DoEvents();
-                System.Threading.Thread.Sleep(20);
-            }
-            return condition();
-        }
-
-        private static T Peek<T>(object target, string name)
-        {
-            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
         }
 
         private bool Started { get { return log.Any(l => l.StartsWith("OnStartMain")); } }

@@ -1,10 +1,8 @@
-using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using BarTradeHost;
 using fenmeVan;
 using fenriVan.BarTrade.NASDAQ;
 using fenriVan.BarTrade.NASDAQ.User_Control;
@@ -21,46 +19,28 @@ namespace CSharp.Tests
     /// credit, an order sent from it, its view box, Reload, the View Order and Portfolio windows, font scaling and
     /// logout. Message boxes are answered Yes.
     /// </summary>
-    public class Part001HorizontalTests : IDisposable
+    public class Part001HorizontalTests : PanelTest
     {
-        private readonly StandInServer server = StandInServer.Start(0);
-        private readonly Form form = new Form { ClientSize = new Size(430, 720) };
-        private readonly BarTradeSetup setup = new BarTradeSetup();
-        private readonly List<string> log = new List<string>();
         private readonly List<string> Dialogs = new List<string>();
-        private readonly Timer dialogTimer = new Timer { Interval = 100 };
 
         public Part001HorizontalTests()
         {
-            server.Feed.Stop();
-            ApplicationInfo.IsAreadyLogin = false;
-            ApplicationInfo.SessionLock = true;
-            ApplicationInfo.IsLogout = false;
-            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
-            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
             ApplicationInfo.AutoGetOrderNoList.Clear();
-            setup.Log += line => log.Add(line);
-            dialogTimer.Tick += (s, e) =>
+            AnswerDialogs(open =>
             {
-                foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal && f.GetType().Name.Contains("MessageBox")).ToList())
+                if (open.GetType().Name.Contains("MessageBox"))
                 {
                     Dialogs.Add(open.Text);
                     open.DialogResult = DialogResult.Yes;
                 }
-            };
-            dialogTimer.Start();
-            form.Show();
+            });
         }
 
-        public void Dispose()
+        public override void Dispose()
         {
             if (setup.Bar != null)
                 setup.Bar.Uninit();
-            if (setup.MainNode != null)
-                setup.MainNode.UnInit(true);
-            dialogTimer.Stop();
-            form.Dispose();
-            server.Stop();
+            base.Dispose();
         }
 
         private ucViewOrder_Horizontal View { get { return Peek<ucViewOrder_Horizontal>(setup.Bar, "ViewOrderBoxHorizontal"); } }
@@ -77,22 +57,6 @@ namespace CSharp.Tests
         {
             setup.Create(form, server.BaseUrl, "demo", "demo123", true);
             Assert.True(WaitFor(() => setup.Bar != null && !View.IsLoadingData && Orders.Rows > 0 && Peek<Label>(setup.Bar, "tbBuyLimit").Text == "200,000"));
-        }
-
-        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
-        {
-            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
-            while (!condition() && DateTime.Now < until)
-            {
-                Application.DoEvents();
-                System.Threading.Thread.Sleep(20);
-            }
-            return condition();
-        }
-
-        private static T Peek<T>(object target, string name)
-        {
-            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
         }
 
         private BrokerState.Order AddOrder(long number)

@@ -1,15 +1,12 @@
 using System;
 using System.Collections.Generic;
-using System.Drawing;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using BarTradeHost;
 using fenmeVan;
 using fenriVan.BarTrade.NASDAQ;
 using fenriVan.Control.NASDAQ.IntzaGrid.CustomGrid;
 using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
-using StandIn.Server;
 using Xunit;
 
 namespace CSharp.Tests
@@ -18,66 +15,29 @@ namespace CSharp.Tests
     /// 001's portfolio window (frmPortfolio with ucPortfolio) after a sign-in through BarTradeHost, opened inside the
     /// host's form the way the horizontal bar's Portfolio button opens it, against a stand-in server of its own.
     /// </summary>
-    public class Part001PortfolioTests : IDisposable
+    public class Part001PortfolioTests : PanelTest
     {
-        private readonly StandInServer server = StandInServer.Start(0);
-        private readonly Form form = new Form { ClientSize = new Size(1000, 720) };
-        private readonly BarTradeSetup setup = new BarTradeSetup();
-        private readonly List<string> log = new List<string>();
-        private readonly Timer dialogTimer = new Timer { Interval = 100 };
         private readonly List<string> dialogs = new List<string>();
         private frmPortfolio portfolio;
         private ucPortfolio box;
 
-        public Part001PortfolioTests()
+        public Part001PortfolioTests() : base(1000)
         {
-            server.Feed.Stop();
-            ApplicationInfo.IsAreadyLogin = false;
-            ApplicationInfo.SessionLock = true;
-            ApplicationInfo.IsLogout = false;
             ApplicationInfo.BrokerId = 0;
-            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
-            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
-            setup.Log += line => log.Add(line);
-            dialogTimer.Tick += (s, e) =>
+            AnswerDialogs(open =>
             {
-                foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal).ToList())
-                {
-                    dialogs.Add(open.GetType().Name);
-                    open.DialogResult = DialogResult.Cancel;
-                }
-            };
-            dialogTimer.Start();
-            form.Show();
+                dialogs.Add(open.GetType().Name);
+                open.DialogResult = DialogResult.Cancel;
+            });
             setup.Create(form, server.BaseUrl, "demo", "demo123");
             Assert.True(WaitFor(() => log.Any(l => l.StartsWith("OnStartMain"))));
         }
 
-        public void Dispose()
+        public override void Dispose()
         {
             if (portfolio != null)
                 portfolio.Close();
-            if (setup.MainNode != null)
-                setup.MainNode.UnInit(true);
-            dialogTimer.Stop();
-            form.Dispose();
-            server.Stop();
-        }
-
-        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
-        {
-            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
-            while (!condition() && DateTime.Now < until)
-            {
-                Application.DoEvents();
-                System.Threading.Thread.Sleep(20);
-            }
-            return condition();
-        }
-
-        private static T Peek<T>(object target, string name)
-        {
-            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(target);
+            base.Dispose();
         }
 
         private SortGrid Report { get { return Peek<SortGrid>(box, "intzaReport"); } }

@@ -1,11 +1,8 @@
 using System;
-using System.Collections.Generic;
 using System.Data;
-using System.Drawing;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using BarTradeHost;
 using fenmeVan;
 using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
 using StandIn.Server;
@@ -19,33 +16,17 @@ namespace CSharp.Tests
     /// its own whose tapes are stopped: PIN, verify, confirm and send, the server's refusals, buy limit and on-hand,
     /// the account switch, the box's choices, the one-click prefill and the host's send call.
     /// </summary>
-    public class Part001SendOrderTests : IDisposable
+    public class Part001SendOrderTests : PanelTest
     {
-        private readonly StandInServer server = StandInServer.Start(0);
-        private readonly Form form = new Form { ClientSize = new Size(430, 720) };
-        private readonly BarTradeSetup setup = new BarTradeSetup();
-        private readonly List<string> log = new List<string>();
-
         public Part001SendOrderTests()
         {
-            server.Feed.Stop();
-            ApplicationInfo.IsAreadyLogin = false;
-            ApplicationInfo.SessionLock = true;
-            ApplicationInfo.IsLogout = false;
-            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
-            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
             ApplicationInfo.UserPincodeWrongCount = 0;
             ApplicationInfo.AutoGetOrderNoList.Clear();
-            setup.Log += line => log.Add(line);
-            form.Show();
         }
 
-        public void Dispose()
+        public override void Dispose()
         {
-            if (setup.MainNode != null)
-                setup.MainNode.UnInit(true);
-            form.Dispose();
-            server.Stop();
+            base.Dispose();
             // The panel joins this static event at Init and never leaves it: the next test's PIN would reach a disposed panel.
             typeof(ApplicationInfo).GetField("OnPincodeChanged", BindingFlags.Static | BindingFlags.NonPublic).SetValue(null, null);
         }
@@ -62,22 +43,6 @@ namespace CSharp.Tests
         {
             setup.Create(form, server.BaseUrl, "demo", "demo123");
             Assert.True(WaitFor(() => log.Any(l => l.StartsWith("OnStartMain")) && Orders.Rows > 0 && Field<Label>("tbBuyLimit").Text.Length > 0));
-        }
-
-        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
-        {
-            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
-            while (!condition() && DateTime.Now < until)
-            {
-                Application.DoEvents();
-                System.Threading.Thread.Sleep(20);
-            }
-            return condition();
-        }
-
-        private static T Peek<T>(object target, string name)
-        {
-            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
         }
 
         private static void Call(object target, string method, params object[] args)

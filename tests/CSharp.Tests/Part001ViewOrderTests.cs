@@ -1,15 +1,11 @@
 using System;
-using System.Collections.Generic;
-using System.Drawing;
 using System.Globalization;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using BarTradeHost;
 using fenmeVan;
 using fenriVan.Control.NASDAQ.IntzaGrid.CustomGrid;
 using fenriVan.Control.NASDAQ.IntzaGrid.SortTableGrid;
-using StandIn.Server;
 using StandIn.Server.Broker;
 using Xunit;
 
@@ -20,32 +16,11 @@ namespace CSharp.Tests
     /// its own whose tapes are stopped (so orders match only when a test calls Orders.Match): the orders of the day,
     /// their live updates, the order poll and the deal-data window frmViewOrderInfo2.
     /// </summary>
-    public class Part001ViewOrderTests : IDisposable
+    public class Part001ViewOrderTests : PanelTest
     {
-        private readonly StandInServer server = StandInServer.Start(0);
-        private readonly Form form = new Form { ClientSize = new Size(430, 720) };
-        private readonly BarTradeSetup setup = new BarTradeSetup();
-        private readonly List<string> log = new List<string>();
-
         public Part001ViewOrderTests()
         {
-            server.Feed.Stop();
-            ApplicationInfo.IsAreadyLogin = false;
-            ApplicationInfo.SessionLock = true;
-            ApplicationInfo.IsLogout = false;
-            ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
-            ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
             ApplicationInfo.AutoGetOrderNoList.Clear();
-            setup.Log += line => log.Add(line);
-            form.Show();
-        }
-
-        public void Dispose()
-        {
-            if (setup.MainNode != null)
-                setup.MainNode.UnInit(true);
-            form.Dispose();
-            server.Stop();
         }
 
         private fenriVan.BarTrade.NASDAQ.User_Control.ucViewOrder_NewDesign View
@@ -60,22 +35,6 @@ namespace CSharp.Tests
         {
             setup.Create(form, server.BaseUrl, "demo", "demo123");
             Assert.True(WaitFor(() => log.Any(l => l.StartsWith("OnStartMain")) && !View.IsLoadingData && Orders.Rows > 0));
-        }
-
-        private static bool WaitFor(Func<bool> condition, int timeoutMs = 15000)
-        {
-            DateTime until = DateTime.Now.AddMilliseconds(timeoutMs);
-            while (!condition() && DateTime.Now < until)
-            {
-                Application.DoEvents();
-                System.Threading.Thread.Sleep(20);
-            }
-            return condition();
-        }
-
-        private static T Peek<T>(object target, string name)
-        {
-            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
         }
 
         private RecordItem Row(long orderNo)
