@@ -10,8 +10,8 @@ namespace BarTradeHost
     /// What the trading platform does with 001's side panel: the visible panel and a hidden main node (the
     /// instance that holds the feed, the heartbeat and the order poll), the stand-in server's URLs and the login
     /// fields for Init, StartMainNode when the panel has signed in, the main node's feed lines, session lock,
-    /// realtime status and logout handed on to the panel, Init again when the locked panel asks to sign in, every event written
-    /// to Log.
+    /// realtime status and logout handed on to the panel, UnInit (as a logout does; a kick does not) and Init again
+    /// when the locked panel asks to sign in, every event written to Log.
     /// </summary>
     public class BarTradeSetup
     {
@@ -96,6 +96,7 @@ namespace BarTradeHost
             Panel.OnLogin += () =>
             {
                 Write("OnLogin");
+                Panel.UnInit(false);
                 Panel.Init(InitArgs(serverUrl, user, password));
             };
 

@@ -13,7 +13,8 @@ namespace CSharp.Tests
     /// <summary>
     /// What 001's panel test classes share: a stand-in server of their own with its tapes stopped, a shown form for
     /// BarTradeSetup with its log kept, ApplicationInfo's sign-in statics reset, and the end through the main node's
-    /// UnInit. Modal dialogs can be answered by a timer (AnswerDialogs).
+    /// UnInit. Modal dialogs are answered by a timer: by default an error box (shown on this thread, also one of an
+    /// earlier test's worker) is closed; AnswerDialogs gives another answer.
     /// </summary>
     public abstract class PanelTest : IDisposable
     {
@@ -21,7 +22,12 @@ namespace CSharp.Tests
         protected readonly Form form;
         protected readonly BarTradeSetup setup = new BarTradeSetup();
         protected readonly List<string> log = new List<string>();
-        private Timer dialogTimer;
+        private readonly Timer dialogTimer = new Timer { Interval = 100 };
+        private Action<Form> answer = open =>
+        {
+            if (open.GetType().Name.Contains("MessageBox"))
+                open.DialogResult = DialogResult.OK;
+        };
 
         protected PanelTest(int formWidth = 430)
         {
@@ -33,27 +39,26 @@ namespace CSharp.Tests
             ApplicationInfo.KEY_ID = "YOUR_DEFAULT_KEY_ID";
             ApplicationInfo.AESKEY = "YOUR_DEFAULT_AES_KEY";
             setup.Log += line => log.Add(line);
-            form.Show();
-        }
-
-        /// <summary>Every 100 ms hands each visible modal form other than the test's form to answer.</summary>
-        protected void AnswerDialogs(Action<Form> answer)
-        {
-            dialogTimer = new Timer { Interval = 100 };
             dialogTimer.Tick += (s, e) =>
             {
                 foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal).ToList())
                     answer(open);
             };
             dialogTimer.Start();
+            form.Show();
+        }
+
+        /// <summary>Hands each visible modal form other than the test's form to answer instead of the default.</summary>
+        protected void AnswerDialogs(Action<Form> answer)
+        {
+            this.answer = answer;
         }
 
         public virtual void Dispose()
         {
             if (setup.MainNode != null)
                 setup.MainNode.UnInit(true);
-            if (dialogTimer != null)
-                dialogTimer.Stop();
+            dialogTimer.Stop();
             form.Dispose();
             server.Stop();
         }

@@ -170,17 +170,29 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void AKickFromTheHeartbeatLocksTheSession()
+        public void AKickFromTheHeartbeatLocksTheSessionUnderItsBoxAndSigningInAgainBringsBackTheFeed()
         {
             Open("demo", "demo123");
             Assert.True(WaitFor(() => Started));
+            Control sendBox = Peek<Control>(setup.Panel, "SendOrderBoxNew");
+            bool lockedUnderTheBox = false;
+            DateTime until = DateTime.Now.AddSeconds(15);
+            // the heartbeat's error box is left open until the panel has locked under it
+            Answer = f => f.Text.Contains("HeartBeat") && !(lockedUnderTheBox |= !sendBox.Visible) && DateTime.Now < until;
             Peek<System.Timers.Timer>(setup.MainNode, "timerHeartBeat").Interval = 300;
             lock (server.Broker.Gate)
                 server.Broker.Kick("demo");
             Assert.True(WaitFor(() => ApplicationInfo.SessionLock));
             Assert.True(WaitFor(() => Peek<Label>(setup.Panel, "lbSessionLock").Text == "Another sign with the same user!."));
             Assert.Contains(log, l => l == "OnSessionLock (main node): True Another sign with the same user!.");
-            Assert.False(Peek<Control>(setup.Panel, "SendOrderBoxNew").Visible);
+            Assert.True(WaitFor(() => Dialogs.Any(d => d.Contains("HeartBeat"))));
+            Assert.True(lockedUnderTheBox);
+
+            Peek<Button>(setup.Panel, "btnResignon").PerformClick();
+            Assert.True(WaitFor(() => log.Count(l => l.StartsWith("OnStartMain")) == 2 && sendBox.Visible));
+            string line = Publish("demo", 7003, "0012345-1", "B");
+            Assert.True(WaitFor(() => log.Contains("OnFeedIn: " + line)));
+            Assert.True(WaitFor(() => Grid(Peek<Control>(setup.Panel, "BcBox")).Rows == 1));
         }
 
         [Fact]

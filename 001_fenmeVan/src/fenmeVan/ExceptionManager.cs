@@ -31,15 +31,35 @@ namespace fenmeVan
     {
         public static KeepErrorMode Mode;
 
+        private static bool _isShowing;
+
+        /// <summary>
+        /// A worker thread's error is shown on the thread of the host's form (ApplicationInfo.Parent), and the worker
+        /// goes on; while one box is open, further errors go to the log.
+        /// </summary>
         public static void Show(ErrorItem item)
         {
-            if (Mode != KeepErrorMode.ShowDialog)
+            Control parent = ApplicationInfo.Parent;
+            if (parent != null && parent.IsHandleCreated && parent.InvokeRequired)
+            {
+                parent.BeginInvoke(new Action<ErrorItem>(Show), item);
+                return;
+            }
+            if (Mode != KeepErrorMode.ShowDialog || _isShowing)
             {
                 Console.Error.WriteLine(item.Time.ToString("yyyy-MM-dd HH:mm:ss") + " " + item.Control + "." + item.Method + ": " + item.Detail);
             }
-            if (Mode != KeepErrorMode.WriteLog)
+            if (Mode != KeepErrorMode.WriteLog && !_isShowing)
             {
-                MessageBox.Show(item.Message, item.Control + " : " + item.Method, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                _isShowing = true;
+                try
+                {
+                    MessageBox.Show(item.Message, item.Control + " : " + item.Method, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                }
+                finally
+                {
+                    _isShowing = false;
+                }
             }
         }
     }
