@@ -196,17 +196,25 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void LogoutAsksThenEndsTheSessionOnTheServer()
+        public void LogoutAsksThenEndsTheSessionOnTheServerAndTheNextSignInTakesBackTheAccount()
         {
             Open("demo", "demo123");
             Assert.True(WaitFor(() => Started));
             var session = server.Broker.SessionOf(ApplicationInfo.KEY_ID);
-            Peek<Button>(Peek<Control>(setup.Panel, "SendOrderBoxNew"), "btnLogout").PerformClick();
+            Control sendBox = Peek<Control>(setup.Panel, "SendOrderBoxNew");
+            Peek<ComboBox>(sendBox, "cbAccount").SelectedItem = "0012345-6";
+            Assert.True(WaitFor(() => log.Contains("OnAccountChanged: 0012345-6 B")));
+            Peek<Button>(sendBox, "btnLogout").PerformClick();
             Assert.True(WaitFor(() => session.Ended == "expire"));
             Assert.Equal("Logout", Dialogs[0]);
             Assert.True(WaitFor(() => Peek<Label>(setup.Panel, "lbSessionLock").Text == "Logout Successful."));
-            Assert.Equal("0012345-1", session.User.Config["CURRENT_ACCOUNT"]);
+            Assert.Equal("0012345-6", session.User.Config["CURRENT_ACCOUNT"]);
             Assert.Single(Dialogs);
+
+            Peek<Button>(setup.Panel, "btnResignon").PerformClick();
+            Assert.True(WaitFor(() => log.Count(l => l.StartsWith("OnStartMain")) == 2));
+            Assert.Equal("0012345-6", ApplicationInfo.AccInfo.CurrentAccount);
+            Assert.True(WaitFor(() => Peek<Label>(Peek<Control>(setup.Panel, "ViewOrderBoxNew"), "lbAccount").Text == "Orders of 0012345-6"));
         }
     }
 }

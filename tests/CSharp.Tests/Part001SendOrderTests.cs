@@ -92,6 +92,7 @@ namespace CSharp.Tests
             Assert.Contains("Buy : ‘ALPHA’", confirm.OrderParam);
             Peek<Button>(confirm, "btnOK").PerformClick();
             Assert.True(WaitFor(() => Field<Label>("lbLoading").Text == "New Order Number 500107" && Row(500107) != null));
+            Assert.Contains("OnPincodeChanged", log);
             Assert.Equal(new object[] { "Buy", "ALPHA", 100L, last, "O" }, new[] { "side", "stock", "volume", "price", "status" }.Select(c => Row(500107).Fields(c).Text));
 
             StandIn.Server.Broker.Orders.Match(server);
@@ -116,11 +117,14 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void AWrongPinIsRefused()
+        public void AWrongPinIsRefusedAndTheThirdLocksThePin()
         {
             SignIn();
             frmOrderFormConfirm box = Send(Field<Button>("btnBuy"), "ALPHA", "100", "26.00", "9999");
             Assert.Equal("Invalid pincode (1/3).", Text(box, "lbMessage"));
+            Send(Field<Button>("btnBuy"), "ALPHA", "100", "26.00", "9999");
+            Send(Field<Button>("btnBuy"), "ALPHA", "100", "26.00", "9999");
+            Assert.StartsWith("*** Pincode Locked. ***", Text(Send(Field<Button>("btnBuy"), "ALPHA", "100", "26.00", "1234"), "lbMessage"));
             Assert.Equal(500106, LastOrderNo);
         }
 
