@@ -82,9 +82,6 @@ Public Class frmSetting
                     RefReturn.Period = Convert.ToInt32(CtrlPeriod.Value)
                 End If
             ElseIf rdoBetween.Checked Then
-                ' Mode is assigned before the empty-text checks, so an early exit still leaves
-                ' RefReturn.Mode as Between.
-                RefReturn.Mode = wcReturnAnalysis.enumMode.Between
                 ' Only emptiness is checked here. The dates passed on come from the StartDate and
                 ' EndDate properties, which change only through their setters and never through
                 ' typing.
@@ -97,6 +94,7 @@ Public Class frmSetting
                     txtEndDate.Focus()
                     Exit Sub
                 End If
+                RefReturn.Mode = wcReturnAnalysis.enumMode.Between
                 RefReturn.StartDate = StartDate
                 RefReturn.EndDate = EndDate
                 ' Period is reset to 0 in every non-period mode.

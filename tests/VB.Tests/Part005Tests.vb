@@ -77,6 +77,33 @@ Public Class Part005Tests
     End Sub
 
     <Fact>
+    Public Sub BetweenWithoutDatesThenCancelKeepsTheMode()
+        Dim setup As Host005 = Nothing
+        Using form As Form = Show(setup)
+            WaitFor(Function() CBool(Peek(setup.Widget, "FlagGetWS")))
+            setup.Widget.frmSetup = New frmSetting()
+            Dim warning As String = Nothing
+            Dim closer As New Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f IsNot setup.Widget.frmSetup)
+                                        If box Is Nothing Then Return
+                                        closer.Stop()
+                                        warning = box.Text
+                                        box.Close()
+                                    End Sub
+            AddHandler setup.Widget.frmSetup.Shown, Sub()
+                                                        CType(Peek(setup.Widget.frmSetup, "rdoBetween"), RadioButton).Checked = True
+                                                        closer.Start()
+                                                        CType(Peek(setup.Widget.frmSetup, "btnOK"), Button).PerformClick()
+                                                        CType(Peek(setup.Widget.frmSetup, "btnCancel"), Button).PerformClick()
+                                                    End Sub
+            CType(Peek(setup.Widget, "btnSetting"), Button).PerformClick()
+            Assert.Equal("Alert Warning", warning)
+            Assert.Equal(wcReturnAnalysis.enumMode.Intraday, setup.Widget.Mode)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LiveTradesMoveTheGainersAndDropOnesThatTurnDown()
         Dim setup As Host005 = Nothing
         Using form As Form = Show(setup)
