@@ -29,6 +29,10 @@ Public Class Host012
             .FloorColor = Color.HotPink
             .FlashColor = Color.Gray
             .Flash = True
+            ' Mono's tool strip gives a ToolStripTextBox its TextBox's size, not the designer's (the boxes came 1 px wide).
+            For Each box As ToolStripTextBox In .MyTextBoxs
+                box.TextBox.MinimumSize = New Size(79, 0)
+            Next
         End With
         Return Widget
     End Function

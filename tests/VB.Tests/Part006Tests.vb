@@ -91,6 +91,7 @@ Public Class Part006Tests
             Dim w As ucNVDRCostAvgAnalysis = setup.Widget
             Dim dates As String = ""
             AddHandler w.ItemChange, Sub(first, last) dates = first & "|" & last
+            Assert.True(w.TextBoxDay.Width >= 40)
             w.TextBoxDay.Text = "5"
             Invoke(w, "ToolStripBtnGo_Click", Nothing, EventArgs.Empty)
             Assert.True(WaitFor(Function() dates <> ""))
@@ -98,6 +99,7 @@ Public Class Part006Tests
 
             dates = ""
             w.ComboBoxModeType.SelectedIndex = 0
+            Assert.True(w.TextBoxDateStart.Width >= 80 AndAlso w.TextBoxDateEnd.Width >= 80)
             w.StartDate = Market.TradingDate(10).ToString("yyyy/MM/dd")
             w.EndDate = Market.TradingDate(3).ToString("yyyy/MM/dd")
             Invoke(w, "ToolStripBtnGo_Click", Nothing, EventArgs.Empty)

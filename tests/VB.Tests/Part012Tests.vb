@@ -80,7 +80,7 @@ Public Class Part012Tests
             Dim remark As String = Nothing
             AddHandler setup.Widget.SetDescription, Sub(text) remark = text
             Combo(setup, "cmbModeType").SelectedIndex = 1
-            Assert.True(CType(Peek(setup.Widget, "txtStartDate"), ToolStripTextBox).Visible)
+            Assert.True(setup.Widget.MyTextBoxs.All(Function(box) box.Visible AndAlso box.Width >= 79))
             Assert.False(Combo(setup, "cmbRankingPeriod").Visible)
             setup.Widget.StartDate = DateTime.Today.AddDays(-40).ToString("yyyy/MM/dd")
             setup.Widget.EndDate = DateTime.Today.AddDays(-10).ToString("yyyy/MM/dd")
