@@ -608,7 +608,7 @@ Public Class clsSymbol
                     Dim strSps() As String = Split(strAfter, ".", , CompareMethod.Text)
                     ' Only the whole part is regrouped, so "1234" becomes "1,234". The fractional
                     ' digits are kept as text.
-                    Dim first As String = CDec(strSps(0)).ToString("#,##0")
+                    Dim first As String = If(strSps(0).StartsWith("-"), "-", "") & Math.Abs(CDec(strSps(0))).ToString("#,##0")
                     Dim second As String = strSps(1)
                     Dim fullString As String = first & "." & RemoveZero(second)
                     strTemp = fullString

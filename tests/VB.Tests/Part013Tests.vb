@@ -140,6 +140,17 @@ Public Class Part013Tests
     End Sub
 
     <Fact>
+    Public Sub AnEpsBetweenMinusOneAndZeroKeepsItsSign()
+        Dim setup As Host013 = Nothing
+        Using form As Form = Show(setup)
+            WaitLoaded(setup, "ALPHA")
+            Enter(setup, "IOTA")
+            WaitLoaded(setup, "IOTA")
+            Assert.Equal(CDec(Reply("IOTA")(19)), CDec(Cell(setup, 19)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnEmptyEntryClearsThePanel()
         Dim setup As Host013 = Nothing
         Using form As Form = Show(setup)
