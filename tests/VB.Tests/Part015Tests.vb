@@ -75,6 +75,29 @@ Public Class Part015Tests
     End Sub
 
     <Fact>
+    Public Sub DaysPickedInTheCalendarsAreSentByGo()
+        Dim setup As Host015 = Nothing
+        Using form As Form = Show(setup)
+            Assert.True(WaitFor(Function() Ready(setup)))
+            CType(Peek(setup.Widget, "tscmbMode"), ToolStripComboBox).SelectedItem = "Between"
+            ' A day picked in the drop-down calendar: the picker takes it, then the closing calendar hands back the focus.
+            For Each pick In {New With {.Name = "dtpStartDate", .Offset = -7}, New With {.Name = "dtpEndDate", .Offset = -3}}
+                CType(Peek(setup.Widget, "PictureBox1"), PictureBox).Focus()
+                Dim picker As DateTimePicker = CType(Peek(setup.Widget, pick.Name), DateTimePicker)
+                picker.Value = Date.Today.AddDays(pick.Offset)
+                picker.Focus()
+                Application.DoEvents()
+            Next
+            Dim before As List(Of String) = Rows(Panel(setup).GraphItems)
+            CType(Peek(setup.Widget, "tsbtnGo"), ToolStripButton).PerformClick()
+            Dim limits As String() = Nothing
+            Dim reply As List(Of String) = Expected("081", "ALPHA|0|1|" & Day(-7) & "|" & Day(-3) & "|90", limits)
+            Assert.True(WaitFor(Function() Ready(setup) AndAlso Not Rows(Panel(setup).GraphItems).SequenceEqual(before)))
+            Assert.Equal(reply, Rows(Panel(setup).GraphItems))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LiveTradesAddVolumeAtTheirPriceBySide()
         Dim setup As Host015 = Nothing
         Using form As Form = Show(setup)
