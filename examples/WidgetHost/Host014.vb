@@ -128,19 +128,56 @@ Public Class Host014
     End Sub
 End Class
 
-''' <summary>014 prjNews in trade-line order log mode: the order log from the broker service ("066").</summary>
+''' <summary>
+''' 014 prjNews in trade-line order log mode: the order log from the broker service ("066"), and the trade-line
+''' orders the platform hands over, one a console line "SYMBOL SIDE VOLUME PRICE [STATUS]" (status O sent, M matched,
+''' C cancelled; e.g. "ALPHA B 100 36.50"): one order is added on top (AddTradeLineOrder), several joined by "|"
+''' become the whole log (InitializeTradeLineOrder).
+''' </summary>
 Public Class Host014T
     Inherits Host014
+
+    Private nextOrder As Integer = 9000
 
     Public Overrides Function Create(ByVal ctx As HostContext) As Control
         MyBase.Create(ctx)
         Widget.IsSupportTradLineOrderLog = True
         Widget.IsSupportTradeLineOrder = True
+        Widget.SupportPRPremiumNews = False
+        For Each status As String In {"O sent", "M matched", "C cancelled"}
+            Widget.dictTradeLineStatus(status(0)) = New GetTradeLineStatusItem With {.status_code = status(0), .cmd = "{$SIDE} {$SYMBOL} " & status.Substring(2) & " at {$TIMESTAMP}"}
+        Next
         Return Widget
     End Function
 
     Public Overrides Sub Load()
         MyBase.Load()
+        ' Mono's TabControl shows no page after LoadControl removes the selected news page (.NET shows the one left).
+        Widget.Controls.OfType(Of TabControl)().First().SelectedTab.Show()
         Widget.InitialBCS()
+        Dim reader As New Threading.Thread(Sub()
+                                               Dim line As String = Console.ReadLine()
+                                               Do While line IsNot Nothing
+                                                   Try
+                                                       If line.Trim() <> "" Then Order(line)
+                                                   Catch ex As Exception
+                                                       Console.WriteLine("order: " & ex.Message)
+                                                   End Try
+                                                   line = Console.ReadLine()
+                                               Loop
+                                           End Sub) With {.IsBackground = True}
+        reader.Start()
+    End Sub
+
+    ''' <summary>Hands the log the trade-line orders of one console line.</summary>
+    Public Sub Order(ByVal line As String)
+        Dim items As New List(Of NewsBarTradeLineItem)
+        For Each text As String In line.Split("|"c)
+            Dim f As String() = text.Trim().ToUpper().Split(" "c)
+            nextOrder += 1
+            items.Add(Widget.InitializeTradeLineOrderTitle(New NewsBarTradeLineItem With {.id = "TL" & nextOrder, .symbol = f(0), .side = f(1),
+                .vol = CInt(f(2)), .price = Val(f(3)), .status = If(f.Length > 4, f(4), "O"), .account_id = Widget.oListAccountId(0), .user_id = UserId}))
+        Next
+        If items.Count = 1 Then Widget.AddTradeLineOrder(items(0)) Else Widget.InitializeTradeLineOrder(items)
     End Sub
 End Class

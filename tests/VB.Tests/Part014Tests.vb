@@ -273,14 +273,16 @@ Public Class Part014Tests
         Dim w = Widget(Of Host014T)()
         Dim lv = Ctl(Of ListView)(w, "lvTradeLineOrderLog")
         Assert.True(TestHost.WaitFor(Function() lv.Items.Count = 3))
+        Assert.True(lv.Visible)
         Assert.Equal("BUY BETA 500 @ 142.50 (O)", lv.Items(0).SubItems(1).Text)
-        Assert.DoesNotContain(Ctl(Of TabPage)(w, "tpBCSNews"), Ctl(Of TabControl)(w, "TabControl1").TabPages.Cast(Of TabPage)())
-        w.dictTradeLineStatus("M") = New GetTradeLineStatusItem With {.status_code = "M", .cmd = "{$SIDE} {$SYMBOL} matched at {$TIMESTAMP}"}
-        Dim order As New NewsBarTradeLineItem With {.id = "TL9", .side = "S", .symbol = "DELTA", .status = "M", .timestamp = "2025-01-02 10:15:00"}
-        w.AddTradeLineOrder(order)
-        Assert.Equal("SELL DELTA matched at 02/01/2025 10:15:00", lv.Items(0).SubItems(1).Text)
-        order.status = "X"
-        Assert.Equal("NOT FOUND MASTER DATA TRADE LINE ORDER STATUS !", w.InitializeTradeLineOrderTitle(order).title)
+        Assert.Equal({"Trade Line Order Log"}, Ctl(Of TabControl)(w, "TabControl1").TabPages.Cast(Of TabPage)().Select(Function(p) p.Text))
+        Dim host = CType(oSetup, Host014T)
+        host.Order("delta s 200 198 m")
+        Assert.Matches("^SELL DELTA matched at \d\d/\d\d/\d{4} ", lv.Items(0).SubItems(1).Text)
+        Assert.Equal(4, lv.Items.Count)
+        host.Order("ALPHA B 100 36.50|BETA S 300 141 X")
+        Assert.True(TestHost.WaitFor(Function() lv.Items.Count = 2))
+        Assert.Contains("NOT FOUND MASTER DATA TRADE LINE ORDER STATUS !", lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
         oForm.Close()
     End Sub
 
