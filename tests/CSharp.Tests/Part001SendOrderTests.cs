@@ -1,5 +1,4 @@
 using System;
-using System.Data;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -198,15 +197,12 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void TheHostsReciveSendNewOrderSendsAnOrder()
+        public void TheHostsSendLineSendsAnOrderThroughReciveSendNewOrder()
         {
             SignIn();
-            DataRow result = setup.Panel.ReciveSendNewOrder("B|ALPHA|25.50|200|1234|0|0012345-1").Tables["results"].Rows[0];
-            Assert.Equal(new object[] { 0, "500107" }, new[] { result["code"], result["ordernumber"] });
+            Assert.Equal("code=0, message=OK, ordernumber=500107", setup.Command("send B|ALPHA|25.50|200|1234|0|0012345-1"));
             Assert.Equal(new[] { "0012345-1", "B", "25.50" }, new[] { server.Broker.Orders.Last().Account, server.Broker.Orders.Last().Side, server.Broker.Orders.Last().Price });
-
-            result = setup.Panel.ReciveSendNewOrder("B|ALPHA|25.50|200|0000|0|0012345-1").Tables["results"].Rows[0];
-            Assert.Equal(-2, result["code"]);
+            Assert.StartsWith("code=-2, message=Invalid pincode", setup.Command("send B|ALPHA|25.50|200|0000|0|0012345-1"));
         }
 
         [Fact]

@@ -104,10 +104,10 @@ namespace fenmeVan {
       tbBuyLimit.ForeColor = System.Drawing.Color.Yellow;
       tbBuyLimit.Location = new System.Drawing.Point(125, 19);
       tbBuyLimit.Name = "tbBuyLimit";
-      tbBuyLimit.Size = new System.Drawing.Size(60, 16);
+      tbBuyLimit.Size = new System.Drawing.Size(110, 16);
       tbBuyLimit.Text = "0";
       tbBuyLimit.TextAlign = System.Drawing.ContentAlignment.MiddleLeft;
-      tbBuyLimit.MinimumSize = new System.Drawing.Size(60, 0);
+      tbBuyLimit.MinimumSize = new System.Drawing.Size(110, 0);
       // 
       // lbOnHand
       // 
@@ -129,10 +129,10 @@ namespace fenmeVan {
       tbOnHand.ForeColor = System.Drawing.Color.Yellow;
       tbOnHand.Location = new System.Drawing.Point(240, 19);
       tbOnHand.Name = "tbOnHand";
-      tbOnHand.Size = new System.Drawing.Size(60, 16);
+      tbOnHand.Size = new System.Drawing.Size(110, 16);
       tbOnHand.Text = "0";
       tbOnHand.TextAlign = System.Drawing.ContentAlignment.MiddleLeft;
-      tbOnHand.MinimumSize = new System.Drawing.Size(60, 0);
+      tbOnHand.MinimumSize = new System.Drawing.Size(110, 0);
       // 
       // lbRealtime
       // 
@@ -564,6 +564,7 @@ namespace fenmeVan {
       Controls.Add(btnSend);
       Controls.Add(btnClear);
       Controls.Add(lbLoading);
+      AutoScaleMode = System.Windows.Forms.AutoScaleMode.None;
       Name = "ucSendOrder_NewDesign";
       Size = new System.Drawing.Size(430, 296);
       Resize += ucSendOrder_NewDesign_Resize;

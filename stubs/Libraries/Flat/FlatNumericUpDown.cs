@@ -36,6 +36,22 @@ namespace FlatNumericUpDownExample
             FlatDraw.Button(e.Graphics, new Rectangle(0, half, buttons.Width, buttons.Height - half), back, ArrowColor, true);
         }
 
+        /// <summary>
+        /// Mono takes typed text as the value inside the focus change that leaves the box, and there a Focus() call of a
+        /// ValueChanged handler takes the focus back (Enter in the price box kept the focus from the PIN box). Windows
+        /// ignores that call, the box still holding the focus, and the focus goes on: so it does here, to the control
+        /// that the box's container was handing the focus to.
+        /// </summary>
+        protected override void OnLostFocus(System.EventArgs e)
+        {
+            Control target = Parent == null ? null : ((ContainerControl)Parent.GetContainerControl()).ActiveControl;
+            base.OnLostFocus(e);
+            if (target != null && target != this && ContainsFocus)
+            {
+                BeginInvoke(new System.Action(() => target.Focus()));
+            }
+        }
+
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
