@@ -52,6 +52,10 @@ Public Class Part013Tests
             Assert.Equal("BETA", setup.Widget.SymbolList)
             Assert.Equal("XD     BETA", Cell(setup, 1))
             Assert.Equal(CDbl(Reply("BETA")(1)), CDbl(Cell(setup, 2)))
+            ' an EPS between -1 and 0 keeps its sign
+            Enter(setup, "IOTA")
+            WaitLoaded(setup, "IOTA")
+            Assert.Equal(CDec(Reply("IOTA")(19)), CDec(Cell(setup, 19)))
         End Using
     End Sub
 
@@ -136,17 +140,6 @@ Public Class Part013Tests
             Assert.Equal(before, Cell(setup, row))
             setup.DataIn(applied)
             Assert.Equal(expected, Cell(setup, row))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub AnEpsBetweenMinusOneAndZeroKeepsItsSign()
-        Dim setup As Host013 = Nothing
-        Using form As Form = Show(setup)
-            WaitLoaded(setup, "ALPHA")
-            Enter(setup, "IOTA")
-            WaitLoaded(setup, "IOTA")
-            Assert.Equal(CDec(Reply("IOTA")(19)), CDec(Cell(setup, 19)))
         End Using
     End Sub
 
