@@ -71,7 +71,7 @@ namespace CSharp.Tests
             ucSendOrder_NewDesign orderBox = Peek<ucSendOrder_NewDesign>(setup.Panel, "SendOrderBoxNew");
             Assert.Equal(new[] { "0012345-1", "0012345-6" }, Peek<ComboBox>(orderBox, "cbAccount").Items.Cast<string>());
             Assert.Contains("ALPHA", Peek<TextBox>(orderBox, "cbStock").AutoCompleteCustomSource.Cast<string>());
-            Assert.True(WaitFor(() => Peek<Label>(orderBox, "tbBuyLimit").Text == "200,000"));
+            Assert.True(WaitFor(() => Peek<Label>(orderBox, "tbBuyLimit").Text == "193,919"));
             Assert.Equal("Orders of 0012345-1", Peek<Label>(Peek<Control>(setup.Panel, "ViewOrderBoxNew"), "lbAccount").Text);
             Assert.True(WaitFor(() => Peek<Label>(orderBox, "lbRealtime").BackColor != Color.Red));
             Assert.Empty(Dialogs);

@@ -56,7 +56,7 @@ namespace CSharp.Tests
         private void SignIn()
         {
             setup.Create(form, server.BaseUrl, "demo", "demo123", true);
-            Assert.True(WaitFor(() => setup.Bar != null && !View.IsLoadingData && Orders.Rows > 0 && Peek<Label>(setup.Bar, "tbBuyLimit").Text == "200,000"));
+            Assert.True(WaitFor(() => setup.Bar != null && !View.IsLoadingData && Orders.Rows > 0 && Peek<Label>(setup.Bar, "tbBuyLimit").Text == "193,919"));
         }
 
         private BrokerState.Order AddOrder(long number)
@@ -77,7 +77,7 @@ namespace CSharp.Tests
             Assert.Equal(new object[] { "500106", "500105", "500102", "500101" }, OrderNumbers(Orders));
 
             setup.Bar.SetCurrentSymbol("ALPHA");
-            Assert.True(WaitFor(() => Peek<Label>(setup.Bar, "tbOnHand").Text == "1,000"));
+            Assert.True(WaitFor(() => Peek<Label>(setup.Bar, "tbOnHand").Text == "400"));
         }
 
         [Fact]
@@ -106,7 +106,7 @@ namespace CSharp.Tests
         {
             SignIn();
             Peek<ComboBox>(setup.Bar, "cbAccount").SelectedItem = "0012345-6";
-            Assert.True(WaitFor(() => Peek<Label>(setup.Bar, "tbBuyLimit").Text == "1,000,000"));
+            Assert.True(WaitFor(() => Peek<Label>(setup.Bar, "tbBuyLimit").Text == "680,980"));
             Assert.True(WaitFor(() => OrderNumbers(Orders).SequenceEqual(new object[] { "500103" })));
             Assert.Contains("OnAccountChanged (bar): 0012345-6 B", log);
         }

@@ -37,6 +37,8 @@ namespace CSharp.Tests
         {
             if (portfolio != null)
                 portfolio.Close();
+            // An order sent by a test is no longer polled.
+            ApplicationInfo.AutoGetOrderNoList.Clear();
             base.Dispose();
         }
 
@@ -88,6 +90,9 @@ namespace CSharp.Tests
             Assert.Same(ApplicationInfo.Parent, portfolio.Parent);
             Assert.Equal(new[] { "ALPHA", "BETA" }, Column("stock"));
             Assert.Equal("200", Cell(1, "onhand"));
+            // The header's buy limit is the order box's (which shows it without decimals).
+            string buyLimit = Num(Peek<IntzaCustomGrid>(box, "intzaInfoHeader").Item("tbBuyLimit").Text).ToString("#,##0");
+            Assert.True(WaitFor(() => Peek<Label>(Peek<ucSendOrder_NewDesign>(setup.Panel, "SendOrderBoxNew"), "tbBuyLimit").Text == buyLimit));
             RecordItem total = Peek<SortGrid>(box, "intzaSumReport").Records(0);
             Assert.Equal(Column("cost").Sum(Num), Num(total.Fields("cost").Text));
             Assert.Equal(Column("curr_value").Sum(Num), Num(total.Fields("curr_value").Text));
@@ -95,18 +100,21 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void RealizedPlShowsTheSoldStocksProfit()
+        public void RealizedPlShowsTheSoldStocksProfitAndASentSellIsCountedOnce()
         {
+            // 100 more BETA sent to sell (not matched): 200 still on hand, 100 left to sell, the start of the day stays 500.
+            Assert.Equal(0, setup.Panel.ReciveSendNewOrder("S|BETA|112.00|100|1234|0|0012345-1").Tables["results"].Rows[0]["code"]);
             Open();
+            Assert.Equal(new[] { "200", "100" }, new[] { Cell(1, "onhand"), Cell(1, "sellable") });
             Page("Realized P/L");
             Assert.Equal(new[] { "BETA" }, Column("stock"));
-            Assert.Equal("300", Cell(0, "today_sc"));
+            Assert.Equal(new[] { "500", "300" }, new[] { Cell(0, "start"), Cell(0, "today_sc") });
             // 300 sold at 61.50 against an average of 61.25, less commission, fees and VAT.
             Assert.Equal(18450m - 300 * 61.25m - Math.Round(18450m * 0.00156m * 1.07m, 2), Num(Cell(0, "realize")), 0);
         }
 
         [Fact]
-        public void ConfirmationsByStockHaveSubtotalsAndTheCommissionBreakdown()
+        public void ConfirmationsByStockHaveSubtotalsAndTheCommissionBreakdownAndTheSummaryOpenedNextJoinsTheDeals()
         {
             Open();
             Page("Confirm by Stock");
@@ -116,28 +124,31 @@ namespace CSharp.Tests
                 Assert.Contains(fee, stocks);
             int all = stocks.IndexOf("COMMISSION & VAT");
             Assert.Equal(Num(Cell(stocks.IndexOf("BETA"), "commvat")), Num(Report.Records(all).Fields("price").Text));
-        }
 
-        [Fact]
-        public void ConfirmationSummaryJoinsTheDeals()
-        {
-            Open();
             Page("Confirm Summary");
             Assert.Contains("BETA", Column("stock"));
             Assert.Contains("COMMISSION & VAT", Column("stock"));
         }
 
         [Fact]
-        public void CreditBalanceAccountShowsItsHeaderAndBalance()
+        public void AfterASwitchToACreditBalanceAccountItsHeaderAndWholeBalanceShow()
         {
-            Open("0012345-6", "B");
+            Open();
+            // The account switch as the horizontal bar makes it with the window open.
+            ApplicationInfo.AccInfo.CurrentAccount = "0012345-6";
+            ApplicationInfo.AccInfo.CurrentAccountType = "B";
+            portfolio.Init();
             IntzaCustomGrid header = Peek<IntzaCustomGrid>(box, "intzaInfoHeader");
-            Assert.StartsWith("0012345-6 Demo Trader", header.Item("tbCustName").Text);
+            Assert.True(WaitFor(() => header.Item("tbCustName").Text.StartsWith("0012345-6 Demo Trader") && !box.IsLoadingData));
             Assert.Equal("Excess Equity", header.Item("lbBuyLimit").Text);
-            Assert.Contains("Credit Balance", Peek<ToolStripComboBox>(box, "tsCbSubSelect").Items.Cast<string>());
+            Peek<ToolStripComboBox>(box, "tsCbSubSelect").SelectedItem = "Credit Balance";
+            Assert.True(WaitFor(() => !Peek<System.ComponentModel.BackgroundWorker>(box, "bgwLoadReport").IsBusy && !box.IsLoadingData));
             IntzaCustomGrid cb = Peek<IntzaCustomGrid>(box, "intzaCB");
             Assert.Equal("300,000.00", cb.Item("tbCashBalancePrevious").Text);
             Assert.Equal("1,000,000.00", cb.Item("tbLoanLimit").Text);
+            Assert.Equal(cb.Item("tbExcessEquityCurrent").Text, header.Item("tbBuyLimit").Text);
+            ItemGrid force = cb.Item("tbForceCurrent");
+            Assert.True(cb.Visible && (force.Y + force.Height) * cb.RowHeight <= cb.Height);
         }
 
         [Fact]

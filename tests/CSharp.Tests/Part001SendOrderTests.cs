@@ -129,15 +129,16 @@ namespace CSharp.Tests
         {
             SignIn();
             Stock("BETA");
-            Assert.True(WaitFor(() => Field<Label>("tbOnHand").Text == "500"));
-            Assert.Equal("200,000", Field<Label>("tbBuyLimit").Text);
+            // 500 at the start of the day, 300 sold; the cash and that sale less the open buy of 1,000 ALPHA at 24.50.
+            Assert.True(WaitFor(() => Field<Label>("tbOnHand").Text == "200"));
+            Assert.Equal("193,919", Field<Label>("tbBuyLimit").Text);
             Stock("GAMMA");
             Assert.True(WaitFor(() => Field<Label>("tbOnHand").Text == "0"));
 
             Field<ComboBox>("cbAccount").SelectedItem = "0012345-6";
             Assert.True(WaitFor(() => log.Contains("OnAccountChanged: 0012345-6 B") && Field<Label>("tbOnHand").Text == "3,000"));
             Assert.Equal("PP", Field<Label>("lbBuyLimit").Text);
-            Assert.Equal("1,000,000", Field<Label>("tbBuyLimit").Text);
+            Assert.Equal("680,980", Field<Label>("tbBuyLimit").Text);
         }
 
         [Fact]
@@ -184,13 +185,13 @@ namespace CSharp.Tests
         {
             SignIn();
             Field<TextBox>("tbPincode").Text = "1234";
-            setup.Panel.SetSmartOneClick("s", "beta", "112.50", 300);
+            setup.Panel.SetSmartOneClick("s", "beta", "112.50", 200);
             Assert.Equal("S", Field<string>("_showSide"));
             Assert.Equal("BETA", Field<TextBox>("cbStock").Text);
             Assert.Equal("112.50", Field<NumericUpDown>("nudPrice").Text);
-            Assert.Equal("300", Field<NumericUpDown>("nudVolume").Text);
+            Assert.Equal("200", Field<NumericUpDown>("nudVolume").Text);
             Assert.True(WaitFor(() => Confirm != null && Confirm.OpenFormStyle == frmOrderFormConfirm.OpenStyle.ConfirmSendNew));
-            Assert.Contains("Sell : ‘BETA’\nVolume : 300", Confirm.OrderParam);
+            Assert.Contains("Sell : ‘BETA’\nVolume : 200", Confirm.OrderParam);
         }
 
         [Fact]

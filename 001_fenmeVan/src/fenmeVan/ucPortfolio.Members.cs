@@ -84,7 +84,7 @@ namespace fenmeVan
         }
 
         /// <summary>Fills the control: tool strip and header on top, the total row at the bottom on the projected
-        /// P/L page, the credit-balance grid on its page, the report in between.</summary>
+        /// P/L page, the credit-balance grid (as tall as its rows) on its page, the report in between.</summary>
         public void SetResize(bool isNewPage)
         {
             try
@@ -96,8 +96,8 @@ namespace fenmeVan
                 int top = intzaInfoHeader.Bottom + 2, bottom = panelSET.Height - 4;
                 if (_subReportType == SUB_P1_CREDIT_BALANCE_PAGE)
                 {
-                    Control cb = ApplicationInfo.IsSupportFreewill ? (Control)intzaCB_Freewill : intzaCB;
-                    cb.SetBounds(left, top, width, cb.Height);
+                    IntzaCustomGrid cb = ApplicationInfo.IsSupportFreewill ? intzaCB_Freewill : intzaCB;
+                    cb.SetBounds(left, top, width, cb.MyBottom - cb.Top);
                     top = cb.Bottom + 2;
                 }
                 if (_subReportType == SUB_P1_PROJECTED_PL_PAGE)

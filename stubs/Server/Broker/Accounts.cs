@@ -30,9 +30,9 @@ namespace StandIn.Server.Broker
         }
 
         /// <summary>
-        /// Args: account, symbol. CUSTOMER_CREDIT: the buy limit (the credit line of a credit-balance account "B", the
-        /// cash of the others); STOCK_POSITION: the account's holding of the symbol (local shares, trustee 0). The freewill
-        /// method takes account, account type, symbol.
+        /// Args: account, symbol. CUSTOMER_CREDIT: the buy limit (Reports.BuyLimit: the purchasing power of a
+        /// credit-balance account "B", the cash of the others); STOCK_POSITION: the shares of the symbol the account can
+        /// sell (Reports.Sellable; local shares, trustee 0). The freewill method takes account, account type, symbol.
         /// </summary>
         [BrokerMethod("viewcustomercreditonsendbox"), BrokerMethod("viewcustomercreditonsendboxfreewill")]
         private static string CreditOnSendBox(BrokerRequest r)
@@ -43,11 +43,11 @@ namespace StandIn.Server.Broker
                 return string.Empty;
             }
             DataTable credit = BrokerRequest.Table("CUSTOMER_CREDIT", "credit_type", "buy_credit_limit");
-            credit.Rows.Add("0", (account.Type == "B" ? account.CreditLimit : account.Cash).ToString(Market.Invariant));
+            credit.Rows.Add("0", Reports.BuyLimit(r, account).ToString(Market.Invariant));
             DataTable position = BrokerRequest.Table("STOCK_POSITION", "stock", "trustee_id", "position_type", "onhand");
             foreach (BrokerState.Position p in r.State.Positions.Where(p => p.Account == account.Number && p.Symbol == r.Arg(r.Method.EndsWith("freewill") ? 2 : 1)))
             {
-                position.Rows.Add(p.Symbol, "0", string.Empty, p.Volume.ToString());
+                position.Rows.Add(p.Symbol, "0", string.Empty, Reports.Sellable(r, account.Number, p.Symbol).ToString());
             }
             return BrokerRequest.DataSetXml(credit, position);
         }

@@ -77,6 +77,47 @@ namespace StandIn.Server.Broker
 
         private static string N(decimal value) { return value.ToString(Market.Invariant); }
 
+        /// <summary>The account's cash after today's deals: the buys paid and the sells received, with their commission, fees and VAT.</summary>
+        private static decimal Cash(BrokerState.Account account, List<Fill> fills)
+        {
+            return account.Cash - fills.Sum(f => f.Side == "B" || f.Side == "C" ? f.Amount + f.CommVat : -(f.Amount - f.CommVat));
+        }
+
+        /// <summary>The market value of the account's holdings (the start of the day and today's deals) at the live prices.</summary>
+        internal static decimal MarketValue(BrokerRequest r, string account)
+        {
+            return Holdings(r, account, Fills(r, account)).Sum(h => h.OnHand * Last(r, h.Symbol));
+        }
+
+        /// <summary>
+        /// What the account can still buy for, one figure for the order box (buy limit, PP), the order check and the reports:
+        /// its cash after today's deals, or for a credit-balance account ("B") its purchasing power (excess equity at the
+        /// margin rate), less the open rest of its buy orders at their limit price.
+        /// </summary>
+        internal static decimal BuyLimit(BrokerRequest r, BrokerState.Account account)
+        {
+            decimal cash = Cash(account, Fills(r, account.Number));
+            decimal open = r.State.Orders.Where(o => o.Account == account.Number && (o.Side == "B" || o.Side == "C") && (o.Status == "O" || o.Status == "PM"))
+                .Sum(o => (o.Volume - o.MatchedVolume) * SendOrder.LimitPrice(r.Server.Market.Find(o.Symbol), o.Side, o.Price));
+            if (account.Type != "B")
+            {
+                return cash - open;
+            }
+            decimal lmv = MarketValue(r, account.Number), ee = cash + lmv - lmv * MarginRate / 100;
+            return Math.Round(Math.Max(0, ee * 100 / MarginRate - open), 2);
+        }
+
+        /// <summary>
+        /// The shares of a symbol that the account can still sell, one figure for the order box (on hand), the order check
+        /// and the projected page (sellable): its holding at the start of the day less its sell orders of today, what they
+        /// matched and the open rest.
+        /// </summary>
+        internal static long Sellable(BrokerRequest r, string account, string symbol)
+        {
+            return r.State.Positions.Where(p => p.Account == account && p.Symbol == symbol).Sum(p => p.Volume)
+                - r.State.Orders.Where(o => o.Account == account && o.Symbol == symbol && o.Side == "S").Sum(o => o.Status == "O" || o.Status == "PM" ? o.Volume : o.MatchedVolume);
+        }
+
         /// <summary>Rows from start (1 = first), at most top of them.</summary>
         private static IEnumerable<T> Page<T>(BrokerRequest r, IEnumerable<T> rows, int startArg)
         {
@@ -88,7 +129,7 @@ namespace StandIn.Server.Broker
         /// <summary>
         /// Args: account. ITDS_Get_Cust_Info (name, type, trader, limits, equity of the portfolio at the live price);
         /// a credit-balance account ("B") also gets ITDS_Get_Cust_CrdtBal: yesterday's and today's cash balance, long
-        /// market value, equity, margin requirement (50 %), excess equity and purchasing power.
+        /// market value, equity, margin requirement (50 %), excess equity and purchasing power (the buy limit).
         /// </summary>
         [BrokerMethod("viewcustomersinfo")]
         private static string CustomerInfo(BrokerRequest r)
@@ -102,8 +143,8 @@ namespace StandIn.Server.Broker
             List<Holding> holdings = Holdings(r, account.Number, fills);
             decimal lmv = holdings.Sum(h => h.OnHand * Last(r, h.Symbol));
             decimal prevLmv = holdings.Sum(h => h.Start * PreviousClose(r, h.Symbol));
-            decimal cash = account.Cash - fills.Sum(f => f.Side == "B" || f.Side == "C" ? f.Amount + f.CommVat : -(f.Amount - f.CommVat));
-            decimal buyLimit = account.Type == "B" ? account.CreditLimit : cash;
+            decimal cash = Cash(account, fills);
+            decimal buyLimit = BuyLimit(r, account);
 
             DataTable info = BrokerRequest.Table("ITDS_Get_Cust_Info", "sServiceTypeFlag", "sAccType", "AccSubType", "sName", "sTraderName",
                 "sTradUserNo", "sPC", "sCrdtType", "sNotOverShort", "PortEquity", "nmrBuyLmt", "nmrHighLmt", "sCustFlag", "nmrOrigBuy", "sTSFCFlag");
@@ -121,7 +162,7 @@ namespace StandIn.Server.Broker
             decimal loan = Math.Max(0, -cash), prevLoan = Math.Max(0, -account.Cash);
             bal.Rows.Add(N(account.CreditLimit), N(MarginRate), N(prevEe), N(prevEquity), N(prevMr), N(account.Cash), N(prevLmv), "0", N(prevLoan),
                 "0", N(Math.Max(0, -prevEe)), "0", N(ee), N(equity), N(cash), N(loan), N(lmv > 0 ? Math.Round(equity / lmv * 100, 2) : 0),
-                N(ee), N(mr), N(lmv), "0", "0", N(Math.Max(0, -ee)), "0", N(Math.Max(0, ee * 100 / MarginRate)));
+                N(ee), N(mr), N(lmv), "0", "0", N(Math.Max(0, -ee)), "0", N(buyLimit));
             return BrokerRequest.DataSetXml(info, bal);
         }
 
@@ -142,7 +183,7 @@ namespace StandIn.Server.Broker
                 decimal avg = Math.Round(h.Average, 4), last = Last(r, h.Symbol), cost = Math.Round(h.OnHand * avg, 2), value = h.OnHand * last;
                 decimal realize = h.SellAmount - h.SellCommVat - h.Sold * avg;
                 decimal net = h.SellAmount - h.SellCommVat - h.BuyAmount - h.BuyCommVat;
-                t.Rows.Add(h.Symbol, "0", "", h.OnHand.ToString(), (h.Start - h.Sold).ToString(), N(avg), N(last), N(cost), N(value), N(Math.Round(realize, 2)),
+                t.Rows.Add(h.Symbol, "0", "", h.OnHand.ToString(), Sellable(r, account.Number, h.Symbol).ToString(), N(avg), N(last), N(cost), N(value), N(Math.Round(realize, 2)),
                     N(value - cost), N(cost > 0 ? Math.Round((value - cost) / cost * 100, 2) : 0), N(net));
             }
             return BrokerRequest.DataSetXml(t);

@@ -1,8 +1,9 @@
 // Stand-in broker service: what 001's order box sends (verifypin, verifyorder / verifyorderfw, sendneworder) and the
 // value of an account's holdings (getportequity), all from the broker state. An order is checked against the day's
 // ceiling and floor (as loadallinformation gives them), the board lot, the account's buy limit and its shares on
-// hand; a sent order is stored with the orders of the day (so vieworder lists it and the matcher matches it), takes
-// its amount from the buy limit or its shares from the holding, and is put on its user's feed as an order message.
+// hand (Reports.BuyLimit and Reports.Sellable, which count the orders of the day); a sent order is stored with the
+// orders of the day (so vieworder lists it, the matcher matches it and the figures count it), and is put on its
+// user's feed as an order message. Accounts and positions stay as they were at the start of the day.
 using System;
 using System.Data;
 using System.Linq;
@@ -68,16 +69,6 @@ namespace StandIn.Server.Broker
                 Symbol = r.Arg(1).ToUpperInvariant(), Volume = volume, Price = r.Arg(4), Status = "O", Time = DateTime.Now.ToString("HHmmss"),
                 Condition = r.Arg(6).Length == 0 ? "DAY" : r.Arg(6), ExpireDate = r.Arg(11)
             };
-            BrokerState.Account account = state.Accounts.First(a => a.Number == order.Account);
-            if (order.Side == "B" || order.Side == "C")
-            {
-                decimal amount = volume * LimitPrice(r.Server.Market.Find(order.Symbol), order.Side, order.Price);
-                if (account.Type == "B") account.CreditLimit -= amount; else account.Cash -= amount;
-            }
-            else if (order.Side == "S")
-            {
-                state.Positions.First(p => p.Account == order.Account && p.Symbol == order.Symbol).Volume -= volume;
-            }
             state.Orders.Add(order);
             Orders.Publish(state, order);
             Console.WriteLine("broker: order " + order.Number + " " + order.Side + " " + order.Symbol + " " + volume + " @ " + order.Price + " for " + order.Account);
@@ -85,7 +76,7 @@ namespace StandIn.Server.Broker
             return BrokerRequest.DataSetXml(result);
         }
 
-        /// <summary>Args: account, account type. The market value of the account's holdings at the live prices.</summary>
+        /// <summary>Args: account, account type. The market value of the account's holdings at the live prices (Reports.MarketValue).</summary>
         [BrokerMethod("getportequity")]
         private static string PortEquity(BrokerRequest r)
         {
@@ -93,9 +84,7 @@ namespace StandIn.Server.Broker
             {
                 return string.Empty;
             }
-            decimal equity = r.State.Positions.Where(p => p.Account == r.Arg(0))
-                .Sum(p => p.Volume * (decimal)r.Server.Feed.Last(r.Server.Market.Find(p.Symbol)));
-            return equity.ToString(Market.Invariant);
+            return Reports.MarketValue(r, r.Arg(0)).ToString(Market.Invariant);
         }
 
         /// <summary>Why an order is refused, or null: stock, side, ceiling and floor, board lot, buy limit, shares on hand.</summary>
@@ -138,13 +127,13 @@ namespace StandIn.Server.Broker
             {
                 return "Invalid account " + accountNo + ".";
             }
-            decimal buyLimit = account.Type == "B" ? account.CreditLimit : account.Cash;
+            decimal buyLimit = Reports.BuyLimit(r, account);
             decimal amount = volume * LimitPrice(security, side, price);
             if ((side == "B" || side == "C") && amount > buyLimit)
             {
                 return "Insufficient buy limit: the order is " + amount.ToString("#,##0.00", Market.Invariant) + ", the limit " + buyLimit.ToString("#,##0.00", Market.Invariant) + ".";
             }
-            long onHand = r.State.Positions.Where(p => p.Account == accountNo && p.Symbol == security.Symbol).Sum(p => p.Volume);
+            long onHand = Reports.Sellable(r, accountNo, security.Symbol);
             if (side == "S" && volume > onHand)
             {
                 return "Insufficient shares on hand: " + onHand + " " + security.Symbol + ".";
@@ -153,7 +142,7 @@ namespace StandIn.Server.Broker
         }
 
         /// <summary>The price an order's amount is counted at: its limit, or the ceiling (buy) / floor (sell) of a market order.</summary>
-        private static decimal LimitPrice(Security security, string side, string price)
+        internal static decimal LimitPrice(Security security, string side, string price)
         {
             if (decimal.TryParse(price, System.Globalization.NumberStyles.Number, Market.Invariant, out decimal limit))
             {
