@@ -51,17 +51,7 @@ Public Class Host006
         form.KeyPreview = True
         AddHandler form.KeyDown, AddressOf Form_KeyDown
         Widget.LoadControl()
-        Dim reader As New Threading.Thread(AddressOf ReadSymbols) With {.IsBackground = True}
-        reader.Start()
-    End Sub
-
-    Private Sub ReadSymbols()
-        Dim line As String = Console.ReadLine()
-        Do While line IsNot Nothing
-            Dim symbol As String = line.Trim().ToUpper()
-            Widget.BeginInvoke(New Action(Sub() Widget.SymbolList = symbol))
-            line = Console.ReadLine()
-        Loop
+        HostContext.ReadConsole(Widget, Sub(text) Widget.SymbolList = text.ToUpper())
     End Sub
 
     Public Sub DataIn(ByVal line As String) Implements IWidgetSetup.DataIn

@@ -42,21 +42,13 @@ Public Class Host011
 
     Public Sub Load() Implements IWidgetSetup.Load
         Widget.LoadControl()
-        Dim reader As New Threading.Thread(AddressOf ReadConsole) With {.IsBackground = True}
-        reader.Start()
-    End Sub
-
-    Private Sub ReadConsole()
-        Dim line As String = Console.ReadLine()
-        Do While line IsNot Nothing
-            Dim text As String = line.Trim().ToUpper()
-            If text = "SETTING" Then
-                Widget.BeginInvoke(New Action(AddressOf Widget.ShowFormSetting))
-            Else
-                Widget.BeginInvoke(New Action(Sub() Widget.SymbolList = text))
-            End If
-            line = Console.ReadLine()
-        Loop
+        HostContext.ReadConsole(Widget, Sub(text)
+                                            If text.ToUpper() = "SETTING" Then
+                                                Widget.ShowFormSetting()
+                                            Else
+                                                Widget.SymbolList = text.ToUpper()
+                                            End If
+                                        End Sub)
     End Sub
 
     ''' <summary>The widget takes no feed lines.</summary>

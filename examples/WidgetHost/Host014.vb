@@ -155,18 +155,13 @@ Public Class Host014T
         ' Mono's TabControl shows no page after LoadControl removes the selected news page (.NET shows the one left).
         Widget.Controls.OfType(Of TabControl)().First().SelectedTab.Show()
         Widget.InitialBCS()
-        Dim reader As New Threading.Thread(Sub()
-                                               Dim line As String = Console.ReadLine()
-                                               Do While line IsNot Nothing
-                                                   Try
-                                                       If line.Trim() <> "" Then Order(line)
-                                                   Catch ex As Exception
-                                                       Console.WriteLine("order: " & ex.Message)
-                                                   End Try
-                                                   line = Console.ReadLine()
-                                               Loop
-                                           End Sub) With {.IsBackground = True}
-        reader.Start()
+        HostContext.ReadConsole(Widget, Sub(text)
+                                            Try
+                                                If text <> "" Then Order(text)
+                                            Catch ex As Exception
+                                                Console.WriteLine("order: " & ex.Message)
+                                            End Try
+                                        End Sub)
     End Sub
 
     ''' <summary>Hands the log the trade-line orders of one console line.</summary>

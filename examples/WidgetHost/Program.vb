@@ -84,6 +84,18 @@ Public Class HostContext
         Console.WriteLine("[event] " & name & "(" & String.Join(", ", values.Select(Function(v) If(v Is Nothing, "", v.ToString()))) & ")")
     End Sub
 
+    ''' <summary>Hands each line typed on the console, trimmed, to handle on the owner's (UI) thread.</summary>
+    Public Shared Sub ReadConsole(ByVal owner As Control, ByVal handle As Action(Of String))
+        Dim reader As New Threading.Thread(Sub()
+                                               Dim line As String = Console.ReadLine()
+                                               Do While line IsNot Nothing
+                                                   owner.BeginInvoke(handle, line.Trim())
+                                                   line = Console.ReadLine()
+                                               Loop
+                                           End Sub) With {.IsBackground = True}
+        reader.Start()
+    End Sub
+
     ''' <summary>Polls the stand-in feed every half second on the UI thread and relays each line.</summary>
     Public Sub StartFeed(ByVal owner As Control, ByVal target As Action(Of String))
         feedTarget = target

@@ -44,7 +44,7 @@ namespace FlatNumericUpDownExample
         /// </summary>
         protected override void OnLostFocus(System.EventArgs e)
         {
-            Control target = Parent == null ? null : ((ContainerControl)Parent.GetContainerControl()).ActiveControl;
+            Control target = Parent?.GetContainerControl()?.ActiveControl;
             base.OnLostFocus(e);
             if (target != null && target != this && ContainsFocus)
             {
