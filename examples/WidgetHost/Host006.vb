@@ -38,10 +38,11 @@ Public Class Host006
             .StartDate = Today.AddMonths(-1).ToString("yyyy/MM/dd")
             .EndDate = Today.ToString("yyyy/MM/dd")
             .SymbolData = "ALPHA,2;BETA,3;GAMMA,4"
-            ' Mono's tool strip gives a ToolStripTextBox its TextBox's size, not the designer's (the boxes came 1 px wide).
+            ' Mono's tool strip gives a ToolStripTextBox its TextBox's size, not the designer's (the boxes came 1 px wide); a
+            ' whole date takes 90 px in the substitute font here.
             .TextBoxDay.TextBox.MinimumSize = New Size(40, 0)
-            .TextBoxDateStart.TextBox.MinimumSize = New Size(80, 0)
-            .TextBoxDateEnd.TextBox.MinimumSize = New Size(80, 0)
+            .TextBoxDateStart.TextBox.MinimumSize = New Size(90, 0)
+            .TextBoxDateEnd.TextBox.MinimumSize = New Size(90, 0)
         End With
         Return Widget
     End Function

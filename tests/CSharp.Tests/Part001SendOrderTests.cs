@@ -104,6 +104,27 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void EnterFromTheVolumeBoxSelectsThePriceSoTypedTextReplacesIt()
+        {
+            SignIn();
+            Field<TextBox>("tbPincode").Text = "1234";
+            foreach (string typed in new[] { "25.50", "25.75" })
+            {
+                Field<Button>("btnBuy").PerformClick();
+                Stock("ALPHA");
+                Field<NumericUpDown>("nudVolume").Text = "300";
+                Call(Box, "nudVolume_KeyDown", Field<NumericUpDown>("nudVolume"), new KeyEventArgs(Keys.Return));
+                TextBox edit = Field<NumericUpDown>("nudPrice").Controls.OfType<TextBox>().Single();
+                Assert.True(WaitFor(() => edit.Focused));
+                edit.SelectedText = typed;
+                Call(Box, "nudPrice_KeyDown", Field<NumericUpDown>("nudPrice"), new KeyEventArgs(Keys.Return));
+                Assert.True(WaitFor(() => Confirm != null && Confirm.Visible));
+                Assert.Contains("Price : " + typed, Confirm.OrderParam);
+                Peek<Button>(Confirm, "btnCancel").PerformClick();
+            }
+        }
+
+        [Fact]
         public void AnOrderPastTheCeilingOrNotABoardLotIsRefusedWithTheServersMessage()
         {
             SignIn();
@@ -204,6 +225,14 @@ namespace CSharp.Tests
             Assert.Equal("code=0, message=OK, ordernumber=500107", setup.Command("send B|ALPHA|25.50|200|1234|0|0012345-1"));
             Assert.Equal(new[] { "0012345-1", "B", "25.50" }, new[] { server.Broker.Orders.Last().Account, server.Broker.Orders.Last().Side, server.Broker.Orders.Last().Price });
             Assert.StartsWith("code=-2, message=Invalid pincode", setup.Command("send B|ALPHA|25.50|200|0000|0|0012345-1"));
+        }
+
+        [Fact]
+        public void TheHostsEquityLineGivesTheMarketValueOfTheAccountAsked()
+        {
+            SignIn();
+            Assert.Equal("110,250.00", setup.Command("equity 0012345-6"));
+            Assert.Equal("47,600.00", setup.Command("equity 0012345-1"));
         }
 
         [Fact]

@@ -1048,7 +1048,7 @@ namespace fenmeVan
                     if (ApplicationInfo.AccInfo.Items.ContainsKey(account))
                     {
                         sEquity = ApplicationInfo.WebOrderService.RetrieveInformation("getportequity",
-                                                                                    tordanoAES.EncryptAES(ApplicationInfo.PackParameter(ApplicationInfo.AccInfo.CurrentAccount, ApplicationInfo.AccInfo.Items[account].AccountType), ApplicationInfo.AESKEY, AESSALT, 1, 2),
+                                                                                    tordanoAES.EncryptAES(ApplicationInfo.PackParameter(account, ApplicationInfo.AccInfo.Items[account].AccountType), ApplicationInfo.AESKEY, AESSALT, 1, 2),
                                                                                     ApplicationInfo.KEY_ID);
 
                         if (!string.IsNullOrEmpty(sEquity))

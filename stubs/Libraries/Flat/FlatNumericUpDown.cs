@@ -52,6 +52,19 @@ namespace FlatNumericUpDownExample
             }
         }
 
+        /// <summary>
+        /// As .NET's box does, a focus that comes without a mouse click (Tab, a Focus() call) selects the whole text,
+        /// so typing replaces the value; Mono's box leaves the caret inside the old text.
+        /// </summary>
+        protected override void OnGotFocus(System.EventArgs e)
+        {
+            base.OnGotFocus(e);
+            if (MouseButtons == MouseButtons.None)
+            {
+                Select(0, Text.Length);
+            }
+        }
+
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
