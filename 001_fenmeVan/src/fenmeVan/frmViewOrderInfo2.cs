@@ -280,7 +280,7 @@ namespace fenmeVan
                     // An order with an approver entry gets "A" appended to its status. The reject
                     // checks below compare against these suffixed codes, such as "RA" and "XA".
                     if (dr["approve_trader_credit_entry"].ToString().Trim() != string.Empty)
-                        sStatus = dr["status"].ToString() + "A";
+                        sStatus = dr["status"].ToString().Trim() + "A";
                     else
                         sStatus = dr["status"].ToString().Trim();
 
