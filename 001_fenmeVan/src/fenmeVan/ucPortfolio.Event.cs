@@ -26,6 +26,7 @@ namespace fenmeVan
                 // set stays blank instead of showing the previously loaded customer's value.
                 this.intzaInfoHeader.ClearAllText();
                 this.intzaCB.ClearAllText();
+                this.intzaCB_Freewill.ClearAllText();
 
                 // Stays false in this branch because nothing here reads a turnover flag, so
                 // account type names are always built as if turnover is not allowed.
@@ -291,11 +292,11 @@ namespace fenmeVan
                                 decimal.TryParse(dr["nmrOrigBuy"].ToString(), out nmrShortCredit);
                                 this.intzaInfoHeader.Item("tbCreditLine").Text = nmrShortCredit.ToString("#,##0.00");
 
-                                if (ds.Tables.Contains("ITDS_Get_Cust_CrdtBal"))
+                                if (ds.Tables.Contains("ITDS_Get_Cust_CrdtBal") && ds.Tables["ITDS_Get_Cust_CrdtBal"].Rows.Count > 0)
                                 {
-                                    // Only the table's presence is checked, not its row count, so
-                                    // an empty credit-balance table throws at Rows[0] here; the
-                                    // other branch guards with Rows.Count as well.
+                                    // Both the table's presence and its row count are checked, so
+                                    // an empty credit-balance table falls back to the buy limit
+                                    // below, as the other branch guards with Rows.Count as well.
                                     DataRow dr2 = ds.Tables["ITDS_Get_Cust_CrdtBal"].Rows[0];
 
                                     decimal nmrPrevCrdtLimit = 0;
