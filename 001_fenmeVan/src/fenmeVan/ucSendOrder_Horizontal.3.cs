@@ -138,7 +138,7 @@ namespace fenmeVan
                                             }
                                             if (ds != null && ds.Tables.Contains("eservice") && ds.Tables["eservice"].Rows.Count > 0)
                                             {
-                                                ApplicationInfo.EserviceServer = ApplicationInfo.EserviceServer + "?txtParam=" + ds.Tables["eservice"].Rows[0]["control_value"].ToString().Trim();
+                                                ApplicationInfo.EserviceServer = ApplicationInfo.EserviceServer.Split(new string[] { "?txtParam=" }, StringSplitOptions.None)[0] + "?txtParam=" + ds.Tables["eservice"].Rows[0]["control_value"].ToString().Trim();
                                             }
                                             ds.Clear();
                                         }
