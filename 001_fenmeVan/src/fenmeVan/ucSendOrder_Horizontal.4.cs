@@ -229,11 +229,11 @@ namespace fenmeVan
                 this.SetVisibleControlEquity();
                 this.SetResize();
                 // When the extra conditions are hidden, iceberg is reset to the full volume and
-                // the condition to "DAY" so hidden settings do not apply to the order.
+                // the validity to "DAY" so hidden settings do not apply to the order.
                 if (!_isShowMoreCondition)
                 {
                     tbIceberg.Text = nudVolume.Text;
-                    cbPriceCondition.Text = "DAY";
+                    cbValidity.Text = "DAY";
                 }
             }
             catch (Exception ex)
@@ -802,10 +802,10 @@ namespace fenmeVan
             {
                 try
                 {
-                    this._stockInfo = ApplicationInfo.StockInfo[stock];
+                    fenmeVan.Information.StockList.StockInformation si = ApplicationInfo.StockInfo[stock];
                     // Only a stock whose Number is zero or more is prefilled. A negative Number
                     // means the lookup found nothing.
-                    if (this._stockInfo.Number > -1)
+                    if (si.Number > -1)
                     {
                         // A deposit request is only accepted when SBL support is "Y" and the
                         // current account type is "B". Otherwise an error is shown and nothing is
@@ -815,6 +815,7 @@ namespace fenmeVan
                             ShowMessageInFormConfirm("Invalid account type!!!", frmOrderFormConfirm.OpenStyle.Error);
                             return;
                         }
+                        this._stockInfo = si;
                         SetColorBySide(side);
                         StartTimerLoadCredit();
                         this.SetCurrentSymbol(stock);
