@@ -206,6 +206,7 @@ namespace fenmeVan
                 else
                 {
                     resultMessage = "Fail >> " + _newOrderResult.ResultMessage;
+                    return false;
                 }
 
                 return true;
