@@ -323,11 +323,10 @@ namespace fenmeVan
                                             }
                                         }
 
-                                        // The parameter is appended on every fetch that returns
-                                        // it, so a second account loaded this way extends the URL
-                                        // again.
+                                        // The parameter replaces any one set by an earlier fetch,
+                                        // so the URL carries a single txtParam.
                                         if (ds != null && ds.Tables.Contains("eservice") && ds.Tables["eservice"].Rows.Count > 0)
-                                            ApplicationInfo.EserviceServer = ApplicationInfo.EserviceServer + "?txtParam=" + ds.Tables["eservice"].Rows[0]["control_value"].ToString().Trim();
+                                            ApplicationInfo.EserviceServer = ApplicationInfo.EserviceServer.Split(new string[] { "?txtParam=" }, StringSplitOptions.None)[0] + "?txtParam=" + ds.Tables["eservice"].Rows[0]["control_value"].ToString().Trim();
                                         ds.Clear();
                                     }
                                 }
