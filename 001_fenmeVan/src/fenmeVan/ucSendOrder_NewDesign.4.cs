@@ -893,10 +893,10 @@ namespace fenmeVan
             {
                 try
                 {
-                    this._stockInfo = ApplicationInfo.StockInfo[stock];
+                    fenmeVan.Information.StockList.StockInformation si = ApplicationInfo.StockInfo[stock];
                     // This accepts Number zero or above, a looser test than the one in
                     // cbStock_SelectedIndexChanged.
-                    if (_stockInfo.Number > -1)
+                    if (si.Number > -1)
                     {
                         // A deposit order needs SBL support and account type "B"; otherwise only
                         // an error is shown and nothing is filled in.
@@ -906,6 +906,7 @@ namespace fenmeVan
                         }
                         else
                         {
+                            this._stockInfo = si;
                             this.SetColorBySide(side);
                             this.StartTimerLoadCredit();
                             this.SetCurrentSymbol(stock);
