@@ -185,6 +185,7 @@ namespace fenmeVan
 				else
 				{
 					resultMessage = "Fail >> " + this._newOrderResult.ResultMessage;
+					return false;
 				}
 				result = true;
 			}
