@@ -90,6 +90,10 @@ namespace CSharp.Tests
             typeof(ucSendOrder_Horizontal).GetMethod("cbStock_KeyDown", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(setup.Bar, new object[] { stock, new KeyEventArgs(Keys.Return) });
             Peek<NumericUpDown>(setup.Bar, "nudVolume").Text = "100";
             Peek<NumericUpDown>(setup.Bar, "nudPrice").Text = last;
+            // A validity chosen among the extra conditions is put back to DAY when they are hidden again.
+            Peek<Button>(setup.Bar, "btnMoreCondition").PerformClick();
+            Peek<ComboBox>(setup.Bar, "cbValidity").Text = "CANCEL";
+            Peek<Button>(setup.Bar, "btnMoreCondition").PerformClick();
             Peek<TextBox>(setup.Bar, "tbPincode").Text = "1234";
             Peek<Button>(setup.Bar, "btnSend").PerformClick();
             Assert.True(WaitFor(() => Peek<frmOrderFormConfirm>(setup.Bar, "_frmConfirm") != null && Peek<frmOrderFormConfirm>(setup.Bar, "_frmConfirm").Visible));
@@ -99,6 +103,7 @@ namespace CSharp.Tests
             Peek<Button>(confirm, "btnOK").PerformClick();
             Assert.True(WaitFor(() => OrderNumbers(Orders).Contains("500107")));
             Assert.Equal("New Order Number 500107", Peek<Label>(setup.Bar, "lbLoading").Text);
+            Assert.Equal(new[] { last, "DAY" }, new[] { server.Broker.Orders.Last().Price, server.Broker.Orders.Last().Condition });
         }
 
         [Fact]

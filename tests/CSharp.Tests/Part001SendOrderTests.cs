@@ -225,6 +225,16 @@ namespace CSharp.Tests
             Assert.Equal("code=0, message=OK, ordernumber=500107", setup.Command("send B|ALPHA|25.50|200|1234|0|0012345-1"));
             Assert.Equal(new[] { "0012345-1", "B", "25.50" }, new[] { server.Broker.Orders.Last().Account, server.Broker.Orders.Last().Side, server.Broker.Orders.Last().Price });
             Assert.StartsWith("code=-2, message=Invalid pincode", setup.Command("send B|ALPHA|25.50|200|0000|0|0012345-1"));
+            // A broker whose verify leaves the buy limit to the send: the order refused there is reported as failed.
+            ApplicationInfo.IsSupportFreewill = true;
+            try
+            {
+                Assert.StartsWith("code=-4, message=Fail >> Insufficient buy limit", setup.Command("send B|ALPHA|25.50|100000|1234|0|0012345-1"));
+            }
+            finally
+            {
+                ApplicationInfo.IsSupportFreewill = false;
+            }
         }
 
         [Fact]
