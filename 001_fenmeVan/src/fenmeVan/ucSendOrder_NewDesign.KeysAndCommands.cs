@@ -154,9 +154,8 @@ namespace fenmeVan
                     }
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("tbIceberg_TextChanged", exception);
             }
         }
@@ -182,9 +181,8 @@ namespace fenmeVan
                     this.SetValidityByPrice();
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("cbPriceCondition_SelectedIndexChanged", exception);
             }
         }
@@ -196,9 +194,8 @@ namespace fenmeVan
             {
                 this.SetControlByValidity();
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("cbValidity_SelectedIndexChanged", exception);
             }
         }
@@ -226,9 +223,8 @@ namespace fenmeVan
                         return;
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("chkNVDR_KeyDown", exception);
             }
         }
@@ -250,9 +246,8 @@ namespace fenmeVan
                         return;
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("tbIceberg_KeyDown", exception);
             }
         }
@@ -343,9 +338,8 @@ namespace fenmeVan
                         return;
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("nudPrice_KeyDown", exception);
             }
         }
@@ -397,9 +391,8 @@ namespace fenmeVan
                         return;
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("cbPriceCondition_KeyDown", exception);
             }
         }
@@ -437,9 +430,8 @@ namespace fenmeVan
                 // first.
                 e.Handled = true;
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("chkCondition_KeyDown", exception);
             }
         }
@@ -502,9 +494,8 @@ namespace fenmeVan
                         return;
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("cbValidity_KeyDown", exception);
             }
         }
@@ -528,9 +519,8 @@ namespace fenmeVan
                         return;
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("dtpValidityDate_KeyDown", exception);
             }
         }
@@ -575,9 +565,8 @@ namespace fenmeVan
                         return;
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("tbPincode_KeyDown", exception);
             }
         }
@@ -589,9 +578,8 @@ namespace fenmeVan
             {
                 this.SetValidityVisible();
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("chkCondition_CheckedChanged", exception);
             }
         }
@@ -631,9 +619,8 @@ namespace fenmeVan
                     // just set.
                     this.dtpValidityDate.Value = ApplicationInfo.BusinessDate;
                 }
-                catch (Exception exception1)
+                catch (Exception exception)
                 {
-                    Exception exception = exception1;
                     this.ShowError("SetDateTimeValidity", exception);
                 }
             }
@@ -684,9 +671,8 @@ namespace fenmeVan
                         this.btnClear.SetBounds((num + 6), (this.dtpValidityDate.Location.Y - 2), ((this.tbIceberg.Width / 2) - 3), this.btnClear.Height);
                     }
                 }
-                catch (Exception exception1)
+                catch (Exception exception)
                 {
-                    Exception exception = exception1;
                     this.ShowError("SetValidityVisible", exception);
                 }
             }
@@ -724,9 +710,8 @@ namespace fenmeVan
                     }
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("cbStock_SelectedIndexChanged", exception);
             }
         }
@@ -749,9 +734,8 @@ namespace fenmeVan
                         this._frmConfirm.CloseMe();
                     }
                 }
-                catch (Exception exception1)
+                catch (Exception exception)
                 {
-                    Exception exception = exception1;
                     this.ShowError("SetSessionLock", exception);
                 }
             }
@@ -778,9 +762,8 @@ namespace fenmeVan
                     graphics.DrawLine(pen, this.btnBuy.Location.X, 0x29, (this.btnSell.Right - 1), 0x29);
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("OnPaint", exception);
             }
         }
@@ -794,9 +777,8 @@ namespace fenmeVan
                     this.co();
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("Control_MouseDown", exception);
             }
         }
@@ -811,9 +793,8 @@ namespace fenmeVan
                     this.Logout();
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("btnLogout_Click", exception);
             }
         }
@@ -834,9 +815,8 @@ namespace fenmeVan
                     }
                 }
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("Logout", exception);
             }
         }
@@ -871,9 +851,8 @@ namespace fenmeVan
             {
                 this.SetResize();
             }
-            catch (Exception exception1)
+            catch (Exception exception)
             {
-                Exception exception = exception1;
                 this.ShowError("ucSendOrder_NewDesign_Resize", exception);
             }
         }
@@ -941,9 +920,8 @@ namespace fenmeVan
                         }
                     }
                 }
-                catch (Exception exception1)
+                catch (Exception exception)
                 {
-                    Exception exception = exception1;
                     this.ShowError("SetSmartOnClick", exception);
                 }
             }
