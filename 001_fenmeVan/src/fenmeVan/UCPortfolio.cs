@@ -285,11 +285,11 @@ namespace fenmeVan
                     tsCbSubSelect.SelectedIndexChanged -= new System.EventHandler(tsCbSubSelect_SelectedIndexChanged);
                     tsCbSubSelect.Items.Clear();
 
-                    ((Control)intzaReport).Visible = reportType == MAIN_PORTFOLIO;
-                    ((Control)intzaSumReport).Visible = false;
+                    intzaReport.Visible = reportType == MAIN_PORTFOLIO;
+                    intzaSumReport.Visible = false;
 
-                    ((Control)intzaCB).Visible = false;
-                    ((Control)intzaCB_Freewill).Visible = false;
+                    intzaCB.Visible = false;
+                    intzaCB_Freewill.Visible = false;
 
                     isShowPrintReport = true;
                     _reportType = MAIN_PORTFOLIO;
@@ -319,13 +319,13 @@ namespace fenmeVan
                         _subReportType = SUB_P1_CREDIT_BALANCE_PAGE;
                         if (ApplicationInfo.IsSupportFreewill)
                         {
-                            ((Control)intzaCB_Freewill).Visible = true;
-                            ((Control)intzaCB_Freewill).BringToFront();
+                            intzaCB_Freewill.Visible = true;
+                            intzaCB_Freewill.BringToFront();
                         }
                         else
                         {
-                            ((Control)intzaCB).Visible = true;
-                            ((Control)intzaCB).BringToFront();
+                            intzaCB.Visible = true;
+                            intzaCB.BringToFront();
                         }
                     }
                     else if (subReportType == SUB_P1_COMFIRM_BY_STOCK_PAGE)
@@ -350,8 +350,8 @@ namespace fenmeVan
                         _subReportType = SUB_P1_PROJECTED_PL_PAGE;
                         createColumns(SUB_P1_PROJECTED_PL_PAGE);
                         tsbtnPortManHelp.Visible = true;
-                        ((Control)intzaSumReport).Visible = true;
-                        ((Control)intzaSumReport).BringToFront();
+                        intzaSumReport.Visible = true;
+                        intzaSumReport.BringToFront();
                     }
 
                     // This is set while the handler is detached, so showing the chosen page does

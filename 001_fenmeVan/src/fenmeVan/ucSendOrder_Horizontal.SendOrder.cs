@@ -735,8 +735,8 @@ namespace fenmeVan
 				}
 				else if (sender.GetType() == typeof(FlatNumericUpDown))
 				{
-					((Control)((FlatNumericUpDown)sender)).BackColor = Color.FromArgb(45, 45, 45);
-					((Control)((FlatNumericUpDown)sender)).ForeColor = Color.White;
+					((FlatNumericUpDown)sender).BackColor = Color.FromArgb(45, 45, 45);
+					((FlatNumericUpDown)sender).ForeColor = Color.White;
 					((FlatNumericUpDown)sender).ArrowColor = Color.LightGray;
 				}
 				else if (sender.GetType() == typeof(FlatDateTimePicker))

@@ -24,7 +24,7 @@ namespace fenmeVan
             // shown blank, not as "0".
             if (this.nudPrice.Text == string.Empty)
             {
-                this.oldPriceValue = (decimal)0;
+                this.oldPriceValue = decimal.Zero;
                 this.nudPrice.Value = decimal.Zero;
                 this.nudPrice.Text = string.Empty;
             }
@@ -79,7 +79,7 @@ namespace fenmeVan
             // An empty volume clears the iceberg box to its grey "Iceberg" placeholder text.
             if (this.nudVolume.Text == string.Empty)
             {
-                this.oldVolumeValue = (decimal)0;
+                this.oldVolumeValue = decimal.Zero;
                 this.nudVolume.Value = decimal.Zero;
                 this.nudVolume.Text = string.Empty;
                 // The lock is set before tbIceberg.Text changes, so tbIceberg_TextChanged skips

@@ -746,8 +746,8 @@ namespace fenmeVan
                 }
                 else if (sender.GetType() == typeof(FlatNumericUpDown))
                 {
-                    ((Control)((FlatNumericUpDown)sender)).BackColor = Color.DimGray;
-                    ((Control)((FlatNumericUpDown)sender)).ForeColor = Color.White;
+                    ((FlatNumericUpDown)sender).BackColor = Color.DimGray;
+                    ((FlatNumericUpDown)sender).ForeColor = Color.White;
                     ((FlatNumericUpDown)sender).ArrowColor = Color.LightGray;
                 }
                 else if (sender.GetType() == typeof(FlatDateTimePicker))
