@@ -389,9 +389,9 @@ namespace fenmeVan
         private void _ucRiskManage_OnMsgLog(string message)
         {
             // The log delegate may be unset, and then messages are dropped.
-            if (bw != null)
+            if (OnMsgLogEvent != null)
             {
-                bw(message);
+                OnMsgLogEvent(message);
             }
         }
         [MethodImpl(MethodImplOptions.NoInlining)]

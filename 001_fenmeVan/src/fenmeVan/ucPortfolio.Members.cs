@@ -23,10 +23,10 @@ namespace fenmeVan
         private delegate void ShowMessageInFormConfirmCallBack(string message, frmOrderFormConfirm.OpenStyle openStyle);
         private delegate void ShowPrintDailogCallBack();
 
-        private OnStockChangedHandler bv;
-        private OnMsgLogHandler bw;
-        public event OnStockChangedHandler OnStockChanged { add { bv += value; } remove { bv -= value; } }
-        public event OnMsgLogHandler OnMsgLog { add { bw += value; } remove { bw -= value; } }
+        private OnStockChangedHandler OnStockChangedEvent;
+        private OnMsgLogHandler OnMsgLogEvent;
+        public event OnStockChangedHandler OnStockChanged { add { OnStockChangedEvent += value; } remove { OnStockChangedEvent -= value; } }
+        public event OnMsgLogHandler OnMsgLog { add { OnMsgLogEvent += value; } remove { OnMsgLogEvent -= value; } }
 
         private const string MAIN_PORTFOLIO = "Portfolio";
         private const string SUB_P1_PROJECTED_PL_PAGE = "Projected P/L";

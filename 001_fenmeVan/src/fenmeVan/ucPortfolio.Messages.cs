@@ -88,14 +88,14 @@ namespace fenmeVan
                     // symbol.
                     if (si.Number > 0)//Share
                     {
-                        if (bv != null) bv.Invoke(si.Symbol);
+                        if (OnStockChangedEvent != null) OnStockChangedEvent.Invoke(si.Symbol);
                     }
                     else
                     {
                         se = ApplicationInfo.SeriesInfo[stockSymbol];
                         if (se != null && se.Symbol != string.Empty)
                         {
-                            if (bv != null) bv.Invoke(se.Symbol);
+                            if (OnStockChangedEvent != null) OnStockChangedEvent.Invoke(se.Symbol);
                         }
                     }
                     si = null;
@@ -108,13 +108,13 @@ namespace fenmeVan
         }
 
         /// <summary>
-        /// Errors go to the exception manager and, if a listener is attached, also to bw as
+        /// Errors go to the exception manager and, if a listener is attached, also to OnMsgLogEvent as
         /// "name:function:message".
         /// </summary>
         private void ShowError(string functionName, System.Exception ex)
         {
             ExceptionManager.Show(new ErrorItem(System.DateTime.Now, this.Name, functionName, ex.Message, ex.ToString()));
-            if (bw != null) bw.Invoke(this.Name + ":" + functionName + ":" + ex.Message);
+            if (OnMsgLogEvent != null) OnMsgLogEvent.Invoke(this.Name + ":" + functionName + ":" + ex.Message);
         }
 
         public bool IsLoadingData

@@ -205,8 +205,8 @@ namespace fenmeVan
                             portfolio.Init();
                         if (viewOrder != null)
                             viewOrder.Init();
-                        if (IsRaiseEventAccountChanged && ce != null)
-                        { ce(ApplicationInfo.AccInfo.CurrentAccount, ApplicationInfo.AccInfo.CurrentAccountType); }
+                        if (IsRaiseEventAccountChanged && OnAccountChangedEvent != null)
+                        { OnAccountChangedEvent(ApplicationInfo.AccInfo.CurrentAccount, ApplicationInfo.AccInfo.CurrentAccountType); }
                     }
                 }
                 catch (Exception ex)
@@ -606,8 +606,8 @@ namespace fenmeVan
                 }
                 else
                 {
-                    if (cg != null)
-                        cg(true, "Session locked please Re-Login!!!");
+                    if (OnSessionLockEvent != null)
+                        OnSessionLockEvent(true, "Session locked please Re-Login!!!");
                 }
             }
         }

@@ -513,9 +513,9 @@ namespace fenmeVan
         {
             try
             {
-                if (ci != null)
+                if (OnMouseDownEvent != null)
                 {
-                    ci();
+                    OnMouseDownEvent();
                 }
             }
             catch (Exception ex)
@@ -551,9 +551,9 @@ namespace fenmeVan
                     ApplicationInfo.IsLogout = true;
                     Uninit(); 
 
-                    if (ch != null)
+                    if (OnLogoutEvent != null)
                     {
-                        ch();
+                        OnLogoutEvent();
                     }
 
                 }
@@ -602,8 +602,8 @@ namespace fenmeVan
             try
             {
                 // When the session is locked the window is not opened, and the lock message goes
-                // through cg instead.
-                if (!ApplicationInfo.SessionLock) { PopupPortfolio(); } else { if (cg != null) { cg(true, "Session locked please Re-Login!!!"); } }
+                // through OnSessionLockEvent instead.
+                if (!ApplicationInfo.SessionLock) { PopupPortfolio(); } else { if (OnSessionLockEvent != null) { OnSessionLockEvent(true, "Session locked please Re-Login!!!"); } }
             }
             catch (Exception ex)
             {
@@ -665,7 +665,7 @@ namespace fenmeVan
         {
             try
             {
-                if (cd != null) { cd(stock); }
+                if (OnStockChangedEvent != null) { OnStockChangedEvent(stock); }
             }
             catch (Exception ex)
             {
@@ -738,7 +738,7 @@ namespace fenmeVan
         {
             try
             {
-                if (!ApplicationInfo.SessionLock) { PopupViewOrder(); } else { if (cg != null) { cg(true, "Session locked please Re-Login!!!"); } }
+                if (!ApplicationInfo.SessionLock) { PopupViewOrder(); } else { if (OnSessionLockEvent != null) { OnSessionLockEvent(true, "Session locked please Re-Login!!!"); } }
             }
             catch (Exception ex)
             {

@@ -14,19 +14,19 @@ namespace fenmeVan
     /// </summary>
     public partial class ucSendOrder_Horizontal
     {
-        private OnStockChangedHandler cd;
-        private OnAccountChangedHandler ce;
-        private OnMsgLogHandler cf;
-        private OnSessionLockHandler cg;
-        private OnLogoutHandler ch;
-        private OnMouseDownHandler ci;
+        private OnStockChangedHandler OnStockChangedEvent;
+        private OnAccountChangedHandler OnAccountChangedEvent;
+        private OnMsgLogHandler OnMsgLogEvent;
+        private OnSessionLockHandler OnSessionLockEvent;
+        private OnLogoutHandler OnLogoutEvent;
+        private OnMouseDownHandler OnMouseDownEvent;
 
-        public event OnStockChangedHandler OnStockChanged { add { cd += value; } remove { cd -= value; } }
-        public event OnAccountChangedHandler OnAccountChanged { add { ce += value; } remove { ce -= value; } }
-        public event OnMsgLogHandler OnMsgLog { add { cf += value; } remove { cf -= value; } }
-        public event OnSessionLockHandler OnSessionLock { add { cg += value; } remove { cg -= value; } }
-        public event OnLogoutHandler OnLogout { add { ch += value; } remove { ch -= value; } }
-        public new event OnMouseDownHandler OnMouseDown { add { ci += value; } remove { ci -= value; } }
+        public event OnStockChangedHandler OnStockChanged { add { OnStockChangedEvent += value; } remove { OnStockChangedEvent -= value; } }
+        public event OnAccountChangedHandler OnAccountChanged { add { OnAccountChangedEvent += value; } remove { OnAccountChangedEvent -= value; } }
+        public event OnMsgLogHandler OnMsgLog { add { OnMsgLogEvent += value; } remove { OnMsgLogEvent -= value; } }
+        public event OnSessionLockHandler OnSessionLock { add { OnSessionLockEvent += value; } remove { OnSessionLockEvent -= value; } }
+        public event OnLogoutHandler OnLogout { add { OnLogoutEvent += value; } remove { OnLogoutEvent -= value; } }
+        public new event OnMouseDownHandler OnMouseDown { add { OnMouseDownEvent += value; } remove { OnMouseDownEvent -= value; } }
 
         public bool _isInit = false;
         public bool IsFocusAccount = true;

@@ -818,9 +818,9 @@ namespace fenmeVan
 			{
 				this.StartTimerLoadCredit();
 			}
-			if (this.cd != null)
+			if (this.OnStockChangedEvent != null)
 			{
-				this.cd(this.cbStock.Text.Trim());
+				this.OnStockChangedEvent(this.cbStock.Text.Trim());
 			}
 		}
 
@@ -960,9 +960,9 @@ namespace fenmeVan
 		private void ShowError(string functionName, Exception ex)
 		{
 			ExceptionManager.Show(new ErrorItem(DateTime.Now, this.Name, functionName, ex.Message, ex.ToString()));
-			if (this.cf != null)
+			if (this.OnMsgLogEvent != null)
 			{
-				this.cf(this.Name + ":" + functionName + ":" + ex.Message);
+				this.OnMsgLogEvent(this.Name + ":" + functionName + ":" + ex.Message);
 			}
 		}
 

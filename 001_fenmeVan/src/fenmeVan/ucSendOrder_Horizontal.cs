@@ -41,11 +41,11 @@ namespace fenmeVan
                 }
                 else
                 {
-                    // cg is optional. With no handler attached, a locked session does nothing on
+                    // OnSessionLockEvent is optional. With no handler attached, a locked session does nothing on
                     // screen.
-                    if (cg != null)
+                    if (OnSessionLockEvent != null)
                     {
-                        this.cg(true, "Session locked please Re-Login!!!");
+                        this.OnSessionLockEvent(true, "Session locked please Re-Login!!!");
                     }
                 }
             }
@@ -952,9 +952,9 @@ namespace fenmeVan
                 else
                 {
                     code = -1;
-                    if (cg != null)
+                    if (OnSessionLockEvent != null)
                     {
-                        this.cg(true, "Session locked please Re-Login!!!");
+                        this.OnSessionLockEvent(true, "Session locked please Re-Login!!!");
                     }
                 }
 

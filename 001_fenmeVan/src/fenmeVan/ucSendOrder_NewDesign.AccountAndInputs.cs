@@ -409,8 +409,8 @@ namespace fenmeVan
 
                     // The callback fires only after a switch started by the user, and only when
                     // the account exists in Items.
-                    if (IsRaiseEventAccountChanged && ck != null)
-                        ck(ApplicationInfo.AccInfo.CurrentAccount, ApplicationInfo.AccInfo.CurrentAccountType);
+                    if (IsRaiseEventAccountChanged && OnAccountChangedEvent != null)
+                        OnAccountChangedEvent(ApplicationInfo.AccInfo.CurrentAccount, ApplicationInfo.AccInfo.CurrentAccountType);
                 }
             }
             catch (Exception ex)
@@ -701,9 +701,9 @@ namespace fenmeVan
         {
             ExceptionManager.Show(new ErrorItem(DateTime.Now, this.Name, functionName, ex.Message, ex.ToString()));
 
-            // This also goes to the optional cl callback as "name:function:message".
-            if (cl != null)
-                cl(this.Name + ":" + functionName + ":" + ex.Message);
+            // This also goes to the optional OnMsgLogEvent callback as "name:function:message".
+            if (OnMsgLogEvent != null)
+                OnMsgLogEvent(this.Name + ":" + functionName + ":" + ex.Message);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -864,8 +864,8 @@ namespace fenmeVan
                 }
                 else
                 {
-                    if (cm != null)
-                        cm(true, "Session locked please Re-Login!!!");
+                    if (OnSessionLockEvent != null)
+                        OnSessionLockEvent(true, "Session locked please Re-Login!!!");
                 }
             }
         }

@@ -772,9 +772,9 @@ namespace fenmeVan
         {
             try
             {
-                if ((this.co != null))
+                if ((this.OnMouseDownEvent != null))
                 {
-                    this.co();
+                    this.OnMouseDownEvent();
                 }
             }
             catch (Exception exception)
@@ -809,9 +809,9 @@ namespace fenmeVan
                     // logout.
                     ApplicationInfo.IsLogout = true;
                     this.Uninit();
-                    if ((this.cn != null))
+                    if ((this.OnLogoutEvent != null))
                     {
-                        this.cn();
+                        this.OnLogoutEvent();
                     }
                 }
             }

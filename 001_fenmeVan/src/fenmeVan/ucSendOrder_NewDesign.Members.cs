@@ -12,20 +12,18 @@ namespace fenmeVan
     public partial class ucSendOrder_NewDesign
     {
         private OnStockChangedHandler OnStockChangedEvent;
-        private OnAccountChangedHandler ck;
-        private OnMsgLogHandler cl;
-        private OnSessionLockHandler cm;
-        private OnLogoutHandler cn;
-        private OnMouseDownHandler co;
+        private OnAccountChangedHandler OnAccountChangedEvent;
+        private OnMsgLogHandler OnMsgLogEvent;
+        private OnSessionLockHandler OnSessionLockEvent;
+        private OnLogoutHandler OnLogoutEvent;
+        private OnMouseDownHandler OnMouseDownEvent;
 
         public event OnStockChangedHandler OnStockChanged { add { OnStockChangedEvent += value; } remove { OnStockChangedEvent -= value; } }
-        public event OnAccountChangedHandler OnAccountChanged { add { ck += value; } remove { ck -= value; } }
-        public event OnMsgLogHandler OnMsgLog { add { cl += value; } remove { cl -= value; } }
-        public event OnSessionLockHandler OnSessionLock { add { cm += value; } remove { cm -= value; } }
-        public event OnLogoutHandler OnLogout { add { cn += value; } remove { cn -= value; } }
-        public new event OnMouseDownHandler OnMouseDown { add { co += value; } remove { co -= value; } }
-
-        private OnSessionLockHandler OnSessionLockEvent { get { return cm; } }
+        public event OnAccountChangedHandler OnAccountChanged { add { OnAccountChangedEvent += value; } remove { OnAccountChangedEvent -= value; } }
+        public event OnMsgLogHandler OnMsgLog { add { OnMsgLogEvent += value; } remove { OnMsgLogEvent -= value; } }
+        public event OnSessionLockHandler OnSessionLock { add { OnSessionLockEvent += value; } remove { OnSessionLockEvent -= value; } }
+        public event OnLogoutHandler OnLogout { add { OnLogoutEvent += value; } remove { OnLogoutEvent -= value; } }
+        public new event OnMouseDownHandler OnMouseDown { add { OnMouseDownEvent += value; } remove { OnMouseDownEvent -= value; } }
 
         public bool _isInit = false;
         public bool IsFocusAccount = true;

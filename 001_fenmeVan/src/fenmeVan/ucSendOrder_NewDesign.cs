@@ -91,7 +91,7 @@ namespace fenmeVan
                 }
                 else
                 {
-                    if (cm != null) cm(true, "Session locked please Re-Login!!!");
+                    if (OnSessionLockEvent != null) OnSessionLockEvent(true, "Session locked please Re-Login!!!");
                 }
             }
             catch (Exception err)
