@@ -917,7 +917,7 @@ namespace fenmeVan
         public DataSet ReciveSendNewOrder(string param)
         {
 
-            // param : side | symbol | pricelv | volume | condPrice | lowPrice | accountId
+            // param : side | symbol | pricelv | volume | pincode | ttf | accountId
             DataSet dsResult = new DataSet();
             string tableName = "results";
             try
@@ -940,12 +940,12 @@ namespace fenmeVan
                             string pricelv = pars[2].ToUpper().Trim();
                             long volume = 0;
                             long.TryParse(pars[3].Trim().Replace(",", ""), out volume);
-                            string condPrice = pars[4].Trim().Replace(",", "");
-                            int lowPrice = 0;
-                            int.TryParse(pars[5].Trim(), out lowPrice);
+                            string pincode = pars[4].Trim().Replace(",", "");
+                            int ttf = 0;
+                            int.TryParse(pars[5].Trim(), out ttf);
                             string accountId = pars[6].Trim();
 
-                            dsResult = SendOrderBoxNew.ReciveSendNewOrder(accountId, symbol, side, volume, pricelv, lowPrice, condPrice);
+                            dsResult = SendOrderBoxNew.ReciveSendNewOrder(accountId, symbol, side, volume, pricelv, ttf, pincode);
                             return dsResult;
                         }
                         else
@@ -2558,8 +2558,8 @@ namespace fenmeVan
                             ApplicationInfo.WebService != null
                             )
                         {
-                            int isExpire = 0;
-                            int.TryParse(ApplicationInfo.UserSessionID, out isExpire);
+                            int sessionId = 0;
+                            int.TryParse(ApplicationInfo.UserSessionID, out sessionId);
                             ApplicationInfo.WebService.RetrieveInformation("logout", tordanoAES.EncryptAES(ApplicationInfo.PackParameter(ApplicationInfo.UserSessionID, ApplicationInfo.UserLoginMode, ApplicationInfo.UserLoginID, ApplicationInfo.GetSession(), ApplicationInfo.IsCallAPINew.ToString(), ApplicationInfo.EncryptAES(ApplicationInfo.GetDeviceInfo())), ApplicationInfo.AESKEY, AESSALT, 1, 2), ApplicationInfo.KEY_ID);
                             string result = string.Empty;
                             result = ApplicationInfo.WebService.RetrieveInformation("saveuserconfig", tordanoAES.EncryptAES(ApplicationInfo.PackParameter(ApplicationInfo.UserLoginID, "CURRENT_ACCOUNT", ApplicationInfo.AccInfo.CurrentAccount), ApplicationInfo.AESKEY, AESSALT, 1, 2), ApplicationInfo.KEY_ID);
@@ -2640,8 +2640,8 @@ namespace fenmeVan
                             ApplicationInfo.WebService != null
                             )
                 {
-                    int isExpire = 0;
-                    int.TryParse(ApplicationInfo.UserSessionID, out isExpire);
+                    int sessionId = 0;
+                    int.TryParse(ApplicationInfo.UserSessionID, out sessionId);
                     ApplicationInfo.WebService.RetrieveInformation("logout", tordanoAES.EncryptAES(ApplicationInfo.PackParameter(ApplicationInfo.UserSessionID, ApplicationInfo.UserLoginMode, ApplicationInfo.UserLoginID, ApplicationInfo.GetSession(), ApplicationInfo.IsCallAPINew.ToString(), ApplicationInfo.EncryptAES(ApplicationInfo.GetDeviceInfo())), ApplicationInfo.AESKEY, AESSALT, 1, 2), ApplicationInfo.KEY_ID);
                 }
             }

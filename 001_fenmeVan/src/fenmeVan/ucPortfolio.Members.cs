@@ -115,7 +115,7 @@ namespace fenmeVan
         /// <summary>Loads the current page in the background, unless a load is running.</summary>
         private void SetReportPage()
         {
-            if (IsAcciybtValidPage() && !bgwLoadReport.IsBusy)
+            if (IsPageValidForAccount() && !bgwLoadReport.IsBusy)
                 bgwLoadReport.RunWorkerAsync();
         }
 

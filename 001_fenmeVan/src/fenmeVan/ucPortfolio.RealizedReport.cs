@@ -112,9 +112,9 @@ namespace fenmeVan
                 bool item_exist = false;
                 foreach (KeyValuePair<decimal, long> kx in summaryMaper)
                 {
-                    decimal _dx = 0;
-                    decimal.TryParse(item["deal_price"].ToString(), out _dx);
-                    if (kx.Key == _dx)
+                    decimal dealPrice = 0;
+                    decimal.TryParse(item["deal_price"].ToString(), out dealPrice);
+                    if (kx.Key == dealPrice)
                     {
                         item_exist = true;
                         break;
@@ -125,24 +125,21 @@ namespace fenmeVan
                 {
                     foreach (KeyValuePair<decimal, long> ky in summaryMaper)
                     {
-                        decimal _dy = 0;
-                        decimal.TryParse(item["deal_price"].ToString(), out _dy);
-                        if (ky.Key == _dy)
+                        decimal dealPrice = 0;
+                        decimal.TryParse(item["deal_price"].ToString(), out dealPrice);
+                        if (ky.Key == dealPrice)
                         {
-                            long iVoly1 = 0;
-                            long.TryParse(item["deal_volume"].ToString(), out iVoly1);
-
-                            decimal _d1 = 0;
-                            decimal.TryParse(item["deal_price"].ToString(), out _d1);
+                            long dealVolume = 0;
+                            long.TryParse(item["deal_volume"].ToString(), out dealVolume);
 
                             // The existing volume plus this deal's volume replaces the entry. A
                             // Dictionary value cannot be changed while it is being enumerated, so
                             // the entry is removed and added again, and the loop must break right
                             // after.
-                            long iVoly2 = ky.Value + iVoly1;
+                            long totalVolume = ky.Value + dealVolume;
                             if (summaryMaper.Count > 0)
-                                summaryMaper.Remove(_d1);
-                            summaryMaper.Add(_d1, iVoly2);
+                                summaryMaper.Remove(dealPrice);
+                            summaryMaper.Add(dealPrice, totalVolume);
                             break;
                         }
                     }
@@ -151,16 +148,16 @@ namespace fenmeVan
                 {
                     if (item["deal_price"] != null)
                     {
-                        long iVoly1 = 0;
-                        long.TryParse(item["deal_volume"].ToString(), out iVoly1);
+                        long dealVolume = 0;
+                        long.TryParse(item["deal_volume"].ToString(), out dealVolume);
 
-                        decimal _dx = 0;
-                        decimal.TryParse(item["deal_price"].ToString(), out _dx);
+                        decimal dealPrice = 0;
+                        decimal.TryParse(item["deal_price"].ToString(), out dealPrice);
 
                         // New prices are stored only when positive, so rows with a zero, negative
                         // or unparsable price are dropped. A volume that fails to parse counts as
                         // 0.
-                        if (_dx > 0) summaryMaper.Add(_dx, iVoly1);
+                        if (dealPrice > 0) summaryMaper.Add(dealPrice, dealVolume);
                     }
                 }
             }

@@ -138,7 +138,7 @@ namespace fenmeVan
         #endregion
 
         [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        private bool IsAcciybtValidPage()
+        private bool IsPageValidForAccount()
         {
             // Equity accounts may open every page except the credit balance page, which needs a
             // credit balance account.

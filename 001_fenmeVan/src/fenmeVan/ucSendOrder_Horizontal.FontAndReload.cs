@@ -85,20 +85,20 @@ namespace fenmeVan
                 //Calculate Alignment
                 p = this.tbOnHand.Right;
 
-                int lastY = 0;
+                int lastLeft = 0;
                 // The right-hand buttons are stacked leftwards from lbRealtime with a 5px gap;
                 // each Left depends on the control placed just before it, so the order matters.
-                lastY = lbRealtime.Left;
-                btnLogout.Left = lastY - btnLogout.Width - 5;
-                lastY = this.btnLogout.Left;
-                picBrokerLogo.Left = lastY - picBrokerLogo.Width - 5;
-                lastY = this.picBrokerLogo.Left;
-                btnPortfolio.Left = lastY - btnPortfolio.Width - 5;
-                lastY = btnPortfolio.Left;
-                btnViewOrder.Left = lastY - btnViewOrder.Width - 5;
-                lastY = btnViewOrder.Left;
-                btnReload.Left = lastY - btnReload.Width - 5;
-                lastY = btnReload.Left;
+                lastLeft = lbRealtime.Left;
+                btnLogout.Left = lastLeft - btnLogout.Width - 5;
+                lastLeft = this.btnLogout.Left;
+                picBrokerLogo.Left = lastLeft - picBrokerLogo.Width - 5;
+                lastLeft = this.picBrokerLogo.Left;
+                btnPortfolio.Left = lastLeft - btnPortfolio.Width - 5;
+                lastLeft = btnPortfolio.Left;
+                btnViewOrder.Left = lastLeft - btnViewOrder.Width - 5;
+                lastLeft = btnViewOrder.Left;
+                btnReload.Left = lastLeft - btnReload.Width - 5;
+                lastLeft = btnReload.Left;
 
                 this.panelEquity.Height = panelEquity.Height + increment;
                 cbSide.Width = cbSide.Width + (increment * 4);
@@ -139,17 +139,17 @@ namespace fenmeVan
 
                 // Clear, Send and the pin box are anchored from the panel's right edge, leftwards
                 // in that order, and the pin label ends exactly where the pin box starts.
-                lastY = panelEquity.Width;
+                lastLeft = panelEquity.Width;
                 var r5 = (btnClear.Height - cbPriceCondition.Height)/2;
-                this.btnClear.Location = new Point(lastY - btnClear.Width - 5, cbPriceCondition.Location.Y - r5);
-                lastY = btnClear.Left;
+                this.btnClear.Location = new Point(lastLeft - btnClear.Width - 5, cbPriceCondition.Location.Y - r5);
+                lastLeft = btnClear.Left;
                 var r6 = (btnSend.Height - cbPriceCondition.Height) / 2;
-                this.btnSend.Location = new Point(lastY - btnSend.Width - 5, cbPriceCondition.Location.Y -r6);
-                lastY = btnSend.Left;
+                this.btnSend.Location = new Point(lastLeft - btnSend.Width - 5, cbPriceCondition.Location.Y -r6);
+                lastLeft = btnSend.Left;
                 var r7 = (tbPincode.Height - cbPriceCondition.Height) / 2;
-                this.tbPincode.Location = new Point(lastY - tbPincode.Width - 5, cbPriceCondition.Location.Y - r7);
-                lastY = tbPincode.Left;
-                this.lbPin.Location = new Point(lastY - lbPin.Width, lbSide.Location.Y);
+                this.tbPincode.Location = new Point(lastLeft - tbPincode.Width - 5, cbPriceCondition.Location.Y - r7);
+                lastLeft = tbPincode.Left;
+                this.lbPin.Location = new Point(lastLeft - lbPin.Width, lbSide.Location.Y);
 
                 tbIceberg.Width = tbIceberg.Width + (increment * 8);
                 cbValidity.Width = cbValidity.Width + (increment * 8);
