@@ -2386,7 +2386,7 @@ Public Class wcReturnAnalysis
                         ' SI messages refresh only the Gainer_Loser view, whose series are named
                         ' as the keys of dictSectors.
                         If GraphType = enumGraphType.Gainer_Loser AndAlso dictSectors.Count > 0 Then
-                            Dim dblExcVol As Double
+                            Dim dblPercentChange As Double
                             ' The loop variable is the class field oSeries, so afterwards it
                             ' refers to the last series in the list.
                             For Each oSeries In oGraph.ListSeries
@@ -2398,8 +2398,8 @@ Public Class wcReturnAnalysis
                                     ' Percent change against the stored ExcPrice, rounded to two
                                     ' decimals. Example: ExcPrice 1500 and a value of 1530 give
                                     ' (1530 - 1500) / 1500 * 100 = 2.00.
-                                    dblExcVol = (dblValue - oSeries.ExcPrice) / oSeries.ExcPrice * 100
-                                    oSeries.Value = CDbl(dblExcVol.ToString("#,##0.00"))
+                                    dblPercentChange = (dblValue - oSeries.ExcPrice) / oSeries.ExcPrice * 100
+                                    oSeries.Value = CDbl(dblPercentChange.ToString("#,##0.00"))
                                 End If
                             Next
                             blnUpdated = True

@@ -141,15 +141,15 @@ Public Class clsProcessPoint
         Points.Clear()
         Dim pos As Integer = 0
         Dim _LastColor As Color = Nothing
-        Dim points_sum_first As clsPoint = Nothing
+        Dim previousPoint As clsPoint = Nothing
         For Each oPoint As clsPoint In dictTempDrawPoints.Values
             If pos > 0 Then
                 ' Each year is coloured by comparing its yield with the previous year's. The first
                 ' year keeps its own colour.
-                oPoint.Color = wcDividend.GetCompareColor(points_sum_first.PDividend, oPoint.PDividend)
+                oPoint.Color = wcDividend.GetCompareColor(previousPoint.PDividend, oPoint.PDividend)
             End If
             Points.Add(oPoint)
-            points_sum_first = oPoint
+            previousPoint = oPoint
             pos += 1
         Next
     End Sub

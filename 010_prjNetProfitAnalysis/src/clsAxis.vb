@@ -268,7 +268,7 @@ Public Class clsAxis
                 Next
             Else
                 ' Shifts index -5 to 5 onto grid rows 0 to 10, counted from the bottom.
-                Dim LastQCount As Integer = ScaleNum / 2
+                Dim stepsBelowZero As Integer = ScaleNum / 2
                 For index As Integer = (-ScaleNum) / 2 To (ScaleNum) / 2
                     If MaxValue > Math.Abs(MinValue) Then
                         ' This is the same test as the VScaleBase choice, so labels agree with the
@@ -300,14 +300,14 @@ Public Class clsAxis
 
                     If (ListGroup.Count > 0) Then
                         If HeigthString < ScaleHeigth Then
-                            g.DrawString(sString, m_Font, br, LeftBase, rctChart.Height - (ScaleHeigth * (index + LastQCount)) + TopBase - HeigthString / 2, strFormatLeft)
+                            g.DrawString(sString, m_Font, br, LeftBase, rctChart.Height - (ScaleHeigth * (index + stepsBelowZero)) + TopBase - HeigthString / 2, strFormatLeft)
                         ElseIf HeigthString > ScaleHeigth And HeigthString < ScaleHeigth * 2 Then
                             If index Mod 2 = 0 Then
-                                g.DrawString(sString, m_Font, br, LeftBase, rctChart.Height - (ScaleHeigth * (index + LastQCount)) + TopBase - HeigthString / 2, strFormatLeft)
+                                g.DrawString(sString, m_Font, br, LeftBase, rctChart.Height - (ScaleHeigth * (index + stepsBelowZero)) + TopBase - HeigthString / 2, strFormatLeft)
                             End If
                         ElseIf HeigthString > ScaleHeigth * 2 Then
                             If index Mod 3 = 0 Then
-                                g.DrawString(sString, m_Font, br, LeftBase, rctChart.Height - (ScaleHeigth * (index + LastQCount)) + TopBase - HeigthString / 2, strFormatLeft)
+                                g.DrawString(sString, m_Font, br, LeftBase, rctChart.Height - (ScaleHeigth * (index + stepsBelowZero)) + TopBase - HeigthString / 2, strFormatLeft)
                             End If
                         End If
                     End If
@@ -484,9 +484,9 @@ Public Class clsAxis
                 BarTop = CSng(0)
                 BarHeight = CSng(0)
                 TopTitleMoneySymbole = CSng(0)
-                Dim kounterQ As Byte = 0
+                Dim quarterNumber As Byte = 0
 
-                Dim sTate As Single = 0.0
+                Dim groupLabelLeft As Single = 0.0
                 For Each gSelect As clsGroup In ListGroup
                     ' Bars in a group touch, and one bar width separates groups (the step after
                     ' the inner loop). So n groups of k bars, plus a one-width left margin, need
@@ -499,7 +499,7 @@ Public Class clsAxis
                     BarValue = CSng(0)
                     Dim YMaxPositionBar As Single
                     YMaxPositionBar = CSng(0)
-                    kounterQ += 1
+                    quarterNumber += 1
                     ' j is a Byte, so a group with no series gives an upper bound of -1, which
                     ' does not convert to Byte and throws.
                     For j As Byte = 0 To (gSelect.ListSeries.Count - 1)
@@ -613,11 +613,11 @@ Public Class clsAxis
 
                         ' Takes characters 3 and 4 of the name, which for a four-digit year name
                         ' are its last two digits. Names shorter than four characters throw.
-                        Dim gnamet As String = o.Name.Substring(2, 2)
+                        Dim shortYear As String = o.Name.Substring(2, 2)
 
                         Dim FontX As New Font(m_FontName, m_FontSize - 2, FontStyle.Regular)
-                        Dim wText As Object = Math.Round(CDbl(g.MeasureString(gnamet, FontX).Width))
-                        Dim hText As Object = Math.Round(CDbl(g.MeasureString(gnamet, FontX).Height))
+                        Dim wText As Object = Math.Round(CDbl(g.MeasureString(shortYear, FontX).Width))
+                        Dim hText As Object = Math.Round(CDbl(g.MeasureString(shortYear, FontX).Height))
 
                         ' After rotation the frame's height runs across the bar, so it is capped
                         ' at the bar width.
@@ -641,7 +641,7 @@ Public Class clsAxis
 
                         gText.Graphics.RotateTransform(-90, Drawing2D.MatrixOrder.Append)
 
-                        gText.Graphics.DrawString(gnamet, FontX, br, rFrame, strStringFormat)
+                        gText.Graphics.DrawString(shortYear, FontX, br, rFrame, strStringFormat)
                         gText.Graphics.ResetTransform()
 
                         If bShowFiscalYearEnd = True Then
@@ -683,17 +683,17 @@ Public Class clsAxis
                         End If
 
                     Next
-                    ' sTate + WidthSeries / 2 is the centre of this group's bars. Example: five
+                    ' groupLabelLeft + WidthSeries / 2 is the centre of this group's bars. Example: five
                     ' 20-pixel bars whose last bar starts at 200 span 120 to 220, and 200 - (100 -
                     ' 20) / 2 + 10 = 170.
-                    sTate = LeftNext - (WidthGroupSeries - WidthSeries) / 2
+                    groupLabelLeft = LeftNext - (WidthGroupSeries - WidthSeries) / 2
                     ' Groups are labelled 1Q, 2Q and so on in list order, one line below the bar
                     ' names.
-                    g.DrawString(kounterQ & "Q", m_FontQ, Brushes.WhiteSmoke, sTate + WidthSeries / 2, rctChart.Height + TopBase + HeigthString + 5, strFormat)
+                    g.DrawString(quarterNumber & "Q", m_FontQ, Brushes.WhiteSmoke, groupLabelLeft + WidthSeries / 2, rctChart.Height + TopBase + HeigthString + 5, strFormat)
                     LeftNext = CSng(Math.Round(LeftNext + (WidthSeries)))
                     ' Dotted separators go in the gap after every group except the last. LeftNext
                     ' + WidthSeries / 2 is the middle of that one-bar gap.
-                    If kounterQ < ListGroup.Count Then
+                    If quarterNumber < ListGroup.Count Then
                         g.DrawLine(PI, LeftNext + WidthSeries / 2, TopBase + 1, LeftNext + WidthSeries / 2, rctChart.Height + 23)
                     End If
                 Next

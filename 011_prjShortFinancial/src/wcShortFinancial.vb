@@ -1174,7 +1174,7 @@ Public Class wcShortFinancial
         Dim strHead As String = ""
         Dim ColWitdh As Double
         Dim strNameCol As String = ""
-        Dim IdxCol As Integer = 0
+        Dim IdxRow As Integer = 0
         Dim strValue As String = ""
         Dim intIdx As Integer
         Dim Row As Integer = 1
@@ -1239,14 +1239,14 @@ Public Class wcShortFinancial
                     .AddItem("")
                     strNameCol = GetNameColByText(levelElement)
                     If strNameCol <> "" Then
-                        IdxCol = dictIdxRowByName.Item(levelElement)
-                        .TextMatrix(IdxCol, 1) = strNameCol
+                        IdxRow = dictIdxRowByName.Item(levelElement)
+                        .TextMatrix(IdxRow, 1) = strNameCol
                         For i As Integer = 1 To oGridlist.Cols
                             If i = 1 Then
-                                .TextAlignMatrix(IdxCol, i) = StockGridList.TextAlign.RIGHT_ALIGN
-                                .FontBoldMatrix(IdxCol, i) = True
+                                .TextAlignMatrix(IdxRow, i) = StockGridList.TextAlign.RIGHT_ALIGN
+                                .FontBoldMatrix(IdxRow, i) = True
                             Else
-                                .TextAlignMatrix(IdxCol, i) = StockGridList.TextAlign.CENTER_ALIGN
+                                .TextAlignMatrix(IdxRow, i) = StockGridList.TextAlign.CENTER_ALIGN
                             End If
                         Next
 
@@ -1256,7 +1256,7 @@ Public Class wcShortFinancial
                         If ListOfRowDrawGraph.Contains(levelElement) Then
                             ' Marks the trend cell of rows listed in ListOfRowDrawGraph, so
                             ' CustomDraw paints bars there.
-                            Me.oGridlist.CustomDrawMatrix(IdxCol, 2) = True
+                            Me.oGridlist.CustomDrawMatrix(IdxRow, 2) = True
                         End If
 
                         '''''-----------------------------------------------------------------
@@ -1264,7 +1264,7 @@ Public Class wcShortFinancial
                         '----------------------------------------------------------------------
                         'SET TEXT UNDERLINE
                         If ListColForClick.Contains(levelElement) Then
-                            Me.oGridlist.TextUnderlineMatrix(IdxCol, 1) = True
+                            Me.oGridlist.TextUnderlineMatrix(IdxRow, 1) = True
                         End If
                         '''''------------------------------------------------------------------
 
@@ -2781,7 +2781,7 @@ Public Class wcShortFinancial
                     Dim oshort As ShortFinancial
                     Dim number As Double
                     Dim rectBar As Rectangle
-                    Dim intstledgend As Rectangle
+                    Dim lastBarRect As Rectangle
                     ' First pass over all years. The maximum only rises above 0 and the minimum
                     ' only drops below 0, so afterwards max >= 0 >= min. That pair decides which
                     ' of the three layouts below is used.
@@ -2860,7 +2860,7 @@ Public Class wcShortFinancial
 
                                     number = Rect.Top + 1
                                     rectBar = New Rectangle(leftbar, CInt(number), W, CInt(intHeightBar))
-                                    intstledgend = New Rectangle(leftbar, CInt(number), W, CInt(intHeightBar))
+                                    lastBarRect = New Rectangle(leftbar, CInt(number), W, CInt(intHeightBar))
 
                                     G.FillRectangle(New SolidBrush(colorText), rectBar)
                                     G.DrawRectangle(New Pen(Colorbar), rectBar)
@@ -2879,11 +2879,11 @@ Public Class wcShortFinancial
                             'set Line
                             Dim p As New System.Drawing.Pen(System.Drawing.Color.White)
                             p.DashStyle = Drawing2D.DashStyle.Dash
-                            G.DrawLine(p, Rect.X + 2, intstledgend.Y, leftbar, intstledgend.Y)
+                            G.DrawLine(p, Rect.X + 2, lastBarRect.Y, leftbar, lastBarRect.Y)
                         Else
                             ' Mixed signs: the scale spans max + |min|, and the zero line sits
-                            ' ichgbor pixels below the top. Example with a 20 px cell, max 30 and
-                            ' min -10: range 40, ichgbor = 15, intHeightPercentNegative = ceil(5)
+                            ' zeroLineOffset pixels below the top. Example with a 20 px cell, max 30 and
+                            ' min -10: range 40, zeroLineOffset = 15, intHeightPercentNegative = ceil(5)
                             ' = 5. Positive bars therefore end 5 px above the cell bottom, at the
                             ' zero line, and negative bars start 15 px below the top.
                             Dim NoChgHeight As Double = intMaxValueByRow
@@ -2891,7 +2891,7 @@ Public Class wcShortFinancial
                             intMaxValueByRow = FormatNumber(intMaxValueByRow + intMinvalueByRow, 2, TriState.True)
                             intHeightPercentNegative = FormatNumber(Math.Ceiling((intMinvalueByRow * imaxHeight) / intMaxValueByRow), 2, TriState.True)
 
-                            Dim ichgbor As Double = FormatNumber((NoChgHeight * imaxHeight) / intMaxValueByRow, 2, TriState.True)
+                            Dim zeroLineOffset As Double = FormatNumber((NoChgHeight * imaxHeight) / intMaxValueByRow, 2, TriState.True)
                             oshort = Nothing
                             For i = oPages.ActivePage.ShortFinancials.Count - 1 To 0 Step -1
                                 oshort = oPages.ActivePage.ShortFinancials.Item(i)
@@ -2927,7 +2927,7 @@ Public Class wcShortFinancial
                                         intHeightBar = FormatNumber(((intValueByColYear) * imaxHeight) / intMaxValueByRow, 2, TriState.True)
                                         Dim I1 As Integer = 0
                                         Try
-                                            I1 = CInt(Rect.Top + ichgbor)
+                                            I1 = CInt(Rect.Top + zeroLineOffset)
                                         Catch ex As Exception
                                             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString & ", " & MethodBase.GetCurrentMethod.ToString, ex, "")
                                         End Try
@@ -2971,9 +2971,9 @@ Public Class wcShortFinancial
 
                             Dim p As New System.Drawing.Pen(System.Drawing.Color.White)
                             p.DashStyle = Drawing2D.DashStyle.Dash
-                            ' The dashed zero line is drawn at the same ichgbor offset where the
+                            ' The dashed zero line is drawn at the same zeroLineOffset offset where the
                             ' negative bars start.
-                            Dim Ic As Integer = CInt(Rect.Top + ichgbor)
+                            Dim Ic As Integer = CInt(Rect.Top + zeroLineOffset)
                             G.DrawLine(p, Rect.X + 2, Ic, leftbar, Ic)
                         End If
                     Else

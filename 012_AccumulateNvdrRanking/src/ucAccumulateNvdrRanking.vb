@@ -738,7 +738,7 @@ Public Class ucAccumulateNvdrRanking
     Private Sub InitialRankingPeriod() 'เรียงลำดับช่วงเวลา
         Try
             Dim intMax As Integer = 0
-            Dim oTempRaming As clsRankingPeriod = Nothing
+            Dim oSavedPeriod As clsRankingPeriod = Nothing
             Me.cmbRankingPeriod.Items.Clear()
             If Me.RankingPeriods.Trim <> "" Then
                 'จัดเรียงข้อมูลให้ถูกต้อง
@@ -750,8 +750,8 @@ Public Class ucAccumulateNvdrRanking
                         ' An entry without ";" or with a non-numeric value throws and ends the
                         ' loading. The entries before it stay in the list and no item is selected.
                         Dim strPartsTemp() As String = Split(strTempPeriod, ";", -1, CompareMethod.Text)
-                        Dim oStockGridListTemp As New clsRankingPeriod
-                        With oStockGridListTemp
+                        Dim oPeriod As New clsRankingPeriod
+                        With oPeriod
                             .PeriodName = strPartsTemp(0).Trim
                             .PeriodValue = strPartsTemp(1).Trim
                             If .PeriodValue > intMax Then
@@ -760,20 +760,20 @@ Public Class ucAccumulateNvdrRanking
                             'Put Saved Ranking mode to Dropdownlist
                             If Me.SaveRankingPeriod IsNot Nothing Then 'กรณีที่ All
                                 If .PeriodValue.Trim.ToLower = Me.SaveRankingPeriod.Trim.ToLower Then
-                                    oTempRaming = oStockGridListTemp 'เพิ่มลงใน Dropdow
+                                    oSavedPeriod = oPeriod 'เพิ่มลงใน Dropdow
                                 End If
                             End If 'Me.PeriodValue.Trim.ToLower = Me.SaveRankingPeriod.Trim.ToLower
                         End With
 
-                        Me.cmbRankingPeriod.Items.Add(oStockGridListTemp)
+                        Me.cmbRankingPeriod.Items.Add(oPeriod)
                     End If
                 Next
             End If
             Me.MaxIntervalDay = intMax
             'Put Saved Ranking mode to Dropdownlist
             If Me.SaveRankingPeriod <> "" Then   'กรณีที่ All
-                If oTempRaming IsNot Nothing Then
-                    Me.cmbRankingPeriod.SelectedItem = oTempRaming
+                If oSavedPeriod IsNot Nothing Then
+                    Me.cmbRankingPeriod.SelectedItem = oSavedPeriod
                 Else
                     Me.cmbRankingPeriod.SelectedIndex = 0 'ยัดค่าลงใน SelectedIndexLine
                 End If

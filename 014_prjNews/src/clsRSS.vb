@@ -257,33 +257,33 @@ Public Class clsRSS
                             ' Each item has its own Try, so one malformed item is left out while
                             ' the rest are still listed.
                             Try
-                                Dim rssMode As XmlNode = rssItems.Item(n).SelectSingleNode("link")
-                                If rssMode Is Nothing Then
-                                    rssMode = rssItems.Item(n).SelectSingleNode("alink")
+                                Dim fieldNode As XmlNode = rssItems.Item(n).SelectSingleNode("link")
+                                If fieldNode Is Nothing Then
+                                    fieldNode = rssItems.Item(n).SelectSingleNode("alink")
                                 End If
                                 ' Every field is reset in its Else branch so values from the
                                 ' previous item never carry over.
-                                If rssMode IsNot Nothing Then
-                                    URLs = rssMode.InnerText.ToString.Trim
+                                If fieldNode IsNot Nothing Then
+                                    URLs = fieldNode.InnerText.ToString.Trim
                                 Else
                                     URLs = ""
                                 End If
 
-                                rssMode = rssItems.Item(n).SelectSingleNode("title")
-                                If rssMode IsNot Nothing Then
-                                    Title = rssMode.InnerText
+                                fieldNode = rssItems.Item(n).SelectSingleNode("title")
+                                If fieldNode IsNot Nothing Then
+                                    Title = fieldNode.InnerText
                                 Else
                                     Title = ""
                                 End If
-                                rssMode = rssItems.Item(n).SelectSingleNode("pubDate")
-                                If rssMode IsNot Nothing Then
-                                    PublishDate = rssMode.InnerText
+                                fieldNode = rssItems.Item(n).SelectSingleNode("pubDate")
+                                If fieldNode IsNot Nothing Then
+                                    PublishDate = fieldNode.InnerText
                                 Else
                                     PublishDate = ""
                                 End If
-                                rssMode = rssItems.Item(n).SelectSingleNode("description")
-                                If rssMode IsNot Nothing Then
-                                    Details = rssMode.InnerText
+                                fieldNode = rssItems.Item(n).SelectSingleNode("description")
+                                If fieldNode IsNot Nothing Then
+                                    Details = fieldNode.InnerText
                                 Else
                                     Details = ""
                                 End If

@@ -260,7 +260,7 @@ Partial Public Class wcNews
         Dim iTotalGroup As Integer
         Dim strTitle As String
         Dim strPubDate As String
-        Dim oListOfRevim As XmlNodeList
+        Dim oRssItems As XmlNodeList
         Dim iNoRead As Integer
         Dim iItem As Integer
         Try
@@ -279,30 +279,30 @@ Partial Public Class wcNews
                             strTitle = ""
                             strPubDate = ""
                             If oRSS.DetailRSS.ContainsKey(oChirldNode.Tag) Then
-                                oListOfRevim = oRSS.DetailRSS(oChirldNode.Tag)
-                                If oListOfRevim IsNot Nothing Then
-                                    For iItem = 0 To (oListOfRevim.Count - 1)
+                                oRssItems = oRSS.DetailRSS(oChirldNode.Tag)
+                                If oRssItems IsNot Nothing Then
+                                    For iItem = 0 To (oRssItems.Count - 1)
                                         Try
                                             Dim oAttribute As XmlNode
-                                            oAttribute = oListOfRevim(iItem).SelectSingleNode("title")
+                                            oAttribute = oRssItems(iItem).SelectSingleNode("title")
                                             If oAttribute IsNot Nothing Then
                                                 strTitle = oAttribute.InnerText
                                             Else
                                                 strTitle = ""
                                             End If
 
-                                            oAttribute = oListOfRevim(iItem).SelectSingleNode("pubDate")
+                                            oAttribute = oRssItems(iItem).SelectSingleNode("pubDate")
                                             If oAttribute IsNot Nothing Then
                                                 strPubDate = oAttribute.InnerText
                                             Else
                                                 strPubDate = ""
                                             End If
-                                            If strTitle = "" AndAlso strPubDate = "" AndAlso oListOfRevim(iItem).HasChildNodes = True Then
-                                                For iNoRead = 0 To oListOfRevim(iItem).ChildNodes.Count - 1
-                                                    If oListOfRevim(iItem).ChildNodes.Item(iNoRead).LocalName = "title" Then
-                                                        strTitle = oListOfRevim(iItem).ChildNodes.Item(iNoRead).InnerText
-                                                    ElseIf oListOfRevim(iItem).ChildNodes.Item(iNoRead).LocalName = "updated" Then
-                                                        strPubDate = oListOfRevim(iItem).ChildNodes.Item(iNoRead).InnerText
+                                            If strTitle = "" AndAlso strPubDate = "" AndAlso oRssItems(iItem).HasChildNodes = True Then
+                                                For iNoRead = 0 To oRssItems(iItem).ChildNodes.Count - 1
+                                                    If oRssItems(iItem).ChildNodes.Item(iNoRead).LocalName = "title" Then
+                                                        strTitle = oRssItems(iItem).ChildNodes.Item(iNoRead).InnerText
+                                                    ElseIf oRssItems(iItem).ChildNodes.Item(iNoRead).LocalName = "updated" Then
+                                                        strPubDate = oRssItems(iItem).ChildNodes.Item(iNoRead).InnerText
                                                     End If
 
                                                 Next

@@ -2013,7 +2013,7 @@ Public Class wcVolumeAtPrice
                     ' Text with a dot is accepted only when everything after the dot is zero
                     ' or empty. "5." and "5.00" pass as 5, while "5.5" is rejected with a
                     ' single warning.
-                    Dim bInvalPreviousday As Boolean = False
+                    Dim bIsWholeNumber As Boolean = False
                     If IsNumeric(tstxtInterval.Text) Then
                         Dim arr() As String
                         arr = Split(tstxtInterval.Text, ".")
@@ -2022,7 +2022,7 @@ Public Class wcVolumeAtPrice
                             strTemp = 0
                         End If
                         If IsNumeric(strTemp) AndAlso CType(strTemp, Double) = 0 Then
-                            bInvalPreviousday = True
+                            bIsWholeNumber = True
                             If CType(tstxtInterval.Text, Double) <= oGraphPanel.ActiveType.HistoricalDay AndAlso CType(tstxtInterval.Text, Double) >= 0 Then
                                 Interval = tstxtInterval.Text
                                 IsValidInterval = True
@@ -2033,7 +2033,7 @@ Public Class wcVolumeAtPrice
                             End If
                         End If
                     End If
-                    If bInvalPreviousday = False Then
+                    If bIsWholeNumber = False Then
                         MsgBox("Previous day(s) is not valid.(Integer only between 0 - " & oGraphPanel.ActiveType.HistoricalDay & ")", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Alert Warning")
                         tstxtInterval.Text = Interval
                         tstxtInterval.Focus()
