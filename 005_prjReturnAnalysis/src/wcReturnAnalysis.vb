@@ -253,6 +253,7 @@ Public Class wcReturnAnalysis
             If m_FontComboBoxColor <> Value Then
                 m_FontComboBoxColor = Value
                 If Loaded Then
+                    SetFontComboBoxColor()
                 End If
             End If
             Return
@@ -1030,6 +1031,8 @@ Public Class wcReturnAnalysis
         ' Wide enough for five characters in the combo font.
         CtrlPeriod.Width = CInt(gDC.MeasureString("XXXXX", objFont).Width)
         CtrlPeriod.Enabled = rdoPeriod.Checked
+        objFont.Dispose()
+        objFontBold.Dispose()
     End Sub
 
 #Region "main"
@@ -1172,6 +1175,7 @@ Public Class wcReturnAnalysis
     End Sub
 
     Private Sub GetDC()
+        If gDC IsNot Nothing Then gDC.Dispose()
         gDC = Graphics.FromHwnd(PictureBox1.Handle)
     End Sub
 
