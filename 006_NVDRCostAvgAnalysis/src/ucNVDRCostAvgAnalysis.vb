@@ -857,6 +857,9 @@ Public Class ucNVDRCostAvgAnalysis
     ''' </summary>
     Private Sub getDC()
         Try
+            If Not gDC Is Nothing Then
+                gDC.Dispose()
+            End If
             gDC = Graphics.FromHwnd(PictureBox.Handle)
         Catch ex As Exception
             RaiseEvent SendErrorMsg("Sub getDC", ex.Message)
@@ -963,6 +966,8 @@ Public Class ucNVDRCostAvgAnalysis
             Next
         Catch ex As Exception
             RaiseEvent SendErrorMsg("Sub SetMinColumnWidth ", ex.Message)
+        Finally
+            f.Dispose()
         End Try
     End Sub
 #End Region
@@ -1278,7 +1283,11 @@ Public Class ucNVDRCostAvgAnalysis
 
             Dim f As New Font(m_FontName, m_FontSize)
 
-            cmbAutoCompleted.Font = f
+            If cmbAutoCompleted.Font.Name <> f.Name OrElse cmbAutoCompleted.Font.Size <> f.Size Then
+                cmbAutoCompleted.Font = f
+            Else
+                f.Dispose()
+            End If
             cmbAutoCompleted.SelectedText = ""
             cmbAutoCompleted.Text = oGridList.TextMatrix(oData.RowActive, 1)
             cmbAutoCompleted.Left = oGridList.GetCellLeft(oData.RowActive, 1)
@@ -1543,8 +1552,8 @@ Public Class ucNVDRCostAvgAnalysis
         Dim sYear As String = ""
 
         Try
-            sStr = timestamp.Split("/")
-            ' Input without exactly two slashes leaves all parts empty. The result is then "//",
+            sStr = timestamp.Split(New String() {CultureInfo.CurrentCulture.DateTimeFormat.DateSeparator}, StringSplitOptions.None)
+            ' Input without exactly two date separators leaves all parts empty. The result is then "//",
             ' or an exception when the Buddhist-era shift is on.
             If sStr.Length = 3 Then
                 sDay = sStr(2)
@@ -1626,7 +1635,9 @@ Public Class ucNVDRCostAvgAnalysis
                         ws.ReturnValueAsync(m_KeyAuth, "0108", strDataGetWs)
                     End If
                 End If
-                RaiseEvent EnableLoading()
+                If Not FlagGetWs Then
+                    RaiseEvent EnableLoading()
+                End If
                 VisibleComboBox()
             End If
 
@@ -1735,7 +1746,7 @@ Public Class ucNVDRCostAvgAnalysis
                             ' 11 in the second and third records, gives volume 50 + 80 = 130 and
                             ' value 500 + 880 = 1380.
                             AccVol_1 += CDbl(ChkVal(Data(1))) - CDbl(ChkVal(arrPrevRow(1)))
-                            ValNodate += CDbl(ChkVal(CStr((CDbl(Data(1)) - CDbl(arrPrevRow(1))) * CDbl(Data(2)))))
+                            ValNodate += CDbl(ChkVal(CStr((CDbl(ChkVal(Data(1))) - CDbl(ChkVal(arrPrevRow(1)))) * CDbl(ChkVal(Data(2))))))
 
                         Next
                         ' Chg is taken between field 3 of the first record and field 3 of the last
