@@ -42,6 +42,7 @@ Public Class clsProcessPoint
     ''' </summary>
     Private Function ComapreIsParChg(ByVal strDate As String) As clsPar
         ComapreIsParChg = Nothing
+        If Not IsDate(strDate) Then Return ComapreIsParChg
         For Each oPar As clsPar In dictParChg.Values
             If Format(CDate(oPar.EffectDate), "yyyy-MM-dd") >= Format(CDate(strDate), "yyyy-MM-dd") Then
                 Return oPar
