@@ -375,19 +375,18 @@ Public Class ListOfShortFinancial
                         ' Widths in dictKeepSizeCol are only ever raised here, never lowered. A
                         ' column keeps the widest text measured in any earlier call as well as in
                         ' this one.
-                        If Not .dictKeepSizeCol.ContainsKey(i) Then .dictKeepSizeCol(i) = nowWidth
+                        If Not .dictKeepSizeCol.ContainsKey(i) Then .dictKeepSizeCol(i) = 0
                         For Each oitm As clsItem In ocol.Items
                             nowWidth = .GetWidthOfText(oitm.Text)
+                            ' The rightmost column is widened by the vertical scrollbar width so that
+                            ' the bar does not cover its text.
+                            If i = .oGridlist.Cols Then
+                                nowWidth = nowWidth + .oGridlist.VScorllBar.Width
+                            End If
                             If nowWidth > .dictKeepSizeCol(i) Then
                                 .dictKeepSizeCol(i) = nowWidth
                             End If
                         Next
-
-                        ' The rightmost column is widened by the vertical scrollbar width so that
-                        ' the bar does not cover its text.
-                        If i = .oGridlist.Cols Then
-                            .dictKeepSizeCol(i) = .dictKeepSizeCol(i) + .oGridlist.VScorllBar.Width
-                        End If
                     End If
                 Next
 
