@@ -21,6 +21,7 @@ Public Class frmAcc_formid
 
 
             Me.wcShort = _wcShort
+            If gDC IsNot Nothing Then gDC.Dispose()
             gDC = Graphics.FromHwnd(Me.PictureBox1.Handle)
             strColMaster = wcShort.GetNameColByText(strColName)
             dblColText1 = 35
