@@ -556,6 +556,9 @@ Public Class ucAccumulateNvdrRanking
             Next
         Catch ex As Exception
             RaiseEvent SendErrorMsg(System.Reflection.MethodInfo.GetCurrentMethod.ToString(), ex.Message)
+        Finally
+            oFont.Dispose()
+            oGraphics.Dispose()
         End Try
     End Sub
 
@@ -1009,7 +1012,8 @@ Public Class ucAccumulateNvdrRanking
 
     ''' <summary>
     ''' Sends one ranking request at a time. bGetWs blocks re-entry, live DataIn updates and grid
-    ''' mouse handling until ws_ReturnValueCompleted clears it, and the toolbar stays disabled for
+    ''' mouse handling until ws_ReturnValueCompleted clears it, or until building or sending the
+    ''' request fails, and the toolbar stays disabled for
     ''' the same span. The table is emptied before sending, so an empty or failed reply leaves an
     ''' empty grid rather than the old ranking. The sort is set before the reply fills the grid.
     ''' </summary>
@@ -1090,6 +1094,8 @@ Public Class ucAccumulateNvdrRanking
             End Select 'Me.cmbModeType.SelectedValue
 
         Catch ex As Exception
+            Me.bGetWs = False
+            Me.pnlTopMenu.Enabled = True
             RaiseEvent SendErrorMsg(System.Reflection.MethodInfo.GetCurrentMethod.ToString(), ex.Message)
         Finally
             'Redraw
