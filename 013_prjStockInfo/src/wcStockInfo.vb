@@ -934,10 +934,10 @@ Public Class wcStockInfo
     '---------------------------------------------------------------------------------------------------------------------------------------
     Private Sub GetDC()
         Try
-            ' gDC is recreated from the PictureBox window on every call and handed to oGridList;
-            ' it must be current before DrawCell or MeasureString. Reading Handle creates the
-            ' window if it does not exist yet.
-            gDC = Graphics.FromHwnd(PictureBox1.Handle)
+            ' gDC is created from the PictureBox window when it is Nothing and handed to
+            ' oGridList on every call; it must be current before DrawCell or MeasureString.
+            ' Reading Handle creates the window if it does not exist yet.
+            If gDC Is Nothing Then gDC = Graphics.FromHwnd(PictureBox1.Handle)
             oGridList.gDC = gDC
         Catch ex As Exception
             RaiseEvent SendErrorMsg("Sub GetDC ", ex.Message)
@@ -1698,6 +1698,7 @@ Public Class wcStockInfo
         If Loaded Then
             ReSizePictureBox()
             ' A fresh gDC after resizing, so later cell draws use the new window size.
+            gDC = Nothing
             GetDC()
             PictureBox1.Refresh()
         End If
@@ -3005,6 +3006,7 @@ Public Class wcStockInfo
 #Region "Get Data From WebService"
     '-----------------------------------------------------------------------------------------------------------------
     Private Sub WebService_ReturnValueCompleted(ByVal sender As Object, ByVal e As TorneRel.Libraries.WebService.wsRef.ReturnValueCompletedEventArgs) Handles ws.ReturnValueCompleted
+        Dim bRetryPending As Boolean = False
         Try
             Dim strTmp As String = "error exception"
             Dim Arr() As String = Nothing
@@ -3036,9 +3038,9 @@ Public Class wcStockInfo
                 If intRetryGetWsNumber <= intMaxRetryGetWs Then
                     bGetWs = True
                     GetWebService()
-                    ' Exit Sub still passes through the Finally block. Each retry therefore also
-                    ' sets bGetWs to True and raises LoadComplete and Disableloading while the new
-                    ' request is pending.
+                    bRetryPending = True
+                    ' Exit Sub still passes through the Finally block, which leaves bGetWs and
+                    ' the loading events alone while the new request is pending.
                     Exit Sub
                 End If
             End If
@@ -3144,18 +3146,20 @@ Public Class wcStockInfo
         Catch ex As Exception
             RaiseEvent SendErrorMsg("Sub WebService_ReturnValueCompleted ", ex.Message)
         Finally
-            ' Runs after every reply, successful or not. Requests are allowed again, a repaint is
-            ' scheduled and the loading indicator is switched off.
+            ' Runs after every reply, successful or not. Unless a retry is pending, requests are
+            ' allowed again, a repaint is scheduled and the loading indicator is switched off.
             FlagKeyDown = False
-            bGetWs = True
-            RefreshPictureBox()
-            'Raise LoadComplete to MainApp
-            If SymbolType = enumType.SYMBOL Then
-                RaiseEvent LoadComplete(m_SymbolList, "SET")
-            Else
-                RaiseEvent LoadComplete(m_SymbolList, "")
+            If Not bRetryPending Then
+                bGetWs = True
+                RefreshPictureBox()
+                'Raise LoadComplete to MainApp
+                If SymbolType = enumType.SYMBOL Then
+                    RaiseEvent LoadComplete(m_SymbolList, "SET")
+                Else
+                    RaiseEvent LoadComplete(m_SymbolList, "")
+                End If
+                RaiseEvent Disableloading()
             End If
-            RaiseEvent Disableloading()
         End Try
     End Sub
 
