@@ -324,9 +324,10 @@ Public Class clsNewsIDList
     Public Sub Save(ByVal strXmlPath As String)
         Try
             Dim ser As New XmlSerializer(GetType(clsNewsIDList))
-            Dim writer As New StreamWriter(strXmlPath & "\BCSMsg.xml")
-            ser.Serialize(writer, Me)
-            writer.Close()
+            Using writer As New StreamWriter(strXmlPath & "\BCSMsg.xml")
+                ser.Serialize(writer, Me)
+                writer.Close()
+            End Using
         Catch ex As Exception
             Throw New Exception("clsListOfReadMsg Sub Save " & ex.Message)
         End Try
