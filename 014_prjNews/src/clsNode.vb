@@ -221,7 +221,7 @@ Public Class clsNode
                         treeview.Nodes(Obj.StringID).Remove()
                     End If
                 Else
-                    If InStr(strTemp, "'" & Obj.StringID & "'") = 0 Then
+                    If InStr(strTemp, "'" & Obj.StringID & "'") = 0 AndAlso treeview.Nodes.ContainsKey(Obj.StringIDParent) Then
                         treeview.Nodes(Obj.StringIDParent).Nodes(Obj.StringID).Remove()
                     End If
                 End If
