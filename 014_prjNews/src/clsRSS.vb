@@ -69,16 +69,20 @@ Public Class clsRSS
             End If
 
             Dim ar As IAsyncResult = state.request.BeginGetResponse(New AsyncCallback(AddressOf ResponseCallback), state)
-            ' Blocks this worker thread until the response arrives or the request fails, so
-            ' EndGetResponse below does not wait again.
-            ar.AsyncWaitHandle.WaitOne()
+            ' Blocks this worker thread until the response arrives, the request fails or the
+            ' request timeout passes. On timeout the request is aborted, so EndGetResponse below
+            ' throws instead of waiting again.
+            If ar.AsyncWaitHandle.WaitOne(state.request.Timeout) = False Then
+                state.request.Abort()
+            End If
 
             state.response = DirectCast(state.request.EndGetResponse(ar), HttpWebResponse)
             stm = state.response.GetResponseStream()
         Catch ex As Exception
             If showError = False Then
                 If InStr(ex.Message, "(407) Proxy", CompareMethod.Text) > 0 Then
-                    wcNews.ToolStripLabel1.Text = ex.Message
+                    Dim msg As String = ex.Message
+                    wcNews.Invoke(New MethodInvoker(Sub() wcNews.ToolStripLabel1.Text = msg))
                 End If
             End If
             ' Set after any failure, so the 407 proxy message reaches the toolbar label at most
@@ -101,12 +105,18 @@ Public Class clsRSS
             state.response.Close()
             state = Nothing
         Catch ex As Exception
+        Finally
+            If state IsNot Nothing AndAlso state.response IsNot Nothing Then
+                state.response.Close()
+            End If
         End Try
         ' The first result for a URL is kept. A failed first fetch is stored as Nothing, which
         ' still counts as present for the click handler and shows an empty list.
-        If DetailRSS.ContainsKey(str_read) = False Then
-            DetailRSS.Add(str_read, rss_items)
-        End If
+        SyncLock DetailRSS
+            If DetailRSS.ContainsKey(str_read) = False Then
+                DetailRSS.Add(str_read, rss_items)
+            End If
+        End SyncLock
     End Sub
 
     Private Sub ProcessRSSItem(ByVal rssURL As String)
@@ -114,6 +124,7 @@ Public Class clsRSS
             ' One worker per URL is reused. Handlers are removed before being added because adding
             ' one twice would run DoWork twice per start. RemoveHandler on a handler that is not
             ' attached does nothing.
+            SyncLock ListOfBackgroundWorker
             If ListOfBackgroundWorker.ContainsKey(rssURL) Then
                 Dim bw As BackgroundWorker = ListOfBackgroundWorker(rssURL)
                 RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
@@ -132,6 +143,7 @@ Public Class clsRSS
                 ListOfBackgroundWorker.Add(rssURL, bw)
                 bw.RunWorkerAsync(rssURL)
             End If
+            End SyncLock
         Catch ex As Exception
             RaiseEvent SendLoging(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & _
                                     ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString & _
@@ -409,8 +421,7 @@ Public Class clsRSS
                     ' The offset minutes are added first, then the fixed 7 hours. With the example
                     ' above, 23:57:12 on 15 Jul becomes 04:57:12 on 16 Jul, then 11:57:12, printed
                     ' as "16/07/11 11:57:12".
-                    strReturn = CDate(strDate).AddMinutes(StrMin).ToString(FormatDateTime)
-                    strReturn = CDate(strReturn).AddHours(7).ToString(FormatDateTime)
+                    strReturn = CDate(strDate).AddMinutes(StrMin).AddHours(7).ToString(FormatDateTime)
                 ElseIf InStr(strDate, "+", CompareMethod.Text) > 0 Then
                     Dim strSplit As String() = strDate.Split("+")
                     strDate = ""
@@ -429,8 +440,7 @@ Public Class clsRSS
                         Dim mins As String = strMinSplit.Replace(tmp_type, "")
                         StrMin = CDbl(mins) * 60 + CDbl(tmp_type)
                     End If
-                    strReturn = CDate(strDate).AddMinutes(StrMin).ToString(FormatDateTime)
-                    strReturn = CDate(strReturn).AddHours(7).ToString(FormatDateTime)
+                    strReturn = CDate(strDate).AddMinutes(-CDbl(StrMin)).AddHours(7).ToString(FormatDateTime)
                 End If
             Else
                 If InStr(strDate, "-", CompareMethod.Text) > 0 Then
@@ -456,8 +466,7 @@ Public Class clsRSS
                         End If
                         StrMin = CDbl(mins) * 60 + CDbl(tmp_type)
                     End If
-                    strReturn = CDate(strDate).AddMinutes(StrMin).ToString(FormatDateTime)
-                    strReturn = CDate(strReturn).AddHours(7).ToString(FormatDateTime)
+                    strReturn = CDate(strDate).AddMinutes(StrMin).AddHours(7).ToString(FormatDateTime)
                 ElseIf InStr(strDate, "+", CompareMethod.Text) > 0 Then
                     Dim strSplit As String() = strDate.Split("+")
                     strDate = ""
@@ -479,8 +488,7 @@ Public Class clsRSS
                         End If
                         StrMin = CDbl(mins) * 60 + CDbl(tmp_type)
                     End If
-                    strReturn = CDate(strDate).AddMinutes(StrMin).ToString(FormatDateTime)
-                    strReturn = CDate(strReturn).AddHours(7).ToString(FormatDateTime)
+                    strReturn = CDate(strDate).AddMinutes(-CDbl(StrMin)).AddHours(7).ToString(FormatDateTime)
                 End If
             End If
         Catch ex As Exception
@@ -583,7 +591,7 @@ Public Class clsRSS
                 Dim kk As Integer = 9
             End If
             RaiseEvent SendLoging("Get " & rss_url)
-            state.request = DirectCast(System.Net.WebRequest.Create(rss_url), HttpWebRequest)
+            state.request = DirectCast(System.Net.WebRequest.Create(node.Tag.ToString.Trim), HttpWebRequest)
             state.request.Timeout = 10000
             If oProxy IsNot Nothing Then
                 state.request.Proxy = oProxy
@@ -592,6 +600,9 @@ Public Class clsRSS
             Dim stm As Stream = Nothing
             Try
                 Dim ar As IAsyncResult = state.request.BeginGetResponse(New AsyncCallback(AddressOf ResponseCallback), state)
+                If ar.AsyncWaitHandle.WaitOne(state.request.Timeout) = False Then
+                    state.request.Abort()
+                End If
                 state.response = DirectCast(state.request.EndGetResponse(ar), HttpWebResponse)
                 stm = state.response.GetResponseStream()
                 Dim xmlDoc As New XmlDocument
@@ -621,6 +632,10 @@ Public Class clsRSS
                             .not_request = False
                         End If
                     End With
+                End If
+            Finally
+                If state IsNot Nothing AndAlso state.response IsNot Nothing Then
+                    state.response.Close()
                 End If
             End Try
 
@@ -670,6 +685,7 @@ Public Class clsRSS
     Public Sub UpdateRSS(ByVal n As TreeNode)
         Try
             If n.Tag IsNot Nothing Then
+                SyncLock ListOfBackgroundWorker
                 If ListOfBackgroundWorker.ContainsKey(CStr(n.Tag)) Then
                     Dim bw As BackgroundWorker = ListOfBackgroundWorker(CStr(n.Tag))
                     ' The worker for this URL may have been set up by ProcessRSSItem with
@@ -687,9 +703,11 @@ Public Class clsRSS
                     Dim bw As New BackgroundWorker
                     RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
                     AddHandler bw.DoWork, AddressOf BGWorker_DoWork
+                    AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
                     ListOfBackgroundWorker.Add(CStr(n.Tag), bw)
                     bw.RunWorkerAsync(n)
                 End If
+                End SyncLock
             End If
         Catch ex As Exception
             RaiseEvent SendLoging(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & _
@@ -737,6 +755,7 @@ Public Class clsRSS
                                     Continue For
                                 End If
                             End If
+                            SyncLock ListOfBackgroundWorker
                             If ListOfBackgroundWorker.ContainsKey(key) Then
                                 Dim bw As BackgroundWorker = ListOfBackgroundWorker(key)
                                 RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
@@ -756,6 +775,7 @@ Public Class clsRSS
                                     bw.RunWorkerAsync(m)
                                 End If
                             End If
+                            End SyncLock
 
                         Catch ex As Exception
                             RaiseEvent SendLoging(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & _
