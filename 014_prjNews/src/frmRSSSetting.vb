@@ -41,7 +41,7 @@ Public Class frmRSSSetting
                 lstV.SubItems.Add(strTopic).Name = strTopic
                 lstV.SubItems.Add(strUrl).Name = strUrl
 
-                RaiseEvent AddNewRSS(ComboBox2.Text, strTopic, strUrl)
+                RaiseEvent AddNewRSS(ComboBox2.Text.Trim, strTopic, strUrl)
                 tbTopic.Text = ""
                 tbUrl.Text = ""
             End If
