@@ -413,6 +413,7 @@ Partial Public Class wcNews
         Dim arrstrData() As String
         Dim arrstrData1() As String
         Dim flagGetData As Boolean
+        Dim bRetryIssued As Boolean
         Try
             ' A failed or cancelled async call makes e.Result throw; Retstr then stays empty and
             ' the panel later shows "No Informations".
@@ -434,8 +435,10 @@ Partial Public Class wcNews
                 If intGetRetryNumber < intGetMaxRetryNumber Then
                     intGetRetryNumber = intGetRetryNumber + 1
                     GetWebServiceColumnist()
-                    ' Exit Sub still runs the Finally block below, which sets FlagGetWs to True
-                    ' again and hides the progress bar.
+                    ' Exit Sub still runs the Finally block below, which is skipped while the
+                    ' retry request is in flight. GetWebServiceColumnist clears FlagGetWs only
+                    ' when it sends one.
+                    bRetryIssued = Not FlagGetWs
                     Exit Sub
                 End If
             Else
@@ -479,6 +482,7 @@ Partial Public Class wcNews
         Catch ex As Exception
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString + ", " + System.Reflection.MethodBase.GetCurrentMethod().ToString, ex)
         Finally
+            If Not bRetryIssued Then
             FlagGetWs = True
             If (flagGetData AndAlso oNewsColumnist IsNot Nothing AndAlso oNewsColumnist.Count > 0) Then
                 tcColumnist.Dock = DockStyle.Fill
@@ -498,7 +502,7 @@ Partial Public Class wcNews
                 pnlColumnistContent.Controls.Add(lblErrorColumnist)
             End If
             ProgressBarColumnist.Visible = False
-
+            End If
         End Try
     End Sub
 
@@ -515,7 +519,18 @@ Partial Public Class wcNews
                 SetControlText(lblColumnistTop, "Please wait...")
                 FlagGetWs = False
                 If tcColumnist.TabPages.Count > 0 Then
+                    For Each oldColumist As clsColumnist In dictWebBrowsers.Values
+                        RemoveHandler oldColumist.oWebBrowser.ClickOpenLinkNewWindow, AddressOf oWebBrowser_ClickOpenLinkNewWindow
+                        RemoveHandler oldColumist.oWebBrowser.ItemChanged, AddressOf oWebBrowser_ItemChanged
+                    Next
+                    Dim oldPages As New List(Of TabPage)
+                    For Each tp As TabPage In tcColumnist.TabPages
+                        oldPages.Add(tp)
+                    Next
                     tcColumnist.TabPages.Clear()
+                    For Each tp As TabPage In oldPages
+                        tp.Dispose()
+                    Next
                 End If
                 tcColumnist.Visible = False
                 ProgressBarColumnist.Visible = True
