@@ -419,7 +419,7 @@ Partial Public Class wcNews
             ' Settings come first from dictPageInfo for this tab object, then from
             ' dictTempTabPages by tab name. Otherwise the defaults apply: WhereDate 1, previous 3
             ' "M", today to today, with multimedia.
-            If Not dictPageInfo.ContainsKey(TabControl1.SelectedTab) Then
+            If dictPageInfo Is Nothing OrElse Not dictPageInfo.ContainsKey(TabControl1.SelectedTab) Then
                 If Not dictTempTabPages.ContainsKey(TabControl1.SelectedTab.Name) Then
                     nWhereDate = 1
                     strPrevtype = "M"
@@ -456,7 +456,7 @@ Partial Public Class wcNews
             MultimediaType = nMultiMedia
 
             ' Copy the settings into oTopicNews so its next query uses this tab's settings. Any
-            ' exception above skips this step silently, so the previous settings stay.
+            ' exception above skips this step and is reported, so the previous settings stay.
             oTopicNews.obj.intWheredate = CInt(WhereDate)
             oTopicNews.obj.strPrevnum = CStr(PrevNum)
             oTopicNews.obj.strPrevtype = PrevTypeDate
@@ -464,6 +464,7 @@ Partial Public Class wcNews
             oTopicNews.obj.strEnddate = EndDate
             oTopicNews.obj.strStartdate = StartDate
         Catch ex As Exception
+            DetectErrorMsg(MethodBase.GetCurrentMethod().DeclaringType.ToString + ", " + System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
         End Try
 
 
