@@ -280,11 +280,9 @@ Partial Public Class wcNews
                                             If m_Multimedia <> Multimedia.without_multimedia Then
                                                 intMulti = 7
                                             Else
-                                                ' Exit Sub leaves the whole method, not just this
-                                                ' record. Later records are not listed, the
-                                                ' no-result row and SendSourceNameToMain are
-                                                ' skipped, and only the Finally block runs.
-                                                Exit Sub
+                                                ' Continue For skips only this record. Later
+                                                ' records are still listed.
+                                                Continue For
                                             End If
                                         End If
 
@@ -307,9 +305,9 @@ Partial Public Class wcNews
                                         intMulti = 8
                                     End If
                                     strSymbols = ""
-                                    ' strSource is not reset per record, so an empty source field
-                                    ' reuses the previous record's source.
-                                    If strList(4) <> "" Then strSource = oSource.CheckSource(strList(4))
+                                    ' strSource is reset per record, so an empty source field
+                                    ' gives no source.
+                                    If strList(4) <> "" Then strSource = oSource.CheckSource(strList(4)) Else strSource = ""
                                     If strList(0) <> "" Then
 
                                         strSymbols = oEncryptDecrypt.Decode(strList(0))
@@ -339,6 +337,7 @@ Partial Public Class wcNews
                                     ' 3, the date part and field 7; the second holds the decoded
                                     ' symbols, source, symbol name, date and co.
                                     oListView.ListViewMakeRow(strList(5), PageActive.ListView, intMulti, strList(3) & ";" & tmpchar(0) & ";" & strList(7), strSymbols & ";" & strSource & ";" & strSymbolname & ";" & strDate & ";" & strCo, strRowSymbol)
+                                    Dim intRow As Integer = PageActive.ListView.Items.Count - 1
 
                                     ' Colour order: hot news uses only m_HotNewsColor. Otherwise,
                                     ' with highlight checked, a sector colour is applied and then
@@ -346,12 +345,12 @@ Partial Public Class wcNews
                                     ' news-type colour is used, and NewsForeColor is the last
                                     ' resort.
                                     If intMulti = 3 Then
-                                        oListView.ListViewMakeForeColor(PageActive.ListView, int_i, m_HotNewsColor)
+                                        oListView.ListViewMakeForeColor(PageActive.ListView, intRow, m_HotNewsColor)
                                     Else
                                         Dim bFound As Boolean = False
                                         If strList(6) <> "" AndAlso frmOptionsNews.CheckBox_highlight.Checked Then
                                             If HashSector.Contains(strList(6)) Then
-                                                oListView.ListViewMakeForeColor(PageActive.ListView, int_i, HashSector.Item(strList(6)))
+                                                oListView.ListViewMakeForeColor(PageActive.ListView, intRow, HashSector.Item(strList(6)))
                                                 bFound = True
                                             End If
                                         End If
@@ -361,7 +360,7 @@ Partial Public Class wcNews
                                             ' decoded strSymbols, so its keys must be in the form
                                             ' the service sends.
                                             If HashStock.Contains(strList(0)) Then
-                                                oListView.ListViewMakeForeColor(PageActive.ListView, int_i, HashStock.Item(strList(0)))
+                                                oListView.ListViewMakeForeColor(PageActive.ListView, intRow, HashStock.Item(strList(0)))
                                                 bFound = True
                                             End If
                                         End If
@@ -387,7 +386,7 @@ Partial Public Class wcNews
                                                                 End If
 
                                                                 Dim newsColor As System.Drawing.Color = System.Drawing.ColorTranslator.FromHtml(dictNewsTypeColor.Item(item))
-                                                                oListView.ListViewMakeForeColor(PageActive.ListView, int_i, newsColor)
+                                                                oListView.ListViewMakeForeColor(PageActive.ListView, intRow, newsColor)
                                                                 bFound = True
                                                                 Exit For
                                                             End If
@@ -401,7 +400,7 @@ Partial Public Class wcNews
                                         End If
 
                                         If Not bFound AndAlso (Not NewsForeColor Is Nothing) AndAlso NewsForeColor.result Then
-                                            oListView.ListViewMakeForeColor(PageActive.ListView, int_i, NewsForeColor.color)
+                                            oListView.ListViewMakeForeColor(PageActive.ListView, intRow, NewsForeColor.color)
                                         End If
 
                                     End If
@@ -429,7 +428,7 @@ Partial Public Class wcNews
         Catch ex As Exception
             Call ModuleNews.DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod.ToString, ex, "")
         Finally
-            ' This also runs after an exception or the early Exit Sub, so the loading state always
+            ' This also runs after an exception, so the loading state always
             ' ends and Reset comes back.
             FlagGetWs = True
             Button_reset.Enabled = True
@@ -499,9 +498,10 @@ Partial Public Class wcNews
     Private Sub webBrowser1_Navigated(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs)
         Try
             If sender IsNot Nothing AndAlso ((CType(sender, clsExtendedWebBrowser)).Document IsNot Nothing) AndAlso ((CType(sender, clsExtendedWebBrowser)).Document.Window IsNot Nothing) Then
-                ' The handler is attached again on every navigation and progress event with no
-                ' RemoveHandler. A window can collect several copies, and each one just sets
+                ' The handler is attached again on every navigation and progress event; any
+                ' earlier copy is removed first, so a window holds one, which just sets
                 ' Handled.
+                RemoveHandler CType(sender, clsExtendedWebBrowser).Document.Window.Error, New HtmlElementErrorEventHandler(AddressOf Script_Error)
                 AddHandler CType(sender, clsExtendedWebBrowser).Document.Window.Error, New HtmlElementErrorEventHandler(AddressOf Script_Error)
             End If
         Catch ex As Exception
@@ -511,6 +511,7 @@ Partial Public Class wcNews
 
     Private Sub webBrowser1_NavigatingExtended(ByVal sender As Object, ByVal e As clsWebBrowserNavigator)
         If sender IsNot Nothing AndAlso ((CType(sender, clsExtendedWebBrowser)).Document IsNot Nothing) AndAlso ((CType(sender, clsExtendedWebBrowser)).Document.Window IsNot Nothing) Then
+            RemoveHandler CType(sender, clsExtendedWebBrowser).Document.Window.Error, New HtmlElementErrorEventHandler(AddressOf Script_Error)
             AddHandler CType(sender, clsExtendedWebBrowser).Document.Window.Error, New HtmlElementErrorEventHandler(AddressOf Script_Error)
         End If
     End Sub
@@ -524,6 +525,7 @@ Partial Public Class wcNews
 
     Private Sub webBrowser1_ProgressChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserProgressChangedEventArgs)
         If sender IsNot Nothing AndAlso ((CType(sender, clsExtendedWebBrowser)).Document IsNot Nothing) AndAlso ((CType(sender, clsExtendedWebBrowser)).Document.Window IsNot Nothing) Then
+            RemoveHandler CType(sender, clsExtendedWebBrowser).Document.Window.Error, New HtmlElementErrorEventHandler(AddressOf Script_Error)
             AddHandler CType(sender, clsExtendedWebBrowser).Document.Window.Error, New HtmlElementErrorEventHandler(AddressOf Script_Error)
         End If
     End Sub
