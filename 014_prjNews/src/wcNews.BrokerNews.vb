@@ -258,12 +258,13 @@ Partial Public Class wcNews
 
             If CStr(Dir(strXMLPath & "\" & "BCSMsg" & ".xml")) <> "" Then
                 Dim xs As XmlSerializer = New XmlSerializer(GetType(clsNewsIDList))
-                Dim Reader As StreamReader = New StreamReader(strXMLPath & "\" & "BCSMsg" & ".xml")
-                Dim o As clsNewsIDList = Nothing
-                o = xs.Deserialize(Reader)
-                oListOfReadMsg = New clsNewsIDList
-                oListOfReadMsg = o
-                Reader.Close()
+                Using Reader As StreamReader = New StreamReader(strXMLPath & "\" & "BCSMsg" & ".xml")
+                    Dim o As clsNewsIDList = Nothing
+                    o = xs.Deserialize(Reader)
+                    oListOfReadMsg = New clsNewsIDList
+                    oListOfReadMsg = o
+                    Reader.Close()
+                End Using
             Else
                 ' With no saved file, an empty list is written so the file exists for later reads.
                 ' Any error is swallowed, which can leave oListOfReadMsg as Nothing;
@@ -314,6 +315,7 @@ Partial Public Class wcNews
     End Sub
 
     Private Sub ws_ReturnValueCompleted(ByVal sender As Object, ByVal e As OnlineAsset.Libraries.WebService.wsRef.ReturnValueCompletedEventArgs) Handles ws.ReturnValueCompleted
+        Dim bRetryIssued As Boolean
         Try
             Dim strTemp = ""
             Try
@@ -324,7 +326,10 @@ Partial Public Class wcNews
                 ' the worker, and the Finally still runs.
                 intGetWebServiceBrokerNewsNumber = intGetWebServiceBrokerNewsNumber + 1
                 If intGetWebServiceBrokerNewsNumber <= 15 Then
+                    FlagGetWs = True
                     Call GetWebService()
+                    bRetryIssued = True
+                    Exit Sub
                 Else
                     Exit Sub
                 End If
@@ -335,10 +340,13 @@ Partial Public Class wcNews
         Catch ex As Exception
             ModuleNews.DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString() & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString(), ex, "")
         Finally
-            ' Runs on every outcome, including the early return. So tab switching is re-enabled
-            ' and LoadComplete is raised before the worker has filled the list.
-            FlagGetWs = True
-            RaiseEvent LoadComplete("", "")
+            ' Runs on every outcome, including the early return. Unless a retry is in flight, tab
+            ' switching is re-enabled and LoadComplete is raised before the worker has filled the
+            ' list.
+            If Not bRetryIssued Then
+                FlagGetWs = True
+                RaiseEvent LoadComplete("", "")
+            End If
         End Try
     End Sub
 
@@ -411,6 +419,7 @@ Partial Public Class wcNews
         Try
             lvBCSNews.SuspendLayout()
             lvBCSNews.Items.Clear()
+            lvTradeLineOrderLog.Items.Clear()
             If Trim(strTemp) <> "" Then
                 aryTemp = Strings.Split(strTemp, "|")
                 For i As Integer = 0 To UBound(aryTemp)
@@ -487,7 +496,7 @@ Partial Public Class wcNews
                             strTradeLineCondId = aryItem(14)
                             strUser = aryItem(15)
                             strBroker = aryItem(16)
-                            strAcct = aryItem(17)
+                            strAcct = If(aryItem.Length > 17, aryItem(17), "")
                             With oTradeLine
                                 .title = strTitle
                                 .id = strID
