@@ -164,7 +164,7 @@ Partial Public Class wcNews
                 With oItemNewsRow
                     .id = strID
                     .title = strTitle
-                    .lang = strFileName
+                    .lang = strLang
                     .service_id = strService_id
                     .timestamp = strTimeStamp
                     .img_idx = iImageIndex
