@@ -165,7 +165,7 @@ Partial Public Class wcNews
 
                     CheckPageBotton()
                     CheckWhereDate()
-                    frmOptionsNews.ComboBox_time.SelectedIndex = 2
+                    If PrevTypeDate <> "H" AndAlso PrevTypeDate <> "D" Then frmOptionsNews.ComboBox_time.SelectedIndex = 2
 
                     SetBgColor()
                     SetFontSize()
