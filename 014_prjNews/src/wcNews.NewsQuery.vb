@@ -166,12 +166,12 @@ Partial Public Class wcNews
                     Language = Language.Eng
                     Button_language.Image = My.Resources.ENG
                 End If
-                ModuleNews.frmOptionsNews.TreeView_sector_eng.Visible = False
-                ModuleNews.frmOptionsNews.TreeView_sector_th.Visible = True
-                ModuleNews.frmOptionsNews.TreeView_category_eng.Visible = False
-                ModuleNews.frmOptionsNews.TreeView_category_th.Visible = True
-                ModuleNews.frmOptionsNews.TreeView_highlight_eng.Visible = False
-                ModuleNews.frmOptionsNews.TreeView_highlight_th.Visible = True
+                ModuleNews.frmOptionsNews.TreeView_sector_eng.Visible = Flag
+                ModuleNews.frmOptionsNews.TreeView_sector_th.Visible = Not Flag
+                ModuleNews.frmOptionsNews.TreeView_category_eng.Visible = Flag
+                ModuleNews.frmOptionsNews.TreeView_category_th.Visible = Not Flag
+                ModuleNews.frmOptionsNews.TreeView_highlight_eng.Visible = Flag
+                ModuleNews.frmOptionsNews.TreeView_highlight_th.Visible = Not Flag
             ElseIf m_Language = Language.Thai Then
                 If Flag = False Then
                     Language = Language.ThaiEng
@@ -180,12 +180,12 @@ Partial Public Class wcNews
                     Language = Language.Thai
                     Button_language.Image = My.Resources.thai
                 End If
-                ModuleNews.frmOptionsNews.TreeView_sector_eng.Visible = True
-                ModuleNews.frmOptionsNews.TreeView_sector_th.Visible = False
-                ModuleNews.frmOptionsNews.TreeView_category_eng.Visible = True
-                ModuleNews.frmOptionsNews.TreeView_category_th.Visible = False
-                ModuleNews.frmOptionsNews.TreeView_highlight_eng.Visible = True
-                ModuleNews.frmOptionsNews.TreeView_highlight_th.Visible = False
+                ModuleNews.frmOptionsNews.TreeView_sector_eng.Visible = Not Flag
+                ModuleNews.frmOptionsNews.TreeView_sector_th.Visible = Flag
+                ModuleNews.frmOptionsNews.TreeView_category_eng.Visible = Not Flag
+                ModuleNews.frmOptionsNews.TreeView_category_th.Visible = Flag
+                ModuleNews.frmOptionsNews.TreeView_highlight_eng.Visible = Not Flag
+                ModuleNews.frmOptionsNews.TreeView_highlight_th.Visible = Flag
             ElseIf m_Language = Language.ThaiEng Then
                 If Flag = False Then
                     Language = Language.Eng
