@@ -65,9 +65,9 @@ Partial Public Class wcNews
             'ASSET-130, AddForeignIndexPrefix
             If sSymbolList <> "" Then
                 sCategories = CStr(sCategoryID).Split(";"c)
-                ' Indexes 0 to 4 need at least five ';'-separated parts in the category ID. Fewer
-                ' raise an exception that the outer handler logs, and the message is dropped.
-                If sSymbolList <> "" AndAlso CheckNewsCatIsForeignIndexNews(sCategories(0), sCategories(1), sCategories(2), sCategories(3), sCategories(4)) AndAlso CheckNewsSymbolIsForeignIndexNews(sSymbolList) AndAlso SymbolPrefixForeignIndex <> "" Then
+                ' Indexes 0 to 4 need at least five ';'-separated parts in the category ID. With
+                ' fewer, the prefix check is skipped.
+                If sSymbolList <> "" AndAlso sCategories.Length >= 5 AndAlso CheckNewsCatIsForeignIndexNews(sCategories(0), sCategories(1), sCategories(2), sCategories(3), sCategories(4)) AndAlso CheckNewsSymbolIsForeignIndexNews(sSymbolList) AndAlso SymbolPrefixForeignIndex <> "" Then
                     sSymbolList = SymbolPrefixForeignIndex & sSymbolList
                 End If
             End If
@@ -283,12 +283,12 @@ Partial Public Class wcNews
                                     ElseIf dictIndustry.ContainsKey(sTabID) AndAlso sIndustryName <> "" AndAlso dictIndustry(sTabID).Contains(sIndustryName) Then
                                         objListViewItem = Nothing
                                         Call CheckClearNotFoundData(oNewsTab.ListView)
-                                        If objNewsForeColorItem IsNot Nothing AndAlso oNewsTab.Create Then oListView.ListViewMakeForeColor(oNewsTab.ListView, 0, objNewsForeColorItem.color)
                                         objListViewItem = oListView.ListViewDataIn(sCategoryID, oNewsTab.ListView, iMarkBold, _
                                                                sSequenceNumber & ";" & strArray(0) & ";" & sMapProviderText, _
                                                                sNewsBriefInfo, _
                                                                oPage, _
                                                                sSymbolList & ";" & sMapPriorProviderName & ";" & sNewsScreen & ";" & sNewsSuppressed & ";" & sNewsText)
+                                        If objNewsForeColorItem IsNot Nothing AndAlso oNewsTab.Create Then oListView.ListViewMakeForeColor(oNewsTab.ListView, 0, objNewsForeColorItem.color)
 
                                         Dim timer As New System.Timers.Timer
                                         Dim Flash As New clsFlash(objListViewItem, m_BgColor, m_FlashColor)
