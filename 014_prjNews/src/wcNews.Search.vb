@@ -142,11 +142,9 @@ Partial Public Class wcNews
                                             If m_Multimedia <> Multimedia.without_multimedia Then
                                                 strSubImageName = 7
                                             Else
-                                                ' Return leaves the whole method, so later rows are
-                                                ' not listed and the empty-result row and
-                                                ' SendSourceNameToMain are skipped. Finally still
-                                                ' runs.
-                                                Return
+                                                ' The row is skipped and listing continues with
+                                                ' the next row.
+                                                Continue For
                                             End If
                                         End If
                                     End If
@@ -210,12 +208,12 @@ Partial Public Class wcNews
                                     ' Premium rows always get the hot-news colour, and no other
                                     ' colour rule is applied to them.
                                     If strSubImageName = 3 Then  'premiun news change color to red.
-                                        oListView.ListViewMakeForeColor(ListView_news, int_i, m_HotNewsColor)
+                                        oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, m_HotNewsColor)
                                     Else
                                         If ArrCol(6) <> "" Then
                                             If ModuleNews.frmOptionsNews.CheckBox_highlight.Checked = True Then
                                                 If HashSector.Contains(ArrCol(6)) = True Then
-                                                    oListView.ListViewMakeForeColor(ListView_news, int_i, HashSector(ArrCol(6)))
+                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashSector(ArrCol(6)))
                                                     bCheckOther = True
                                                 End If
 
@@ -230,7 +228,7 @@ Partial Public Class wcNews
                                             ' so a row matching both ends up in the stock colour.
                                             If ModuleNews.frmOptionsNews.CheckBox_highlight.Checked = True Then
                                                 If HashStock.Contains(oEncryptDecrypt.Decode(ArrCol(0))) = True Then
-                                                    oListView.ListViewMakeForeColor(ListView_news, int_i, HashStock(oEncryptDecrypt.Decode(ArrCol(0))))
+                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashStock(oEncryptDecrypt.Decode(ArrCol(0))))
                                                     bCheckOther = True
                                                 End If
                                             End If
@@ -248,7 +246,7 @@ Partial Public Class wcNews
                                                                 Exit For
                                                             End If
                                                             Dim NewColor = ColorTranslator.FromHtml(dictNewsTypeColor.Item(key))
-                                                            oListView.ListViewMakeForeColor(ListView_news, int_i, NewColor)
+                                                            oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, NewColor)
                                                             bCheckOther = True
                                                             Exit For
                                                         End If
@@ -262,7 +260,7 @@ Partial Public Class wcNews
 
 
                                         If bCheckOther = False AndAlso strHeadLineResult Is Nothing = False AndAlso strHeadLineResult.result Then
-                                            oListView.ListViewMakeForeColor(ListView_news, int_i, strHeadLineResult.color)
+                                            oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, strHeadLineResult.color)
                                         End If
                                     End If
                                 End If
@@ -439,9 +437,9 @@ Partial Public Class wcNews
             ' This runs after both branches, so the unit is always "M" after a reset.
             PrevTypeDate = "M"
 
-            ' TempHashStock is not cleared here, so AddHighlightSymbol still rejects symbols that
-            ' were added before a reset.
+            ' TempHashStock is cleared along with the stock list.
             HashStock.Clear()
+            TempHashStock.Clear()
             HashSector.Clear()
 
             Me.HighLightStock = ""
@@ -528,7 +526,7 @@ Partial Public Class wcNews
         Try
             Dim strTmp As String = ""
             Dim oColor As New Color()
-            If Not strSymbol = String.Empty AndAlso Not TempHashStock.Contains(strSymbol) Then
+            If Not strSymbol = String.Empty AndAlso Not TempHashStock.Contains(strSymbol.ToUpper) Then
                 strTmp = strSymbol.ToUpper
             Else
                 Return
