@@ -397,7 +397,7 @@ Partial Public Class wcNews
                 For Each pageObj As clsTabPageData In dictPageInfo.Values
                     Dim prevnum_real_other = 3
                     If pageObj.WhereDate <> TypeDate.Current Then
-                        Dim prevnum_value As Integer = CInt(pageObj.WhereDate)
+                        Dim prevnum_value As Integer = CInt(Val(pageObj.Prevnum))
                         If prevnum_value < 3 Then
                             prevnum_real_other = 3
                         Else
