@@ -12,13 +12,17 @@ Public Class DrawingItem
             Using p As New Pen(BorderColor)
                 Using sf As New StringFormat
                     Dim tS As SizeF
-                    gDC.FillRectangle(New SolidBrush(BackColor), Rect)
+                    Using bb As New SolidBrush(BackColor)
+                        gDC.FillRectangle(bb, Rect)
+                    End Using
                     gDC.DrawRectangle(p, Rect)
                     ControlPaint.DrawBorder3D(gDC, Rect, Style3D)
                     tS = gDC.MeasureString(Text, FontOfText, Rect.Width)
                     ' Centres the measured text in Rect: Left 10, Width 100 and text width 40 give
                     ' x = 10 + 50 - 20 = 40.
-                    gDC.DrawString(Text, FontOfText, New SolidBrush(ForeColor), Rect.Left + (Rect.Width / 2) - (tS.Width / 2), Rect.Top + (Rect.Height / 2) - (tS.Height / 2), sf)
+                    Using tb As New SolidBrush(ForeColor)
+                        gDC.DrawString(Text, FontOfText, tb, Rect.Left + (Rect.Width / 2) - (tS.Width / 2), Rect.Top + (Rect.Height / 2) - (tS.Height / 2), sf)
+                    End Using
                 End Using
             End Using
         End If
