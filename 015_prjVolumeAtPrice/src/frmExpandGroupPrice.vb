@@ -209,7 +209,9 @@ Public Class frmExpandGroupPrice
     ''' The grid paints into PictureBox1, so wheel events reaching the form are handed on to it.
     ''' </summary>
     Private Sub frmExpandGroupPrice_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
-        Me.StockGridList.OnMouseWheel(sender, e)
+        If Me.StockGridList IsNot Nothing Then
+            Me.StockGridList.OnMouseWheel(sender, e)
+        End If
     End Sub
 
     Friend WithEvents StockGridList As OnlineAsset.Libraries.StockGridView.StockGridList
