@@ -979,6 +979,7 @@ Public Class wcVolumeAtPrice
                         lbGroupPeriod.Visible = True
                         tsComboxGroupPrice.Visible = True
                         tsTextBoxPeriod.Visible = True
+                        tsButtonExpand.Visible = True
                         tsComboxGroupPrice.Enabled = True
                         ' Index 0 is "UnGroup" and index 1 is "Group By Price", in the
                         ' designer's item order.
@@ -1747,11 +1748,13 @@ Public Class wcVolumeAtPrice
 
         Try
             If bLoaded AndAlso oGraphPanel.bGetWs Then
-                If doGroupByPrice Then
-                    oGraphPanel.OnMouseClick(Graphics.FromHwnd(PictureBox1.Handle), e.X, e.Y, ComboBox1.Width, oGraphPanel.GraphGroupItems)
-                Else
-                    oGraphPanel.OnMouseClick(Graphics.FromHwnd(PictureBox1.Handle), e.X, e.Y, ComboBox1.Width, oGraphPanel.GraphItems)
-                End If
+                Using g As Graphics = Graphics.FromHwnd(PictureBox1.Handle)
+                    If doGroupByPrice Then
+                        oGraphPanel.OnMouseClick(g, e.X, e.Y, ComboBox1.Width, oGraphPanel.GraphGroupItems)
+                    Else
+                        oGraphPanel.OnMouseClick(g, e.X, e.Y, ComboBox1.Width, oGraphPanel.GraphItems)
+                    End If
+                End Using
 
                 If oGraphPanel.oldRect.IsEmpty = False Then
                     ' The previously highlighted area is invalidated so the old highlight is
