@@ -63,6 +63,7 @@ Public Class clsCalSpread
     ''' </summary>
     Public Sub GetDC()
         Try
+            If gDC IsNot Nothing Then gDC.Dispose()
             gDC = Graphics.FromHwnd(PictureBox.Handle)
             oGridLeft.gDC = gDC
             oGridCenter.gDC = gDC

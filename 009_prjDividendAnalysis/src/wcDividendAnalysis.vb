@@ -852,6 +852,7 @@ Public Class wcDividendAnalysis
     ''' gDC.
     ''' </summary>
     Private Sub GetDC()
+        If gDC IsNot Nothing Then gDC.Dispose()
         gDC = Graphics.FromHwnd(PictureBox1.Handle)
         oGridHead.gDC = gDC
     End Sub

@@ -1777,6 +1777,7 @@ Public Class wcNetProfitAnalysis
     ''' Each call creates a new Graphics for PictureBox2, where the table draws its cells.
     ''' </summary>
     Private Sub GetDC()
+        If gDC IsNot Nothing Then gDC.Dispose()
         gDC = Graphics.FromHwnd(Me.PictureBox2.Handle)
     End Sub
 #End Region
