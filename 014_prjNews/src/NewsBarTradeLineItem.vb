@@ -15,7 +15,7 @@ Public Class NewsBarTradeLineItem
     ''' <summary>
     ''' Holds the creation time unless it is overwritten.
     ''' </summary>
-    Public timestamp As String = Now.ToString("yyyy-MM-dd HH:mm:ss")
+    Public timestamp As String = Now.ToString("yyyy-MM-dd HH:mm:ss", oGlobalCulture)
     Public user_id As String = ""
     Public status As String = ""
     Public service_id As String = ""
