@@ -152,6 +152,11 @@ Public Class Part006Tests
             ' Volume 50 + 80 = 130, value 50 * 10 + 80 * 11 = 1380, cost 1380 / 130 = 10.615.
             Assert.Equal({"AAA", "10.40", "0.40", "4.00", "10.62", "-2.07", "1,380.00"},
                          Enumerable.Range(1, 7).Select(Function(c) grid.TextMatrix(9, c)).ToArray())
+            ' A record without a price counts its volume growth at 0: value 80 * 11 = 880.
+            Peek(w, "oData").RowActive = 10
+            Invoke(w, "ws_ReturnValueCompleted", w.ws, Reply("2024-01-02##2024-01-04##3##BBB," &
+                "10.00;100;10;10.00;9.50;12.00;7.00|10.50;150;;10.20;9.50;12.00;7.00|10.40;230;11;10.40;9.50;12.00;7.00"))
+            Assert.Equal("880.00", grid.TextMatrix(10, 7))
         End Using
     End Sub
 

@@ -90,6 +90,18 @@ Public Class Part011Tests
     End Sub
 
     <Fact>
+    Public Sub AColourChangeRepaintsWithTheSameColumnWidths()
+        Dim setup As Host011 = Nothing
+        Using form As Form = Loaded(setup)
+            Dim w As wcShortFinancial = setup.Widget
+            Dim last As Integer = w.oGridlist.Cols
+            Dim width As Double = w.dictKeepSizeCol(last)
+            w.UpColor = Color.Teal
+            Assert.Equal(width, w.dictKeepSizeCol(last))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RowPickerAddsAndRemovesRows()
         Dim setup As Host011 = Nothing
         Using form As Form = Loaded(setup)

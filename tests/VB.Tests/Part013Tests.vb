@@ -177,11 +177,15 @@ Public Class Part013Tests
         Using form As Form = Show(setup)
             WaitLoaded(setup, "ALPHA")
             setup.Widget.ComboBox.AutoCompleteCustomSource.Add("UNLISTED")
+            Dim completes As Integer = 0
             AddHandler setup.Widget.StartGetWs, Sub(s, t) requests += 1
+            AddHandler setup.Widget.LoadComplete, Sub(s, t) completes += 1
             Enter(setup, "UNLISTED")
             Assert.True(WaitFor(Function() requests = 8 AndAlso CBool(Peek(setup.Widget, "bGetWs"))))
             Pump(300)
             Assert.Equal(8, requests)
+            ' While a retry is pending the load is not complete.
+            Assert.Equal(1, completes)
             Assert.Equal("UNLISTED", Cell(setup, 1))
             Assert.Equal("", Cell(setup, 2))
         End Using

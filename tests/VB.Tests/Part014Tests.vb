@@ -276,6 +276,11 @@ Public Class Part014Tests
         Assert.True(lv.Visible)
         Assert.Equal("BUY BETA 500 @ 142.50 (O)", lv.Items(0).SubItems(1).Text)
         Assert.Equal({"Trade Line Order Log"}, Ctl(Of TabControl)(w, "TabControl1").TabPages.Cast(Of TabPage)().Select(Function(p) p.Text))
+        ' The platform's refresh of the broker news lists the server's orders again, not twice.
+        Dim first As ListViewItem = lv.Items(0)
+        w.GetWebService()
+        Assert.True(TestHost.WaitFor(Function() lv.Items.Count > 3 OrElse lv.Items(0) IsNot first))
+        Assert.Equal(3, lv.Items.Count)
         Dim host = CType(oSetup, Host014T)
         host.Order("delta s 200 198 m")
         Assert.Matches("^SELL DELTA matched at \d\d/\d\d/\d{4} ", lv.Items(0).SubItems(1).Text)
@@ -315,13 +320,14 @@ Public Class Part014Tests
         Dim items As New List(Of String)
         AddHandler rss.AddItemRSSToListView, Sub(d, t, l) items.Add(d & "|" & t & "|" & l)
         Dim doc As New XmlDocument
-        doc.LoadXml("<rss><channel><item><title>A</title><link>http://x/a</link><pubDate>Thu, 02 Jan 2025 03:30:00 GMT</pubDate></item></channel></rss>")
+        doc.LoadXml("<rss><channel><item><title>A</title><link>http://x/a</link><pubDate>Thu, 02 Jan 2025 03:30:00 GMT</pubDate></item>" &
+                    "<item><title>C</title><link>http://x/c</link><pubDate>Thu, 02 Jan 2025 10:30:00 +0700</pubDate></item></channel></rss>")
         rss.SetValueToListView(doc.SelectNodes("rss/channel/item"), Nothing)
         Dim atom As New XmlDocument
         atom.LoadXml("<feed xmlns='http://www.w3.org/2005/Atom'><entry><title>B</title><link type='text/html' href='http://x/b'/><updated>2025-01-02T03:30:00-00:00</updated></entry></feed>")
         rss.SetValueToListView(atom.GetElementsByTagName("entry"), Nothing)
-        Assert.True(TestHost.WaitFor(Function() items.Count = 2))
-        Assert.Equal({"02/01/25 10:30:00|A|http://x/a", "02/01/25 10:30:00|B|http://x/b"}, items.OrderBy(Function(x) x))
+        Assert.True(TestHost.WaitFor(Function() items.Count = 3))
+        Assert.Equal({"02/01/25 10:30:00|A|http://x/a", "02/01/25 10:30:00|B|http://x/b", "02/01/25 10:30:00|C|http://x/c"}, items.OrderBy(Function(x) x))
         oForm.Close()
     End Sub
 
