@@ -587,9 +587,6 @@ Public Class clsRSS
             ' Lowercased and trimmed so it matches the keys in dictRssFeedProblems, which
             ' oTimerRSS_Elapsed also lowercases.
             rss_url = node.Tag.ToString.Trim.ToLower()
-            If InStr(rss_url, "http://www.pantip.com/rss_cafe/xml/silom.xml", CompareMethod.Text) > 0 Then
-                Dim kk As Integer = 9
-            End If
             RaiseEvent SendLoging("Get " & rss_url)
             state.request = DirectCast(System.Net.WebRequest.Create(node.Tag.ToString.Trim), HttpWebRequest)
             state.request.Timeout = 10000
