@@ -326,7 +326,6 @@ Public Class clsNewsIDList
             Dim ser As New XmlSerializer(GetType(clsNewsIDList))
             Using writer As New StreamWriter(strXmlPath & "\BCSMsg.xml")
                 ser.Serialize(writer, Me)
-                writer.Close()
             End Using
         Catch ex As Exception
             Throw New Exception("clsListOfReadMsg Sub Save " & ex.Message)

@@ -259,11 +259,7 @@ Partial Public Class wcNews
             If CStr(Dir(strXMLPath & "\" & "BCSMsg" & ".xml")) <> "" Then
                 Dim xs As XmlSerializer = New XmlSerializer(GetType(clsNewsIDList))
                 Using Reader As StreamReader = New StreamReader(strXMLPath & "\" & "BCSMsg" & ".xml")
-                    Dim o As clsNewsIDList = Nothing
-                    o = xs.Deserialize(Reader)
-                    oListOfReadMsg = New clsNewsIDList
-                    oListOfReadMsg = o
-                    Reader.Close()
+                    oListOfReadMsg = xs.Deserialize(Reader)
                 End Using
             Else
                 ' With no saved file, an empty list is written so the file exists for later reads.
