@@ -125,24 +125,24 @@ Public Class clsRSS
             ' one twice would run DoWork twice per start. RemoveHandler on a handler that is not
             ' attached does nothing.
             SyncLock ListOfBackgroundWorker
-            If ListOfBackgroundWorker.ContainsKey(rssURL) Then
-                Dim bw As BackgroundWorker = ListOfBackgroundWorker(rssURL)
-                RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
-                RemoveHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                AddHandler bw.DoWork, AddressOf BGWorker1_DoWork
-                AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                ' RunWorkerAsync throws while the worker is busy, so a fetch still running absorbs
-                ' this request.
-                If bw.IsBusy = False Then
+                If ListOfBackgroundWorker.ContainsKey(rssURL) Then
+                    Dim bw As BackgroundWorker = ListOfBackgroundWorker(rssURL)
+                    RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
+                    RemoveHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                    AddHandler bw.DoWork, AddressOf BGWorker1_DoWork
+                    AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                    ' RunWorkerAsync throws while the worker is busy, so a fetch still running absorbs
+                    ' this request.
+                    If bw.IsBusy = False Then
+                        bw.RunWorkerAsync(rssURL)
+                    End If
+                Else
+                    Dim bw As New BackgroundWorker
+                    AddHandler bw.DoWork, AddressOf BGWorker1_DoWork
+                    AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                    ListOfBackgroundWorker.Add(rssURL, bw)
                     bw.RunWorkerAsync(rssURL)
                 End If
-            Else
-                Dim bw As New BackgroundWorker
-                AddHandler bw.DoWork, AddressOf BGWorker1_DoWork
-                AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                ListOfBackgroundWorker.Add(rssURL, bw)
-                bw.RunWorkerAsync(rssURL)
-            End If
             End SyncLock
         Catch ex As Exception
             RaiseEvent SendLoging(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & _
@@ -683,27 +683,27 @@ Public Class clsRSS
         Try
             If n.Tag IsNot Nothing Then
                 SyncLock ListOfBackgroundWorker
-                If ListOfBackgroundWorker.ContainsKey(CStr(n.Tag)) Then
-                    Dim bw As BackgroundWorker = ListOfBackgroundWorker(CStr(n.Tag))
-                    ' The worker for this URL may have been set up by ProcessRSSItem with
-                    ' BGWorker1_DoWork. Both DoWork handlers are detached so only BGWorker_DoWork
-                    ' runs, with the TreeNode as its argument.
-                    RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
-                    RemoveHandler bw.DoWork, AddressOf BGWorker_DoWork
-                    RemoveHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                    AddHandler bw.DoWork, AddressOf BGWorker_DoWork
-                    AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                    If bw.IsBusy = False Then
+                    If ListOfBackgroundWorker.ContainsKey(CStr(n.Tag)) Then
+                        Dim bw As BackgroundWorker = ListOfBackgroundWorker(CStr(n.Tag))
+                        ' The worker for this URL may have been set up by ProcessRSSItem with
+                        ' BGWorker1_DoWork. Both DoWork handlers are detached so only BGWorker_DoWork
+                        ' runs, with the TreeNode as its argument.
+                        RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
+                        RemoveHandler bw.DoWork, AddressOf BGWorker_DoWork
+                        RemoveHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                        AddHandler bw.DoWork, AddressOf BGWorker_DoWork
+                        AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                        If bw.IsBusy = False Then
+                            bw.RunWorkerAsync(n)
+                        End If
+                    Else
+                        Dim bw As New BackgroundWorker
+                        RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
+                        AddHandler bw.DoWork, AddressOf BGWorker_DoWork
+                        AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                        ListOfBackgroundWorker.Add(CStr(n.Tag), bw)
                         bw.RunWorkerAsync(n)
                     End If
-                Else
-                    Dim bw As New BackgroundWorker
-                    RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
-                    AddHandler bw.DoWork, AddressOf BGWorker_DoWork
-                    AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                    ListOfBackgroundWorker.Add(CStr(n.Tag), bw)
-                    bw.RunWorkerAsync(n)
-                End If
                 End SyncLock
             End If
         Catch ex As Exception
@@ -753,25 +753,25 @@ Public Class clsRSS
                                 End If
                             End If
                             SyncLock ListOfBackgroundWorker
-                            If ListOfBackgroundWorker.ContainsKey(key) Then
-                                Dim bw As BackgroundWorker = ListOfBackgroundWorker(key)
-                                RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
-                                RemoveHandler bw.DoWork, AddressOf BGWorker_DoWork
-                                RemoveHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                                AddHandler bw.DoWork, AddressOf BGWorker_DoWork
-                                AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                                If bw.IsBusy = False Then
-                                    bw.RunWorkerAsync(m)
+                                If ListOfBackgroundWorker.ContainsKey(key) Then
+                                    Dim bw As BackgroundWorker = ListOfBackgroundWorker(key)
+                                    RemoveHandler bw.DoWork, AddressOf BGWorker1_DoWork
+                                    RemoveHandler bw.DoWork, AddressOf BGWorker_DoWork
+                                    RemoveHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                                    AddHandler bw.DoWork, AddressOf BGWorker_DoWork
+                                    AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                                    If bw.IsBusy = False Then
+                                        bw.RunWorkerAsync(m)
+                                    End If
+                                Else
+                                    Dim bw As New BackgroundWorker
+                                    AddHandler bw.DoWork, AddressOf BGWorker_DoWork
+                                    AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
+                                    ListOfBackgroundWorker.Add(key, bw)
+                                    If bw.IsBusy = False Then
+                                        bw.RunWorkerAsync(m)
+                                    End If
                                 End If
-                            Else
-                                Dim bw As New BackgroundWorker
-                                AddHandler bw.DoWork, AddressOf BGWorker_DoWork
-                                AddHandler bw.RunWorkerCompleted, AddressOf BGWorker_RunWorkerCompleted
-                                ListOfBackgroundWorker.Add(key, bw)
-                                If bw.IsBusy = False Then
-                                    bw.RunWorkerAsync(m)
-                                End If
-                            End If
                             End SyncLock
 
                         Catch ex As Exception

@@ -483,25 +483,25 @@ Partial Public Class wcNews
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString + ", " + System.Reflection.MethodBase.GetCurrentMethod().ToString, ex)
         Finally
             If Not bRetryIssued Then
-            FlagGetWs = True
-            If (flagGetData AndAlso oNewsColumnist IsNot Nothing AndAlso oNewsColumnist.Count > 0) Then
-                tcColumnist.Dock = DockStyle.Fill
-                tcColumnist.Visible = True
-            Else
-                If Retstr.Trim = "" Then
-                    Retstr = "No Informations"
+                FlagGetWs = True
+                If (flagGetData AndAlso oNewsColumnist IsNot Nothing AndAlso oNewsColumnist.Count > 0) Then
+                    tcColumnist.Dock = DockStyle.Fill
+                    tcColumnist.Visible = True
+                Else
+                    If Retstr.Trim = "" Then
+                        Retstr = "No Informations"
+                    End If
+                    lblErrorColumnist = New Label
+                    lblErrorColumnist.Text = Retstr
+                    lblErrorColumnist.Font = New System.Drawing.Font("arial", 11.0!)
+                    lblErrorColumnist.AutoSize = True
+                    lblErrorColumnist.ForeColor = Color.Red
+                    ' The division gives a Double, which Option Strict Off converts to Integer to
+                    ' centre the label in the panel.
+                    lblErrorColumnist.Location = New Point((pnlColumnistContent.Width / 2) - (lblErrorColumnist.Width / 2), (pnlColumnistContent.Height / 2) - (lblErrorColumnist.Height / 2))
+                    pnlColumnistContent.Controls.Add(lblErrorColumnist)
                 End If
-                lblErrorColumnist = New Label
-                lblErrorColumnist.Text = Retstr
-                lblErrorColumnist.Font = New System.Drawing.Font("arial", 11.0!)
-                lblErrorColumnist.AutoSize = True
-                lblErrorColumnist.ForeColor = Color.Red
-                ' The division gives a Double, which Option Strict Off converts to Integer to
-                ' centre the label in the panel.
-                lblErrorColumnist.Location = New Point((pnlColumnistContent.Width / 2) - (lblErrorColumnist.Width / 2), (pnlColumnistContent.Height / 2) - (lblErrorColumnist.Height / 2))
-                pnlColumnistContent.Controls.Add(lblErrorColumnist)
-            End If
-            ProgressBarColumnist.Visible = False
+                ProgressBarColumnist.Visible = False
             End If
         End Try
     End Sub
