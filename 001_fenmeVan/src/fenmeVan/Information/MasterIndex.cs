@@ -298,11 +298,11 @@ namespace fenmeVan.Information
             [MethodImpl(MethodImplOptions.NoInlining)]
             private void SetValueToGroupOfStock()
             {
-                // An empty string leaves the previous GroupOfStock unchanged. A null value passes
-                // this check and makes Split throw.
+                // An empty string leaves GroupOfStock empty. A null value passes this check and
+                // makes Split throw.
+                groupOfStock.Clear();
                 if (valueList != string.Empty)
                 {
-                    groupOfStock.Clear();
                     // Only segments before the last '|' are taken, and empty ones are skipped:
                     // "A||B|" gives A and B, while "A|B" gives only A.
                     string[] spValueList = valueList.Split(new char[] { '|' });
