@@ -86,6 +86,14 @@ namespace CSharp.Tests
             Assert.Equal("Invalid username or password.", Peek<string>(setup.Panel, "_loginResultMessage"));
             Assert.False(ApplicationInfo.IsAreadyLogin);
             Assert.False(Started);
+            // A server that cannot be reached is reported as such, not with the last sign-in's refusal.
+            server.Stop();
+            Peek<TextBox>(setup.Panel, "tbUser").Text = "demo";
+            Peek<TextBox>(setup.Panel, "tbPass").Text = "demo123";
+            Peek<Button>(setup.Panel, "btnLogin").PerformClick();
+            Assert.True(WaitFor(() => Dialogs.Contains("")));
+            WaitFor(() => false, 1000);
+            Assert.Single(Dialogs, "Login");
         }
 
         [Fact]
@@ -121,11 +129,14 @@ namespace CSharp.Tests
         public void DecliningTheEtfDisclaimerEndsTheSignIn()
         {
             bool shown = false;
+            StandIn.Server.Broker.BrokerState.Session session = null;
             Answer = f =>
             {
                 if (!(f is fenriVan.BarTrade.NASDAQ.frmETFDisclaimer))
                     return false;
                 shown = f.Controls.OfType<TextBox>().Single().Text.StartsWith("ETF DISCLAIMER");
+                lock (server.Broker.Gate)
+                    session = server.Broker.SessionOf(ApplicationInfo.KEY_ID);
                 f.DialogResult = DialogResult.Cancel;
                 return true;
             };
@@ -134,6 +145,8 @@ namespace CSharp.Tests
             WaitFor(() => false, 500);
             Assert.False(Started);
             Assert.Equal("YOUR_DEFAULT_KEY_ID", ApplicationInfo.KEY_ID);
+            // The session that signed in is closed on the server.
+            Assert.True(WaitFor(() => session.Ended == "expire"));
         }
 
         [Fact]

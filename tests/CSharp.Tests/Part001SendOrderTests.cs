@@ -140,6 +140,14 @@ namespace CSharp.Tests
         public void AWrongPinIsRefusedAndTheThirdLocksThePin()
         {
             SignIn();
+            // The platform may ask from another thread: the answer and its message still come back.
+            bool valid = false;
+            string message = "x", empty = "x";
+            var asker = new System.Threading.Thread(() => { valid = setup.Panel.VerifyPincode("1234", ref message); setup.Panel.VerifyPincode("", ref empty); });
+            asker.Start();
+            Assert.True(WaitFor(() => !asker.IsAlive));
+            Assert.True(valid);
+            Assert.Equal("Pincode is empty!!!", empty);
             frmOrderFormConfirm box = Send(Field<Button>("btnBuy"), "ALPHA", "100", "26.00", "9999");
             Assert.Equal("Invalid pincode (1/3).", Text(box, "lbMessage"));
             Send(Field<Button>("btnBuy"), "ALPHA", "100", "26.00", "9999");
@@ -243,6 +251,11 @@ namespace CSharp.Tests
             SignIn();
             Assert.Equal("110,250.00", setup.Command("equity 0012345-6"));
             Assert.Equal("47,600.00", setup.Command("equity 0012345-1"));
+            decimal equity = 0;
+            var asker = new System.Threading.Thread(() => equity = setup.Panel.GetEquity("0012345-6"));
+            asker.Start();
+            Assert.True(WaitFor(() => !asker.IsAlive));
+            Assert.Equal(110250m, equity);
         }
 
         [Fact]

@@ -1020,7 +1020,11 @@ namespace fenmeVan
             bool isValid = false;
            
             if (this.InvokeRequired)
-                this.BeginInvoke(new VerifyPincodeCallBack(VerifyPincode), new object[] { pincode, verifyResultStr_Pin });
+            {
+                object[] args = new object[] { pincode, verifyResultStr_Pin };
+                isValid = (bool)this.Invoke(new VerifyPincodeCallBack(VerifyPincode), args);
+                verifyResultStr_Pin = (string)args[1];
+            }
             else
             {
                 try
@@ -1039,7 +1043,7 @@ namespace fenmeVan
         {
             decimal _equity = Decimal.Zero;
             if (this.InvokeRequired)
-                this.BeginInvoke(new GetEquityCallBack(GetEquity), new object[] { account });
+                _equity = (decimal)this.Invoke(new GetEquityCallBack(GetEquity), new object[] { account });
             else
             {
                 try
@@ -1366,7 +1370,7 @@ namespace fenmeVan
                         System.Windows.Forms.MessageBox.Show("Invalid proxy config, please check your account or password.", "", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand);
                 }
                 else
-               System.Windows.Forms.MessageBox.Show(ex.Message, "", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand);
+                    e.Result = ex;
             }
         }
 
@@ -2621,7 +2625,7 @@ namespace fenmeVan
                         bgwLogout.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(bgwLogout_RunWorkerCompleted);
                     }
 
-                    if (!bgwLogout.IsBusy) bgwLogout.RunWorkerAsync();
+                    if (!bgwLogout.IsBusy) bgwLogout.RunWorkerAsync(new string[] { tordanoAES.EncryptAES(ApplicationInfo.PackParameter(ApplicationInfo.UserSessionID, ApplicationInfo.UserLoginMode, ApplicationInfo.UserLoginID, ApplicationInfo.GetSession(), ApplicationInfo.IsCallAPINew.ToString(), ApplicationInfo.EncryptAES(ApplicationInfo.GetDeviceInfo())), ApplicationInfo.AESKEY, AESSALT, 1, 2), ApplicationInfo.KEY_ID });
                 
                 }
                 catch (Exception ex)
@@ -2642,7 +2646,8 @@ namespace fenmeVan
                 {
                     int sessionId = 0;
                     int.TryParse(ApplicationInfo.UserSessionID, out sessionId);
-                    ApplicationInfo.WebService.RetrieveInformation("logout", tordanoAES.EncryptAES(ApplicationInfo.PackParameter(ApplicationInfo.UserSessionID, ApplicationInfo.UserLoginMode, ApplicationInfo.UserLoginID, ApplicationInfo.GetSession(), ApplicationInfo.IsCallAPINew.ToString(), ApplicationInfo.EncryptAES(ApplicationInfo.GetDeviceInfo())), ApplicationInfo.AESKEY, AESSALT, 1, 2), ApplicationInfo.KEY_ID);
+                    string[] request = (string[])e.Argument;
+                    ApplicationInfo.WebService.RetrieveInformation("logout", request[0], request[1]);
                 }
             }
             catch (Exception ex)
@@ -2722,6 +2727,8 @@ namespace fenmeVan
                     }
                     else if (res == DialogResult.No)
                     {
+                        // The server logout is packed before the session and keys below are reset.
+                        Logout();
                         tbPass.Enabled = true;
                         btnLogin.Enabled = true;
                         ApplicationInfo.PhoneNo = string.Empty;
@@ -2745,8 +2752,6 @@ namespace fenmeVan
 
                         _fenmeVanInit = false;
                         IsLoadInformation = false;
-
-                        Logout();
 
                         if (splashForm != null)
                             splashForm.Close();
@@ -2792,6 +2797,8 @@ namespace fenmeVan
                     }
                     else if (res == DialogResult.Cancel)
                     {
+                        // The server logout is packed before the session and keys below are reset.
+                        Logout();
                         tbPass.Enabled = true;
                         btnLogin.Enabled = true;
                         ApplicationInfo.PhoneNo = string.Empty;
@@ -2815,8 +2822,6 @@ namespace fenmeVan
 
                         _fenmeVanInit = false;
                         IsLoadInformation = false;
-
-                        Logout();
 
                         if (splashForm != null)
                             splashForm.Close();
@@ -2862,6 +2867,8 @@ namespace fenmeVan
                         DialogResult res = _frmETFDisclaimer.ShowDialog(this);
                         if (res == DialogResult.Cancel)
                         {
+                            // The server logout is packed before the session and keys below are reset.
+                            Logout();
                             tbPass.Enabled = true;
                             btnLogin.Enabled = true;
                             ApplicationInfo.PhoneNo = string.Empty;
@@ -2885,8 +2892,6 @@ namespace fenmeVan
 
                             _fenmeVanInit = false;
                             IsLoadInformation = false;
-
-                            Logout();
                             return false;
                         }
                     }
