@@ -82,9 +82,11 @@ Public Class frmSetting
                     RefReturn.Period = Convert.ToInt32(CtrlPeriod.Value)
                 End If
             ElseIf rdoBetween.Checked Then
-                ' Only emptiness is checked here. The dates passed on come from the StartDate and
-                ' EndDate properties, which change only through their setters and never through
-                ' typing.
+                ' Only emptiness is checked here. A date typed in the shown dd/MM/yy form replaces
+                ' the picked one; text that is no such date is ignored, as the setters ignore it.
+                Dim dtTyped As Date
+                If txtStartDate.Text <> RefReturn.ConvertShowDate(StartDate, "dd/MM/yy") AndAlso Date.TryParseExact(txtStartDate.Text, "d/M/yy", Nothing, Globalization.DateTimeStyles.None, dtTyped) Then StartDate = dtTyped.ToString("yyyy/MM/dd")
+                If txtEndDate.Text <> RefReturn.ConvertShowDate(EndDate, "dd/MM/yy") AndAlso Date.TryParseExact(txtEndDate.Text, "d/M/yy", Nothing, Globalization.DateTimeStyles.None, dtTyped) Then EndDate = dtTyped.ToString("yyyy/MM/dd")
                 If txtStartDate.Text = "" Then
                     MsgBox("Please Select StartDate.", MsgBoxStyle.Exclamation, "Alert Warning")
                     txtStartDate.Focus()

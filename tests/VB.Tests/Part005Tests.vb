@@ -73,6 +73,16 @@ Public Class Part005Tests
             Assert.Equal(20, setup.Widget.Period)
             Assert.True(WaitFor(Function() CBool(Peek(setup.Widget, "FlagGetWS")) AndAlso Graph(setup).ListSeries.Count > 0))
             Assert.Equal(Expected("1|20||1|2||"), Names(setup))
+            ' Dates typed in the shown dd/MM/yy form are the ones taken.
+            setup.Widget.frmSetup = New frmSetting()
+            AddHandler setup.Widget.frmSetup.Shown, Sub()
+                                                        CType(Peek(setup.Widget.frmSetup, "rdoBetween"), RadioButton).Checked = True
+                                                        CType(Peek(setup.Widget.frmSetup, "txtStartDate"), TextBox).Text = "01/03/24"
+                                                        CType(Peek(setup.Widget.frmSetup, "txtEndDate"), TextBox).Text = "15/03/24"
+                                                        CType(Peek(setup.Widget.frmSetup, "btnOK"), Button).PerformClick()
+                                                    End Sub
+            CType(Peek(setup.Widget, "btnSetting"), Button).PerformClick()
+            Assert.Equal("[ Mode : Between-> 01/03/2024 - 15/03/2024 ]", CType(Peek(setup.Widget, "lblMode"), Label).Text)
         End Using
     End Sub
 
