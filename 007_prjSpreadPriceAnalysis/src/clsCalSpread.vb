@@ -239,7 +239,7 @@ Public Class clsCalSpread
                 ' with only the earlier entries stored.
                 strSymbolPrice = Split(strTmpSymbol(intIncrease), ";")
                 If strSymbolPrice(0) = "" Then Continue For
-                If oStartSymbols.ContainsKey(strSymbolPrice(0)) = True Then Continue For
+                If oStartSymbols.ContainsKey(frmMainAppRef.oEncryptDecrypt.Decode(strSymbolPrice(0))) = True Then Continue For
                 Dim clsSymbol As New clsSymbol
                 clsSymbol.Symbol = frmMainAppRef.oEncryptDecrypt.Decode(strSymbolPrice(0))
                 clsSymbol.Last = ChkVal(strSymbolPrice(1))

@@ -239,7 +239,8 @@ Public Class Part007Tests
             Dim w As wcSpreadPriceAnalysis = setup.Widget, enc As New TorneRel.Libraries.EncryptCharacter.EncryptCharacter
             Dim completed As Integer = 0
             AddHandler w.LoadComplete, Sub(s, t) completed += 1
-            w.AddLastPrice(enc.Encode("ALPHA") & ";30.00|" & enc.Encode("BETA") & ";100.00")
+            ' A symbol listed twice is taken once, and the ones after it still load.
+            w.AddLastPrice(enc.Encode("ALPHA") & ";30.00|" & enc.Encode("ALPHA") & ";30.00|" & enc.Encode("BETA") & ";100.00")
             Assert.Equal({30.0, 100.0}, {Base(w, "ALPHA"), Base(w, "BETA")})
             Assert.Equal(2, Spread(w).oStartSymbols.Count)
             w.UpdateLastPrice("ALPHA;31.00")
