@@ -518,7 +518,7 @@ Partial Public Class wcNews
                                     strTime = CDate(strTimeStamp).ToString("HH:mm")
                                 End If
                             Catch ex As Exception
-                                strTime = CDate(strTimeStamp).ToString("HH:mm")
+                                If IsDate(strTimeStamp) Then strTime = CDate(strTimeStamp).ToString("HH:mm")
                             End Try
 
                             Me.ListViewMakeRowBCS(Me.lvTradeLineOrderLog, currentIndex, "TRADE_LINE_ORDER_" & strID & ";", strTitle).Tag = oTradeLine

@@ -325,13 +325,13 @@ Partial Public Class wcNews
         Dim dateX As Date = New Date
         Dim dateY As Date = New Date
 
-        If IsDate(x.timestamp) Then
+        If IsDate(y.timestamp) Then
             dateX = Date.Parse(y.timestamp)
         Else
             dateX = New Date
         End If
 
-        If IsDate(y.timestamp) Then
+        If IsDate(x.timestamp) Then
             dateY = Date.Parse(x.timestamp)
         Else
             dateY = New Date
@@ -380,7 +380,7 @@ Partial Public Class wcNews
                         strDateTime = CDate(tl_item.timestamp).ToString("HH:mm")
                     End If
                 Catch ex As Exception
-                    strDateTime = CDate(tl_item.timestamp).ToString("HH:mm")
+                    If IsDate(tl_item.timestamp) Then strDateTime = CDate(tl_item.timestamp).ToString("HH:mm")
                 End Try
 
                 ' The key ends in ";" so the double-click and Enter handlers can split the ID back

@@ -288,6 +288,9 @@ Public Class Part014Tests
         host.Order("ALPHA B 100 36.50|BETA S 300 141 X")
         Assert.True(TestHost.WaitFor(Function() lv.Items.Count = 2))
         Assert.Contains("NOT FOUND MASTER DATA TRADE LINE ORDER STATUS !", lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
+        ' An order whose timestamp does not parse is listed too, ahead of the dated ones.
+        w.InitializeTradeLineOrder(New List(Of NewsBarTradeLineItem) From {CType(lv.Items(0).Tag, NewsBarTradeLineItem), New NewsBarTradeLineItem With {.id = "TL1", .title = "undated", .timestamp = ""}})
+        Assert.True(TestHost.WaitFor(Function() lv.Items.Count = 2 AndAlso lv.Items(0).SubItems(1).Text = "undated"))
         oForm.Close()
     End Sub
 
